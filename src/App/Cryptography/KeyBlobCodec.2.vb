@@ -1,0 +1,238 @@
+Imports System.Security.Cryptography
+
+Namespace App.Cryptography
+
+	Friend Partial Class KeyBlobCodec
+		Implements ICloneable
+
+		Private _hasPrivateData As Boolean
+		Private _parametersLoaded As Boolean
+		Private _entries As ArrayList
+
+		''' <summary>
+		''' Removes at most one certificate entry: the first whose data equals the given entry and,
+		''' when attributes are given, whose stored attributes also match. _parametersLoaded is set
+		''' only when an entry was removed.
+		''' </summary>
+		Public Sub LoadEntries(entry As Entry, attributes As IDictionary)
+			Dim index As Integer = -1
+			Dim i As Integer = 0
+			While index = -1 AndAlso i < GetListCount(_entries)
+				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
+				If MatchesId(GetEntryId(cursor), Messages.StringDecoder.GetString(30812)) Then
+					Dim element As DerElement = DirectCast(GetElement(cursor), DerElement)
+					Dim value As DerElement = DirectCast(GetItem(element, 1), DerElement)
+					Dim writer As New AsnWriter(DirectCast(GetBytes(value), Byte()))
+					Dim other As New Entry(DirectCast(GetBytes(GetItem(GetRawItems(writer), 0)), Byte()))
+					If BytesEqual(DirectCast(GetRawData(entry), Byte()), DirectCast(GetRawData(other), Byte())) Then
+						' With Nothing attributes the data match alone decides. Otherwise the
+						' entry must carry an attribute set as its third item, so an entry without
+						' one never matches.
+						If attributes IsNot Nothing Then
+							If GetCount(element) = 3 Then
+								Dim entryAttributes As DerElement = DirectCast(GetItem(element, 2), DerElement)
+								Dim attributesFound As Integer = 0
+								Dim j As Integer = 0
+								' Each stored attribute needs an expected list under its OID with
+								' the same count and equal values in the same positions.
+								' Dictionary keys the entry lacks are ignored, and an empty stored
+								' set matches any dictionary.
+								While j < GetCount(entryAttributes)
+									Dim attribute As DerElement = DirectCast(GetItem(entryAttributes, j), DerElement)
+									Dim attributeId As DerElement = DirectCast(GetItem(attribute, 0), DerElement)
+									Dim oid As String = DirectCast(ResolveString(attributeId), String)
+									Dim expectedValues As ArrayList = DirectCast(GetValue(attributes, oid), ArrayList)
+									If expectedValues IsNot Nothing Then
+										Dim attributeValues As DerElement = DirectCast(GetItem(attribute, 1), DerElement)
+										If GetListCount(expectedValues) = GetCount(attributeValues) Then
+											Dim valuesFound As Integer = 0
+											Dim k As Integer = 0
+											While k < GetCount(attributeValues)
+												Dim attributeValue As DerElement = DirectCast(GetItem(attributeValues, k), DerElement)
+												Dim expected As Byte() = DirectCast(GetListItem(expectedValues, k), Byte())
+												If BytesEqual(expected, DirectCast(GetBytes(attributeValue), Byte())) Then
+													valuesFound += 1
+												End If
+												k += 1
+											End While
+											If valuesFound = GetCount(attributeValues) Then
+												attributesFound += 1
+											End If
+										End If
+									End If
+									j += 1
+								End While
+								If attributesFound = GetCount(entryAttributes) Then
+									index = i
+								End If
+							End If
+						Else
+							index = i
+						End If
+					End If
+				End If
+				i += 1
+			End While
+
+			If index <> -1 Then
+				RemoveListItem(_entries, index)
+				_parametersLoaded = True
+			End If
+		End Sub
+
+		''' <summary>
+		''' Key sizes must match before the XML forms, taken with False, are compared.
+		''' </summary>
+		Private Function KeysEqual(first As AsymmetricAlgorithm, second As AsymmetricAlgorithm) As Boolean
+			If GetKeySize(first) <> GetKeySize(second) Then
+				Return False
+			End If
+			Return TextEquals(ToXml(first, False), ToXml(second, False))
+		End Function
+
+		Public Sub Encode(key As AsymmetricAlgorithm)
+			Encode(key, Nothing)
+		End Sub
+
+		''' <summary>
+		''' Adds an encrypted key entry only when no existing encrypted entry decrypts to an equal
+		''' key. Every such entry is decrypted in turn until a match is found, so the cost grows
+		''' with the store size.
+		''' </summary>
+		Public Sub Encode(key As AsymmetricAlgorithm, attributes As IDictionary)
+			Dim found As Boolean = False
+			Dim i As Integer = 0
+			While Not found AndAlso i < GetListCount(_entries)
+				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
+				If MatchesId(GetEntryId(cursor), Messages.StringDecoder.GetString(30868)) Then
+					Dim value As DerElement = DirectCast(GetItem(GetElement(cursor), 1), DerElement)
+					Dim document As New DerDocument(DirectCast(GetBytes(value), Byte()))
+					Dim decrypted As Byte() = Decrypt(DirectCast(GetAlgorithm(document), String), DirectCast(GetSalt(document), Byte()), GetIterationCount(document), DirectCast(GetEncryptedData(document), Byte()))
+					Dim reader As New ByteReader(decrypted)
+					Dim privateKey As Byte() = DirectCast(GetPrivateKey(reader), Byte())
+					Dim candidate As AsymmetricAlgorithm = Nothing
+					' The first byte selects the decoder. An unknown value wipes both buffers
+					' before throwing, because the wipe after the Select is never reached on that
+					' path.
+					Select Case privateKey(0)
+						Case 2
+							Dim parameters As New DSAParameters()
+							candidate = DirectCast(DecodeDsa(privateKey, parameters), AsymmetricAlgorithm)
+						Case 48
+							candidate = DirectCast(DecodeRsa(privateKey), AsymmetricAlgorithm)
+						Case Else
+							ClearBuffer(decrypted, 0, decrypted.Length)
+							ClearBuffer(privateKey, 0, privateKey.Length)
+							Throw New CryptographicException(Messages.StringDecoder.GetString(30924))
+					End Select
+
+					' Both buffers are wiped as soon as candidate is built, before the comparison.
+					ClearBuffer(decrypted, 0, decrypted.Length)
+					ClearBuffer(privateKey, 0, privateKey.Length)
+
+					If KeysEqual(key, candidate) Then
+						found = True
+					End If
+				End If
+				i += 1
+			End While
+
+			If Not found Then
+				AddListItem(_entries, New KeyCursor(Messages.StringDecoder.GetString(30980), EncodeProtectedKey(key, attributes)))
+				_hasPrivateData = True
+			End If
+		End Sub
+
+		''' <summary>
+		''' Removes the first encrypted entry whose key equals the given one, and sets
+		''' _hasPrivateData only when one was removed.
+		''' </summary>
+		Public Sub Decode2(key As AsymmetricAlgorithm)
+			Dim index As Integer = -1
+			Dim i As Integer = 0
+			While index = -1 AndAlso i < GetListCount(_entries)
+				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
+				If MatchesId(GetEntryId(cursor), Messages.StringDecoder.GetString(31036)) Then
+					Dim value As DerElement = DirectCast(GetItem(GetElement(cursor), 1), DerElement)
+					Dim document As New DerDocument(DirectCast(GetBytes(value), Byte()))
+					Dim decrypted As Byte() = Decrypt(DirectCast(GetAlgorithm(document), String), DirectCast(GetSalt(document), Byte()), GetIterationCount(document), DirectCast(GetEncryptedData(document), Byte()))
+					Dim reader As New ByteReader(decrypted)
+					Dim privateKey As Byte() = DirectCast(GetPrivateKey(reader), Byte())
+					Dim candidate As AsymmetricAlgorithm = Nothing
+					Select Case privateKey(0)
+						Case 2
+							Dim parameters As New DSAParameters()
+							candidate = DirectCast(DecodeDsa(privateKey, parameters), AsymmetricAlgorithm)
+						Case 48
+							candidate = DirectCast(DecodeRsa(privateKey), AsymmetricAlgorithm)
+						Case Else
+							ClearBuffer(decrypted, 0, decrypted.Length)
+							ClearBuffer(privateKey, 0, privateKey.Length)
+							Throw New CryptographicException(Messages.StringDecoder.GetString(31092))
+					End Select
+
+					ClearBuffer(decrypted, 0, decrypted.Length)
+					ClearBuffer(privateKey, 0, privateKey.Length)
+
+					If KeysEqual(key, candidate) Then
+						index = i
+					End If
+				End If
+				i += 1
+			End While
+
+			If index <> -1 Then
+				RemoveListItem(_entries, index)
+				_hasPrivateData = True
+			End If
+		End Sub
+
+		Public Sub Decode(key As AsymmetricAlgorithm)
+			Decode(key, Nothing)
+		End Sub
+
+		''' <summary>
+		''' Entries are read without decryption, and a new plain entry is added only when none holds
+		''' an equal key.
+		''' </summary>
+		Public Sub Decode(key As AsymmetricAlgorithm, attributes As IDictionary)
+			Dim found As Boolean = False
+			Dim i As Integer = 0
+			While Not found AndAlso i < GetListCount(_entries)
+				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
+				If MatchesId(GetEntryId(cursor), Messages.StringDecoder.GetString(31148)) Then
+					Dim value As DerElement = DirectCast(GetItem(GetElement(cursor), 1), DerElement)
+					Dim reader As New ByteReader(DirectCast(GetBytes(value), Byte()))
+					Dim privateKey As Byte() = DirectCast(GetPrivateKey(reader), Byte())
+					Dim candidate As AsymmetricAlgorithm = Nothing
+					' An unknown first byte wipes privateKey before throwing, since the wipe below
+					' would be skipped.
+					Select Case privateKey(0)
+						Case 2
+							Dim parameters As New DSAParameters()
+							candidate = DirectCast(DecodeDsa(privateKey, parameters), AsymmetricAlgorithm)
+						Case 48
+							candidate = DirectCast(DecodeRsa(privateKey), AsymmetricAlgorithm)
+						Case Else
+							ClearBuffer(privateKey, 0, privateKey.Length)
+							Throw New CryptographicException(Messages.StringDecoder.GetString(31204))
+					End Select
+
+					ClearBuffer(privateKey, 0, privateKey.Length)
+
+					If KeysEqual(key, candidate) Then
+						found = True
+					End If
+				End If
+				i += 1
+			End While
+
+			If Not found Then
+				AddListItem(_entries, New KeyCursor(Messages.StringDecoder.GetString(31260), EncodePrivateKey(key, attributes)))
+				_hasPrivateData = True
+			End If
+		End Sub
+
+	End Class
+
+End Namespace

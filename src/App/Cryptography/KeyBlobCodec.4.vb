@@ -1,0 +1,321 @@
+Imports System.IO
+Imports System.Security.Cryptography
+Imports System.Text
+
+Namespace App.Cryptography
+	Partial Friend Class KeyBlobCodec
+		Implements ICloneable
+
+		Private Shared DefaultIterationCount As Integer
+		Private _initVector As Byte()
+		Private Shared _workFactor As Integer
+
+		Shared Sub New()
+			DefaultIterationCount = 2000
+			' Starts at Integer.MaxValue and stays there until SetWorkFactor lowers it.
+			_workFactor = Integer.MaxValue
+		End Sub
+
+#Region "Keys"
+
+		''' <summary>
+		''' Returns the attributes of every entry whose key equals the given key. Each attribute
+		''' name maps to an ArrayList of raw value bytes. If nothing matches, the Hashtable is
+		''' empty.
+		''' </summary>
+		Public Function ExtractAsymmetricEntries(ByVal key As AsymmetricAlgorithm) As IDictionary
+			Dim result As IDictionary = New Hashtable()
+			Dim enumerator As IEnumerator = CType(GetEnumeratorOf(_entries), IEnumerator)
+			Try
+				While MoveNextItem(enumerator)
+					Dim cursor As KeyCursor = CType(GetCurrent(enumerator), KeyCursor)
+					If AreEqual(GetKind(cursor), Messages.StringDecoder.GetString(31708)) OrElse AreEqual(GetKind(cursor), Messages.StringDecoder.GetString(31764)) Then
+						Dim bagValue As DerElement = CType(GetValue(cursor), DerElement)
+						Dim keyData As DerElement = CType(GetItem(bagValue, 1), DerElement)
+						Dim foundKey As AsymmetricAlgorithm = Nothing
+						If AreEqual(GetKind(cursor), Messages.StringDecoder.GetString(31820)) Then
+							Dim reader As New ByteReader(CType(GetBytes(keyData), Byte()))
+							Dim privateKey As Byte() = CType(ReadPayload(reader), Byte())
+							' The first byte picks the builder: 2 goes to CreateDsaKey and 48 to
+							' CreateKey. Any other value leaves foundKey Nothing, so the entry
+							' fails the check below.
+							Dim keyType As Byte = privateKey(0)
+							If keyType = 2 Then
+								Dim dsaParams As New DSAParameters()
+								foundKey = CType(CreateDsaKey(privateKey, dsaParams), AsymmetricAlgorithm)
+							ElseIf keyType = 48 Then
+								foundKey = CType(CreateKey(privateKey), AsymmetricAlgorithm)
+							End If
+							' Zeroes the key bytes once the key object exists, so the plaintext
+							' does not stay in the array.
+							ClearBuffer(privateKey, 0, privateKey.Length)
+						ElseIf AreEqual(GetKind(cursor), Messages.StringDecoder.GetString(31876)) Then
+							Dim document As New DerDocument(CType(GetBytes(keyData), Byte()))
+							' Algorithm, salt and iteration count come from this entry's own
+							' document, not from the instance defaults.
+							Dim decrypted As Byte() = Decrypt(CStr(GetAlgorithmOid(document)), CType(GetSaltOf(document), Byte()), GetIterationsOf(document), CType(GetEncryptedDataOf(document), Byte()))
+							Dim reader As New ByteReader(decrypted)
+							Dim privateKey As Byte() = CType(ReadPayload(reader), Byte())
+							Dim keyType As Byte = privateKey(0)
+							If keyType = 2 Then
+								Dim dsaParams As New DSAParameters()
+								foundKey = CType(CreateDsaKey(privateKey, dsaParams), AsymmetricAlgorithm)
+							ElseIf keyType = 48 Then
+								foundKey = CType(CreateKey(privateKey), AsymmetricAlgorithm)
+							End If
+							ClearBuffer(privateKey, 0, privateKey.Length)
+							' Both the extracted payload and the whole decrypted buffer are
+							' cleared.
+							ClearBuffer(decrypted, 0, decrypted.Length)
+						End If
+
+						If foundKey IsNot Nothing AndAlso KeysEqual(foundKey, key) Then
+							' Attributes are an optional third child. An entry with two children
+							' adds nothing, even when its key matches.
+							If GetCount(bagValue) = 3 Then
+								Dim attributes As DerElement = CType(GetItem(bagValue, 2), DerElement)
+								Dim i As Integer = 0
+								' In each attribute, child 0 names it and child 1 is the set of
+								' its values.
+								While i < GetCount(attributes)
+									Dim attribute As DerElement = CType(GetItem(attributes, i), DerElement)
+									Dim typeElement As DerElement = CType(GetItem(attribute, 0), DerElement)
+									Dim attributeName As String = CStr(ResolveString(typeElement))
+									Dim values As New ArrayList()
+									Dim valueSet As DerElement = CType(GetItem(attribute, 1), DerElement)
+									Dim j As Integer = 0
+									While j < GetCount(valueSet)
+										Dim valueElement As DerElement = CType(GetItem(valueSet, j), DerElement)
+										AddItem(values, GetBytes(valueElement))
+										j += 1
+									End While
+									StoreValue(result, attributeName, values)
+									i += 1
+								End While
+							End If
+						End If
+					End If
+				End While
+			Finally
+				' Disposes the enumerator even when a cast or a decryption throws partway through
+				' the loop.
+				Dim disposable As IDisposable = TryCast(enumerator, IDisposable)
+				If disposable IsNot Nothing Then
+					DisposeObject(disposable)
+				End If
+			End Try
+			Return result
+		End Function
+
+		''' <summary>
+		''' The certificate matches only when its raw bytes equal, byte for byte, the first element
+		''' inside the entry's data.
+		''' </summary>
+		Public Function ExtractSecretEntries(ByVal certificate As Entry) As IDictionary
+			Dim result As IDictionary = New Hashtable()
+			Dim enumerator As IEnumerator = CType(GetEnumeratorOf(_entries), IEnumerator)
+			Try
+				While MoveNextItem(enumerator)
+					Dim cursor As KeyCursor = CType(GetCurrent(enumerator), KeyCursor)
+					If AreEqual(GetKind(cursor), Messages.StringDecoder.GetString(31932)) Then
+						Dim bagValue As DerElement = CType(GetValue(cursor), DerElement)
+						Dim certData As DerElement = CType(GetItem(bagValue, 1), DerElement)
+						Dim writer As New AsnWriter(CType(GetBytes(certData), Byte()))
+						Dim bagEntry As New Entry(CType(GetBytes(GetItem(GetRawItems(writer), 0)), Byte()))
+						If BytesEqual(CType(GetRawData(certificate), Byte()), CType(GetRawData(bagEntry), Byte())) Then
+							If GetCount(bagValue) = 3 Then
+								Dim attributes As DerElement = CType(GetItem(bagValue, 2), DerElement)
+								Dim i As Integer = 0
+								While i < GetCount(attributes)
+									Dim attribute As DerElement = CType(GetItem(attributes, i), DerElement)
+									Dim typeElement As DerElement = CType(GetItem(attribute, 0), DerElement)
+									Dim attributeName As String = CStr(ResolveString(typeElement))
+									Dim values As New ArrayList()
+									Dim valueSet As DerElement = CType(GetItem(attribute, 1), DerElement)
+									Dim j As Integer = 0
+									While j < GetCount(valueSet)
+										Dim valueElement As DerElement = CType(GetItem(valueSet, j), DerElement)
+										AddItem(values, GetBytes(valueElement))
+										j += 1
+									End While
+									StoreValue(result, attributeName, values)
+									i += 1
+								End While
+							End If
+						End If
+					End If
+				End While
+			Finally
+				Dim disposable As IDisposable = TryCast(enumerator, IDisposable)
+				If disposable IsNot Nothing Then
+					DisposeObject(disposable)
+				End If
+			End Try
+			Return result
+		End Function
+
+#End Region
+
+#Region "File"
+
+		Public Sub SaveToFile(ByVal fileName As String)
+			If fileName Is Nothing Then
+				Throw New ArgumentNullException(Messages.StringDecoder.GetString(31988))
+			End If
+			' Disposal in Finally releases the file handle even if ToBytes or the write throws.
+			Dim stream As FileStream = CType(CreateFile(fileName), FileStream)
+			Try
+				Dim data As Byte() = ToBytes()
+				WriteStream(stream, data, 0, data.Length)
+				FlushStream(stream)
+				CloseStream(stream)
+			Finally
+				If stream IsNot Nothing Then
+					DisposeObject(stream)
+				End If
+			End Try
+		End Sub
+
+		Private Shared Function ReadFileBytes(ByVal fileName As String) As Byte()
+			Dim data As Byte() = Nothing
+			Dim stream As FileStream = CType(OpenFile(fileName), FileStream)
+			Try
+				data = New Byte(GetLength(stream) - 1) {}
+				ReadStream(stream, data, 0, data.Length)
+				CloseStream(stream)
+			Finally
+				If stream IsNot Nothing Then
+					DisposeObject(stream)
+				End If
+			End Try
+			Return data
+		End Function
+
+		''' <summary>
+		''' Loads without a password; LoadFromFileWithPassword is the variant that takes one.
+		''' </summary>
+		Public Shared Function LoadFromFile(ByVal fileName As String) As KeyBlobCodec
+			If fileName Is Nothing Then
+				Throw New ArgumentNullException(Messages.StringDecoder.GetString(32104))
+			End If
+			Return New KeyBlobCodec(CType(ReadFileData(fileName), Byte()))
+		End Function
+
+		Public Shared Function LoadFromFileWithPassword(ByVal fileName As String, ByVal password As String) As KeyBlobCodec
+			If fileName Is Nothing Then
+				Throw New ArgumentNullException(Messages.StringDecoder.GetString(32124))
+			End If
+			Return New KeyBlobCodec(CType(ReadFileData(fileName), Byte()), password)
+		End Function
+
+#End Region
+
+#Region "Clone"
+
+		Public Function Clone() As Object Implements ICloneable.Clone
+			Dim copy As KeyBlobCodec = Nothing
+			' The password is recovered by decoding _initVector as big-endian UTF-16. With no
+			' stored value, the copy is built without a password.
+			If _initVector IsNot Nothing Then
+				copy = New KeyBlobCodec(ToBytes(), CStr(DecodeString(GetBigEndianEncoding(), _initVector)))
+			Else
+				copy = New KeyBlobCodec(ToBytes())
+			End If
+			' The iteration count is copied explicitly after construction.
+			SetIterations(copy, GetIterations())
+			Return copy
+		End Function
+
+#End Region
+
+#Region "Work factor"
+
+		Public Shared Function GetWorkFactor() As Integer
+			Return _workFactor
+		End Function
+
+		''' <summary>
+		''' No upper bound is checked; any value from DefaultState up to Integer.MaxValue is stored.
+		''' </summary>
+		Public Shared Sub SetWorkFactor(ByVal value As Integer)
+			If value < DefaultState Then
+				Dim paramName As String
+				paramName = Messages.StringDecoder.GetString(32008)
+				Throw New ArgumentOutOfRangeException(paramName)
+			End If
+			_workFactor = value
+		End Sub
+
+		Friend Shared Function ReadWorkFactor() As Integer
+			Return GetWorkFactor()
+		End Function
+
+#End Region
+
+#Region "Helpers"
+
+		Friend Shared Function ReadByteValue(ByVal element As Object) As Byte
+			Return CType(element, DerElement).GetTag()
+		End Function
+
+		Friend Shared Function GetItem(ByVal element As Object, ByVal index As Integer) As Object
+			Return CType(element, DerElement).GetChild(index)
+		End Function
+
+		Friend Shared Function GetPayload(ByVal writer As Object) As Object
+			Return CType(writer, AsnWriter).GetContent()
+		End Function
+
+		Friend Shared Function IsNotEqual(ByVal first As Object, ByVal second As Object) As Boolean
+			' Ordinal comparison. Two Nothing values count as equal.
+			Return Not String.Equals(DirectCast(first, String), DirectCast(second, String))
+		End Function
+
+		Friend Shared Function GetCount(ByVal element As Object) As Integer
+			Return CType(element, DerElement).GetChildCount()
+		End Function
+
+		Friend Shared Function ResolveString(ByVal element As Object) As Object
+			Return AsnConvert.ToText(CType(element, DerElement))
+		End Function
+
+		Friend Shared Function GetBytes(ByVal element As Object) As Object
+			Return CType(element, DerElement).GetData()
+		End Function
+
+		Friend Shared Function GetSize(ByVal element As Object) As Integer
+			Return AsnConvert.ToInt32(CType(element, DerElement))
+		End Function
+
+		Friend Shared Function GetRawItems(ByVal writer As Object) As Object
+			Return CType(writer, AsnWriter).GetElements()
+		End Function
+
+		Friend Shared Function InternString(ByVal text As Object) As Object
+			' Returns Nothing when the text is not already in the intern pool, and does not add
+			' it.
+			Return String.IsInterned(DirectCast(text, String))
+		End Function
+
+		Friend Shared Sub ClearBuffer(ByVal buffer As Object, ByVal index As Integer, ByVal length As Integer)
+			Array.Clear(CType(buffer, Array), index, length)
+		End Sub
+
+		Friend Shared Function GetStringLength(ByVal text As Object) As Integer
+			Return DirectCast(text, String).Length
+		End Function
+
+		Friend Shared Function GetCharAt(ByVal text As Object, ByVal index As Integer) As Char
+			Return DirectCast(text, String).Chars(index)
+		End Function
+
+		Friend Shared Function GetBigEndianEncoding() As Object
+			' UTF-16 big-endian, two bytes per character, so "ab" becomes 00 61 00 62.
+			Return Encoding.BigEndianUnicode
+		End Function
+
+#End Region
+
+	End Class
+
+End Namespace

@@ -1,0 +1,334 @@
+Imports System.ComponentModel
+Imports Microsoft.Win32
+Imports System.Net.Mail
+Imports System.Management
+Imports System.IO
+Namespace WatchIt
+Partial Public Class WatchIt
+	Inherits System.Windows.Forms.Form
+
+	''' <summary>
+	''' Only the first dropped path is looked at; if it is not an existing file (a folder, for
+	''' instance), the rest of the drop is ignored.
+	''' </summary>
+	Private Sub HandleFileDropAndAdd(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+		Dim FileNames As String()
+		Dim FileFound As Boolean = False
+		If e.Data.GetDataPresent(DataFormats.FileDrop) Then
+			FileNames = CType(e.Data.GetData(DataFormats.FileDrop), String())
+			For Each FileLoc As String In FileNames
+				If System.IO.File.Exists(FileLoc) Then
+					FilePassingToAdd = FileLoc
+					FileFound = True
+				End If
+				' This leaves after the first item whether or not it passed the existence check.
+				Exit For
+			Next
+		End If
+		If FileFound = True Then
+			' A VB string comparison treats Nothing as "", so this is False for both an empty and
+			' an unset path.
+			If FilePassingToAdd > "" Then
+				CancelAddEdit()
+			End If
+		End If
+	End Sub
+	Private Sub HandleDragEnterCopy(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+		e.Effect = DragDropEffects.Copy
+	End Sub
+	Private Sub HandleFileDropForLoad(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+		Dim FilesReceived As String
+		Dim FileNamesII As String()
+		If e.Data.GetDataPresent(DataFormats.FileDrop) Then
+			FileNamesII = CType(e.Data.GetData(DataFormats.FileDrop), String())
+			' Takes the first dropped path with no existence check here; LoadSettingsFromFile does
+			' that check itself.
+			For Each FilePassed As String In FileNamesII
+				FilesReceived = FilePassed
+				FilePassingToAdd = FilesReceived
+				Exit For
+			Next
+		End If
+		If FilePassingToAdd > "" Then
+			LoadSettingsFromFile(FilePassingToAdd)
+		End If
+	End Sub
+	Private Sub HandleDragEnterFileCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+		' Only the first entry of the file list decides the drag effect, and a folder path gets
+		' None because File.Exists is False for directories.
+		Dim DroppedPath As String = CType(e.Data.GetData(DataFormats.FileDrop), System.Array).GetValue(0).ToString
+		Dim inputFile As New IO.FileInfo(DroppedPath)
+		Dim ButReally As Boolean = IO.File.Exists(DroppedPath)
+		If ButReally = True Then
+			e.Effect = DragDropEffects.Copy
+		Else
+			e.Effect = DragDropEffects.None
+		End If
+	End Sub
+	Private Sub HandleDragOverCopy(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+		e.Effect = DragDropEffects.Copy
+	End Sub
+	Private Sub LoadSettingsFromFile(ByVal FilePath As String)
+		If File.Exists(FilePath) Then
+			Dim inputFile As New IO.FileInfo(FilePath)
+			Dim ToImport As String()
+			' Six slots, indexes 0 to 5, one per line of the settings file.
+			ToImport = New String(5) {}
+			If inputFile.Extension = "wsd" Then
+				Dim FileToAdd As New StreamReader(FilePath)
+				Dim ArrayCount As Integer = 0
+				' Lines are stored in file order: server, port, user name, password, sender
+				' address. A sixth line is read but not used.
+				Do While FileToAdd.Peek <> -1
+					ToImport(ArrayCount) = FileToAdd.ReadLine
+					ArrayCount = ArrayCount + 1
+				Loop
+			End If
+			' Slots for lines the file does not have stay Nothing, and assigning Nothing to Text
+			' leaves that box empty.
+			Try
+				EmailSMTPTextBox.Text = ToImport(0)
+				SMTPPortTextBox.Text = ToImport(1)
+				SMTPUserTextBox.Text = ToImport(2)
+				SMTPPasswordTextBox.Text = ToImport(3)
+				FromEmailTextbox.Text = ToImport(4)
+			Catch ex As Exception
+			End Try
+		End If
+	End Sub
+	Private Sub CreateItemsTable()
+		' The table name and the column names below are looked up as strings in BindItemsGrid, so
+		' a rename here must be made there too.
+		Dim ItemsTable As New DataTable("Vigilados")
+		' An Image-typed column makes the bound grid generate an image column for it.
+		Dim ApplicationColumn As New DataColumn("Imagen", GetType(System.Drawing.Image))
+		ItemsTable.Columns.Add(ApplicationColumn)
+		Dim AppColumn As DataColumn = New DataColumn("Aplicación")
+		AppColumn.DataType = System.Type.GetType("System.String")
+		ItemsTable.Columns.Add(AppColumn)
+		Dim FileNameColumn As DataColumn = New DataColumn("ExeName")
+		FileNameColumn.DataType = System.Type.GetType("System.String")
+		ItemsTable.Columns.Add(FileNameColumn)
+		Dim DescriptionColumn As New DataColumn("Description")
+		DescriptionColumn.DataType = System.Type.GetType("System.String")
+		ItemsTable.Columns.Add(DescriptionColumn)
+		Dim ClassNameColumn As New DataColumn("ClassName")
+		ClassNameColumn.DataType = System.Type.GetType("System.String")
+		ItemsTable.Columns.Add(ClassNameColumn)
+		Dim WindowTextColumn As New DataColumn("Texto")
+		WindowTextColumn.DataType = System.Type.GetType("System.String")
+		ItemsTable.Columns.Add(WindowTextColumn)
+		Dim LaunchVisible As DataColumn = New DataColumn("Ejecutar")
+		LaunchVisible.DataType = System.Type.GetType("System.Boolean")
+		ItemsTable.Columns.Add(LaunchVisible)
+		Dim ExitVisible As DataColumn = New DataColumn("Salir")
+		ExitVisible.DataType = System.Type.GetType("System.Boolean")
+		ItemsTable.Columns.Add(ExitVisible)
+		' Conteo, KillCount and LaunchCount are Int32, so values above 2,147,483,647 do not fit.
+		Dim DailyCount As DataColumn = New DataColumn("Conteo")
+		DailyCount.DataType = System.Type.GetType("System.Int32")
+		ItemsTable.Columns.Add(DailyCount)
+		Dim LastTimeFound As DataColumn = New DataColumn("LastFound")
+		LastTimeFound.DataType = System.Type.GetType("System.DateTime")
+		ItemsTable.Columns.Add(LastTimeFound)
+		Dim AlreadyLaunched As DataColumn = New DataColumn("LaunchStart")
+		AlreadyLaunched.DataType = System.Type.GetType("System.DateTime")
+		ItemsTable.Columns.Add(AlreadyLaunched)
+		Dim ActualLaunchTime As DataColumn = New DataColumn("LastLaunch")
+		ActualLaunchTime.DataType = System.Type.GetType("System.DateTime")
+		ItemsTable.Columns.Add(ActualLaunchTime)
+		Dim ActualKillTime As DataColumn = New DataColumn("LastKill")
+		ActualKillTime.DataType = System.Type.GetType("System.DateTime")
+		ItemsTable.Columns.Add(ActualKillTime)
+		Dim DailyKillCount As DataColumn = New DataColumn("KillCount")
+		DailyKillCount.DataType = System.Type.GetType("System.Int32")
+		ItemsTable.Columns.Add(DailyKillCount)
+		Dim DailyLaunchCount As DataColumn = New DataColumn("LaunchCount")
+		DailyLaunchCount.DataType = System.Type.GetType("System.Int32")
+		ItemsTable.Columns.Add(DailyLaunchCount)
+		Dim DateAdded As DataColumn = New DataColumn("AddDate")
+		DateAdded.DataType = System.Type.GetType("System.DateTime")
+		ItemsTable.Columns.Add(DateAdded)
+		DataSet.Tables.Add(ItemsTable)
+	End Sub
+	Private Sub BindItemsGrid()
+		With DataGridView1
+			' Clearing the source first makes the grid regenerate its columns from the current
+			' table.
+			.DataSource = Nothing
+			.DataSource = DataSet
+			.DataMember = "Vigilados"
+		End With
+		' This must follow the binding, because the columns it changes only exist once the grid
+		' has generated them.
+		SetColumnsProgrammaticSort()
+		DataGridView1.Columns("Aplicación").Width = 30
+		' ExeName takes whatever width is left after 450 pixels, e.g. a 900-pixel grid gives it
+		' 450.
+		DataGridView1.Columns("ExeName").Width = DataGridView1.Width - 450
+		DataGridView1.Columns("Description").Width = 180
+		DataGridView1.Columns("ClassName").Width = 120
+		DataGridView1.Columns("Texto").Width = 120
+		DataGridView1.Columns("ClassName").Visible = False
+		DataGridView1.Columns("Description").Visible = False
+		DataGridView1.Columns("Texto").Visible = False
+		DataGridView1.Columns("LaunchCount").Visible = False
+		DataGridView1.Columns("LastFound").Visible = False
+		DataGridView1.Columns("LaunchStart").Visible = False
+		DataGridView1.Columns("KillCount").Visible = False
+		DataGridView1.Columns("LastKill").Visible = False
+		DataGridView1.Columns("LastLaunch").Visible = False
+		DataGridView1.Columns("AddDate").Visible = False
+		CType(DataGridView1.Columns("Aplicación"), DataGridViewImageColumn).ImageLayout = DataGridViewImageCellLayout.Zoom
+	End Sub
+	''' <summary>
+	''' With Programmatic sorting, a header click no longer sorts by itself and only raises
+	''' ColumnHeaderMouseClick.
+	''' </summary>
+	Private Sub SetColumnsProgrammaticSort()
+		For Each grdColumn As DataGridViewColumn In DataGridView1.Columns
+			grdColumn.SortMode = DataGridViewColumnSortMode.Programmatic
+		Next
+	End Sub
+	''' <summary>
+	''' Header clicks drop the current cell and hide the Edit button, so no edit starts from a stale
+	''' selection.
+	''' </summary>
+	Private Sub HandleGridCellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView1.ColumnHeaderMouseClick
+		ClearGridSelection()
+	End Sub
+	Private Sub HandleGridCellSelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
+		' Clicks made before loading ends do not show the Edit button.
+		If DoneLoading = True Then
+			EditButton.Visible = True
+		End If
+	End Sub
+	Private Sub HandleGridCellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
+		If DoneLoading = True Then
+			AddButton.Visible = False
+			EditButton.Visible = False
+			SettingsButton.Visible = False
+			AddEditModeIsEdit = True
+			PopulateAddEditPanel()
+		End If
+	End Sub
+	Private Sub ClearGridSelection()
+		' The sort mode is applied again here because rebinding regenerates the columns with their
+		' default sort mode.
+		SetColumnsProgrammaticSort()
+		' CurrentCell is only cleared when there are rows to clear it from.
+		If DataGridView1.RowCount > 0 Then
+			DataGridView1.CurrentCell = Nothing
+		End If
+		' Focus moves to the label so the grid no longer keeps a focused cell.
+		QuantityOfItemsDisplay.Select()
+		EditButton.Visible = False
+	End Sub
+	Private Sub StartCheckingTimer()
+		' One check runs at once so the first result does not wait a full timer interval.
+		RunCheckSequence()
+		CheckingTimer.Start()
+	End Sub
+	Private Sub LoadSettingsOrDefault()
+		' ThisAppPath must be set before this runs, and without a trailing separator, since
+		' "\WatchIt.ini" is appended directly.
+		If System.IO.File.Exists(ThisAppPath + "\WatchIt.ini") Then
+			Get_Settings()
+		Else
+			GenerateLicenseFile()
+			Get_Settings()
+		End If
+	End Sub
+	Public Sub Get_Settings()
+		' ThisLicType is only set here when the licence is invalid; otherwise it keeps its current
+		' value.
+		If Identity.HardwareInfo.IsLicenseValid() = False Then
+			ThisLicType = "Trial"
+		End If
+		' Any exception in this block ends it, so keys after the failing one are not read and
+		' ThisHardwareID is not set.
+		Try
+			Dim Counter As Integer
+			' Keys are matched by exact, case-sensitive string comparison; unknown keys are
+			' skipped, and a repeated key is applied again, so its last value wins.
+			For Counter = 0 To Identity.HardwareInfo.GetLicenseSettings().Count - 1
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "DateLicenseIssued" Then
+					DateLicenseIssued = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter).ToString
+				End If
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "LicenseID" Then
+					ThisLicenseID = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter).ToString
+				End If
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "RegisteredTo" Then
+					ThisCoName = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter).ToString
+				End If
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "SMTPServerAddress" Then
+					SMTPServerAddress = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter).ToString
+				End If
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "SMTPUserName" Then
+					SMTPUserName = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter).ToString
+				End If
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "SMTPPassword" Then
+					SMTPPassword = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter).ToString
+				End If
+
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "SMTPPort" Then
+					' The stored text is converted implicitly to Integer; a non-numeric value
+					' throws and ends the loop.
+					SMTPPort = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter).ToString
+				End If
+
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "FromEmailAddress" Then
+					FromEmailAddress = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter).ToString
+				End If
+
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "ToEmail1Address" Then
+					ToEmail1Address = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter).ToString
+				End If
+
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "RegularReportTo1" Then
+					' The stored value is converted implicitly to Boolean, so it must be True or
+					' False or something that converts to them; anything else throws.
+					RegularReportTo1.Checked = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter)
+				End If
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "RegularReportCC1" Then
+					RegularReportCC1.Checked = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter)
+				End If
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "RegularReportBCC1" Then
+					RegularReportBCC1.Checked = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter)
+				End If
+
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "ToEmail2Address" Then
+					ToEmail2Address = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter).ToString
+				End If
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "RegularReportTo2" Then
+					RegularReportTo2.Checked = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter).ToString
+				End If
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "RegularReportCC2" Then
+					RegularReportCC2.Checked = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter)
+				End If
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "RegularReportBCC2" Then
+					RegularReportBCC2.Checked = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter)
+				End If
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "ToEmail3Address" Then
+					ToEmail3Address = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter).ToString
+				End If
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "RegularReportTo3" Then
+					RegularReportTo3.Checked = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter)
+				End If
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "RegularReportCC3" Then
+					RegularReportCC3.Checked = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter)
+				End If
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "RegularReportBCC3" Then
+					RegularReportBCC3.Checked = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter)
+				End If
+				If Identity.HardwareInfo.GetLicenseSettings().GetKey(Counter).ToString = "RegularReportString" Then
+					RegularReportString = Identity.HardwareInfo.GetLicenseSettings().GetByIndex(Counter).ToString
+				End If
+			Next
+			ThisHardwareID = Identity.HardwareInfo.GetHardwareId(True, True, True, False).ToString
+		Catch ex As Exception
+
+		End Try
+	End Sub
+End Class
+End Namespace
