@@ -49,18 +49,18 @@ Partial Friend Class Asn1Schema
             End If
             ' Tag 48 is a DER SEQUENCE that holds the identifier and then the string value.
             Dim node As DerElement = New DerElement(CByte(48))
-            node.Sn9dYy6S0(d.w.BJDx3ltdZ(m_oid))
+            node.Add(AsnConvert.FromOid(m_oid))
             Select Case stringTag
                 Case 19
                     ' Encoding.ASCII turns any character above 127 into '?', so a forced tag of 19
                     ' or 22 loses non-ASCII text.
-                    node.Sn9dYy6S0(New DerElement(CByte(19), System.Text.Encoding.ASCII.GetBytes(m_value)))
+                    node.Add(New DerElement(CByte(19), System.Text.Encoding.ASCII.GetBytes(m_value)))
                 Case 22
-                    node.Sn9dYy6S0(New DerElement(CByte(22), System.Text.Encoding.ASCII.GetBytes(m_value)))
+                    node.Add(New DerElement(CByte(22), System.Text.Encoding.ASCII.GetBytes(m_value)))
                 Case 30
                     ' BMPString uses two big-endian bytes per character, so "ab" becomes 00 61 00
                     ' 62.
-                    node.Sn9dYy6S0(New DerElement(CByte(30), System.Text.Encoding.BigEndianUnicode.GetBytes(m_value)))
+                    node.Add(New DerElement(CByte(30), System.Text.Encoding.BigEndianUnicode.GetBytes(m_value)))
             End Select
             Return node
         End Function
@@ -70,11 +70,11 @@ Partial Friend Class Asn1Schema
         End Function
 
         Public Function EncodeBytes(ByVal tag As Byte) As Byte()
-            Return BuildNode(tag).YdqkB5nVep()
+            Return BuildNode(tag).Encode()
         End Function
 
         Public Function EncodeBytes() As Byte()
-            Return BuildNode().YdqkB5nVep()
+            Return BuildNode().Encode()
         End Function
 
         Private Function ChooseStringTag() As Byte

@@ -1,0 +1,462 @@
+Imports System.IO
+Imports System.Security.Cryptography
+Imports System.Text
+
+Namespace App.Cryptography
+	Partial Friend Class KeyBlobCodec
+		Implements ICloneable
+
+		Private _iterations As Integer
+
+#Region "Store"
+
+		Public Sub New()
+			_entries = New ArrayList()
+			_iterations = DefaultIterationCount
+		End Sub
+
+		Public Sub New(ByVal data As Byte())
+			Me.New(data, Nothing)
+		End Sub
+
+		''' <summary>
+		''' Reads a PFX: version, the authenticated safe and an optional MAC, which is checked
+		''' before any bag is read. Every bag of the plain and the password-encrypted contents is
+		''' kept under its type identifier.
+		''' </summary>
+		Public Sub New(ByVal data As Byte(), ByVal password As String)
+			Me.New()
+			' The password is kept as big-endian UTF-16 ending in one null character, cut to the
+			' work factor's number of characters.
+			If password IsNot Nothing Then
+				Dim size As Integer = Math.Min(password.Length, GetWorkFactor())
+				If size < GetWorkFactor() AndAlso (size = 0 OrElse password(size - 1) <> ChrW(0)) Then
+					_initVector = Encoding.BigEndianUnicode.GetBytes(password.Substring(0, size) & ChrW(0))
+				Else
+					_initVector = Encoding.BigEndianUnicode.GetBytes(password.Substring(0, size))
+				End If
+			End If
+			Dim pfx As New DerElement(data)
+			Dim authSafe As New AsnWriter(pfx.GetChild(1).Encode())
+			Dim safeData As Byte() = authSafe.GetContent().GetData()
+			If pfx.GetChildCount() > 2 Then
+				Dim macData As DerElement = pfx.GetChild(2)
+				_iterations = 1
+				If macData.GetChildCount() > 2 Then
+					_iterations = GetSize(macData.GetChild(2))
+				End If
+				Dim expected As Byte() = macData.GetChild(0).GetChild(1).GetData()
+				If Not BytesEqual(expected, DeriveHmacSha1Key(_initVector, macData.GetChild(1).GetData(), _iterations, safeData)) Then
+					Throw New CryptographicException()
+				End If
+			End If
+			Dim safes As New DerElement(safeData)
+			For i As Integer = 0 To safes.GetChildCount() - 1
+				Dim safe As New AsnWriter(safes.GetChild(i).Encode())
+				Dim bags As DerElement = Nothing
+				If safe.ContentType = Mono.Security.PKCS7.Oid.data Then
+					bags = New DerElement(safe.GetContent().GetData())
+				ElseIf safe.ContentType = Mono.Security.PKCS7.Oid.encryptedData Then
+					bags = New DerElement(CipherStore().Decrypt(New Mono.Security.PKCS7.EncryptedData(safe.GetContent().Encode())))
+				End If
+				For j As Integer = 0 To If(bags Is Nothing, 0, bags.GetChildCount()) - 1
+					Dim bag As DerElement = bags.GetChild(j)
+					AddListItem(_entries, New KeyCursor(AsnConvert.ToText(bag.GetChild(0)), bag))
+				Next
+			Next
+		End Sub
+
+		''' <summary>
+		''' Writes every bag, in order, into one plain content, and adds the MAC when a password is
+		''' set.
+		''' </summary>
+		Public Function ToBytes() As Byte()
+			Dim bags As New DerElement(CByte(48))
+			For Each cursor As KeyCursor In _entries
+				bags.Add(cursor.Element)
+			Next
+			Dim safe As New AsnWriter()
+			safe.ContentType = Mono.Security.PKCS7.Oid.data
+			safe.GetElements().Add(New DerElement(CByte(4), bags.Encode()))
+			Dim safes As New DerElement(CByte(48))
+			safes.Add(GetAsn(safe))
+			Dim authSafe As New AsnWriter()
+			authSafe.ContentType = Mono.Security.PKCS7.Oid.data
+			authSafe.GetElements().Add(New DerElement(CByte(4), safes.Encode()))
+			Dim pfx As New DerElement(CByte(48))
+			pfx.Add(New DerElement(CByte(2), New Byte() {3}))
+			pfx.Add(GetAsn(authSafe))
+			If _initVector IsNot Nothing Then
+				Dim salt As Byte() = New Byte(19) {}
+				RandomNumberGenerator.Create().GetBytes(salt)
+				Dim macValue As Byte() = DeriveHmacSha1Key(_initVector, salt, _iterations, safes.Encode())
+				Dim algorithm As New DerElement(CByte(48))
+				algorithm.Add(AsnConvert.FromOid(CryptoConfig.MapNameToOID(GetType(SHA1).Name)))
+				algorithm.Add(New DerElement(CByte(5)))
+				Dim mac As New DerElement(CByte(48))
+				mac.Add(algorithm)
+				mac.Add(New DerElement(CByte(4), macValue))
+				Dim macData As New DerElement(CByte(48))
+				macData.Add(mac)
+				macData.Add(New DerElement(CByte(4), salt))
+				macData.Add(AsnConvert.FromInt32(_iterations))
+				pfx.Add(macData)
+			End If
+			Return pfx.Encode()
+		End Function
+
+		''' <summary>A Mono.Security store holding only this password, for its ciphers.</summary>
+		Private Function CipherStore() As Mono.Security.X509.PKCS12
+			Dim store As New Mono.Security.X509.PKCS12()
+			If _initVector IsNot Nothing Then
+				store.Password = Encoding.BigEndianUnicode.GetString(_initVector)
+			End If
+			Return store
+		End Function
+
+		Private Function Decrypt(ByVal algorithmOid As String, ByVal salt As Byte(), ByVal iterations As Integer, ByVal data As Byte()) As Byte()
+			Return CipherStore().Decrypt(algorithmOid, salt, iterations, data)
+		End Function
+
+		''' <summary>
+		''' The plain bag of EncodePrivateKey with its key info encrypted under the password and
+		''' the instance's iteration count (three-key triple DES); its attributes are kept.
+		''' </summary>
+		Private Function EncodeProtectedKey(ByVal key As AsymmetricAlgorithm, ByVal attributes As IDictionary) As DerElement
+			Dim plain As DerElement = EncodePrivateKey(key, attributes)
+			Dim info As New DerDocument()
+			info.Algorithm = Mono.Security.X509.PKCS12.pbeWithSHAAnd3KeyTripleDESCBC
+			info.IterationCount = _iterations
+			info.EncryptedData = CipherStore().Encrypt(info.Algorithm, info.Salt, _iterations, plain.GetChild(1).GetData())
+			Dim bagValue As New DerElement(CByte(160))
+			bagValue.Add(New DerElement(info.GetBytes()))
+			' The same bag type Encode files the result under.
+			Dim safeBag As New DerElement(CByte(48))
+			safeBag.Add(CreateOid(Messages.StringDecoder.GetString(30980)))
+			safeBag.Add(bagValue)
+			If plain.GetChildCount() = 3 Then
+				safeBag.Add(plain.GetChild(2))
+			End If
+			Return safeBag
+		End Function
+
+		Public Function GetIterations() As Integer
+			Return _iterations
+		End Function
+
+#End Region
+
+#Region "Helpers"
+
+		Friend Shared Function GetListCount(ByVal list As Object) As Integer
+			Return CType(list, ArrayList).Count
+		End Function
+
+		Friend Shared Function GetListItem(ByVal list As Object, ByVal index As Integer) As Object
+			Return CType(list, ArrayList)(index)
+		End Function
+
+		Friend Shared Sub AddListItem(ByVal list As Object, ByVal item As Object)
+			CType(list, ArrayList).Add(item)
+		End Sub
+
+		Friend Shared Sub AddItem(ByVal list As Object, ByVal item As Object)
+			CType(list, ArrayList).Add(item)
+		End Sub
+
+		Friend Shared Sub RemoveListItem(ByVal list As Object, ByVal index As Integer)
+			CType(list, ArrayList).RemoveAt(index)
+		End Sub
+
+		Friend Shared Function GetListEnumerator(ByVal list As Object) As Object
+			Return CType(list, ArrayList).GetEnumerator()
+		End Function
+
+		Friend Shared Function GetEnumeratorOf(ByVal list As Object) As Object
+			Return CType(list, ArrayList).GetEnumerator()
+		End Function
+
+		Friend Shared Function GetDictionaryEnumerator(ByVal dictionary As Object) As Object
+			Return CType(dictionary, IDictionary).GetEnumerator()
+		End Function
+
+		Friend Shared Function GetEntryKey(ByVal entries As Object) As Object
+			Return CType(entries, IDictionaryEnumerator).Key
+		End Function
+
+		Friend Shared Function GetEntryValue(ByVal entries As Object) As Object
+			Return CType(entries, IDictionaryEnumerator).Value
+		End Function
+
+		Friend Shared Function MoveNext(ByVal enumerator As Object) As Boolean
+			Return CType(enumerator, IEnumerator).MoveNext()
+		End Function
+
+		Friend Shared Function MoveNextItem(ByVal enumerator As Object) As Boolean
+			Return CType(enumerator, IEnumerator).MoveNext()
+		End Function
+
+		Friend Shared Function GetCurrent(ByVal enumerator As Object) As Object
+			Return CType(enumerator, IEnumerator).Current
+		End Function
+
+		Friend Shared Function GetValue(ByVal dictionary As Object, ByVal key As Object) As Object
+			Return CType(dictionary, IDictionary)(key)
+		End Function
+
+		Friend Shared Function LookupValue(ByVal dictionary As Object, ByVal key As Object) As Object
+			Return CType(dictionary, IDictionary)(key)
+		End Function
+
+		Friend Shared Sub StoreValue(ByVal dictionary As Object, ByVal key As Object, ByVal value As Object)
+			CType(dictionary, IDictionary)(key) = value
+		End Sub
+
+		Friend Shared Sub DisposeObject(ByVal value As Object)
+			CType(value, IDisposable).Dispose()
+		End Sub
+
+		Friend Shared Function StringsEqual(ByVal first As Object, ByVal second As Object) As Boolean
+			Return String.Equals(DirectCast(first, String), DirectCast(second, String))
+		End Function
+
+		Friend Shared Function MatchesId(ByVal first As Object, ByVal second As Object) As Boolean
+			Return String.Equals(DirectCast(first, String), DirectCast(second, String))
+		End Function
+
+		Friend Shared Function AreEqual(ByVal first As Object, ByVal second As Object) As Boolean
+			Return String.Equals(DirectCast(first, String), DirectCast(second, String))
+		End Function
+
+		Friend Shared Function TextEquals(ByVal first As Object, ByVal second As Object) As Boolean
+			Return String.Equals(DirectCast(first, String), DirectCast(second, String))
+		End Function
+
+		Friend Shared Function BytesEqual(ByVal first As Object, ByVal second As Object) As Boolean
+			Return CType(first, Byte()).SequenceEqual(CType(second, Byte()))
+		End Function
+
+		Friend Shared Function GetBagId(ByVal cursor As Object) As Object
+			Return CType(cursor, KeyCursor).BagId
+		End Function
+
+		Friend Shared Function GetEntryId(ByVal cursor As Object) As Object
+			Return CType(cursor, KeyCursor).BagId
+		End Function
+
+		Friend Shared Function GetKind(ByVal cursor As Object) As Object
+			Return CType(cursor, KeyCursor).BagId
+		End Function
+
+		Friend Shared Function GetElement(ByVal cursor As Object) As Object
+			Return CType(cursor, KeyCursor).Element
+		End Function
+
+		Friend Shared Function GetBagElement(ByVal cursor As Object) As Object
+			Return CType(cursor, KeyCursor).Element
+		End Function
+
+		Friend Shared Function GetValue(ByVal cursor As Object) As Object
+			Return CType(cursor, KeyCursor).Element
+		End Function
+
+		Friend Shared Function CreateOid(ByVal oid As Object) As DerElement
+			Return AsnConvert.FromOid(DirectCast(oid, String))
+		End Function
+
+		Friend Shared Sub AddElement(ByVal parent As Object, ByVal child As Object)
+			CType(parent, DerElement).Add(CType(child, DerElement))
+		End Sub
+
+		Friend Shared Sub SetValue(ByVal element As Object, ByVal data As Object)
+			CType(element, DerElement).SetData(CType(data, Byte()))
+		End Sub
+
+		Friend Shared Function GetRawData(ByVal entry As Object) As Object
+			Return CType(entry, Entry).RawData
+		End Function
+
+		Friend Shared Function GetBytes(ByVal keyInfo As ByteReader) As Object
+			Return keyInfo.GetBytes()
+		End Function
+
+		Friend Shared Sub SetAlgorithm(ByVal keyInfo As Object, ByVal oid As Object)
+			CType(keyInfo, ByteReader).Algorithm = DirectCast(oid, String)
+		End Sub
+
+		Friend Shared Sub SetPrivateKey(ByVal keyInfo As Object, ByVal key As Object)
+			CType(keyInfo, ByteReader).PrivateKey = CType(key, Byte())
+		End Sub
+
+		Friend Shared Function GetPrivateKey(ByVal keyInfo As Object) As Object
+			Return CType(keyInfo, ByteReader).PrivateKey
+		End Function
+
+		Friend Shared Function GetKeyData(ByVal keyInfo As Object) As Object
+			Return CType(keyInfo, ByteReader).PrivateKey
+		End Function
+
+		Friend Shared Function ReadPayload(ByVal keyInfo As Object) As Object
+			Return CType(keyInfo, ByteReader).PrivateKey
+		End Function
+
+		Friend Shared Function GetAlgorithm(ByVal document As Object) As Object
+			Return CType(document, DerDocument).Algorithm
+		End Function
+
+		Friend Shared Function GetAlgorithmOid(ByVal document As Object) As Object
+			Return CType(document, DerDocument).Algorithm
+		End Function
+
+		Friend Shared Function GetSalt(ByVal document As Object) As Object
+			Return CType(document, DerDocument).Salt
+		End Function
+
+		Friend Shared Function GetSaltOf(ByVal document As Object) As Object
+			Return CType(document, DerDocument).Salt
+		End Function
+
+		Friend Shared Function GetIterationCount(ByVal document As Object) As Integer
+			Return CType(document, DerDocument).IterationCount
+		End Function
+
+		Friend Shared Function GetIterations(ByVal document As Object) As Integer
+			Return CType(document, DerDocument).IterationCount
+		End Function
+
+		Friend Shared Function GetIterationsOf(ByVal document As Object) As Integer
+			Return CType(document, DerDocument).IterationCount
+		End Function
+
+		Friend Shared Function GetEncryptedData(ByVal document As Object) As Object
+			Return CType(document, DerDocument).EncryptedData
+		End Function
+
+		Friend Shared Function GetEncryptedDataOf(ByVal document As Object) As Object
+			Return CType(document, DerDocument).EncryptedData
+		End Function
+
+		Friend Shared Sub SetContentType(ByVal content As Object, ByVal oid As Object)
+			CType(content, AsnWriter).ContentType = DirectCast(oid, String)
+		End Sub
+
+		Friend Shared Function GetAsn(ByVal content As Object) As DerElement
+			Return New DerElement(CType(content, AsnWriter).ASN1)
+		End Function
+
+		Friend Shared Function EncodeRsaKey(ByVal key As RSA) As Byte()
+			Return Mono.Security.Cryptography.PKCS8.PrivateKeyInfo.Encode(key)
+		End Function
+
+		Friend Shared Function EncodeDsaKey(ByVal key As DSA) As Byte()
+			Return Mono.Security.Cryptography.PKCS8.PrivateKeyInfo.Encode(key)
+		End Function
+
+		Friend Shared Function DecodeRsa(ByVal keyData As Object) As Object
+			Return Mono.Security.Cryptography.PKCS8.PrivateKeyInfo.DecodeRSA(CType(keyData, Byte()))
+		End Function
+
+		Friend Shared Function DecodeRsaKey(ByVal keyData As Object) As Object
+			Return Mono.Security.Cryptography.PKCS8.PrivateKeyInfo.DecodeRSA(CType(keyData, Byte()))
+		End Function
+
+		Friend Shared Function CreateKey(ByVal keyData As Object) As Object
+			Return Mono.Security.Cryptography.PKCS8.PrivateKeyInfo.DecodeRSA(CType(keyData, Byte()))
+		End Function
+
+		Friend Shared Function DecodeDsa(ByVal keyData As Object, ByVal parameters As DSAParameters) As Object
+			Return Mono.Security.Cryptography.PKCS8.PrivateKeyInfo.DecodeDSA(CType(keyData, Byte()), parameters)
+		End Function
+
+		Friend Shared Function DecodeDsaKey(ByVal keyData As Object, ByVal parameters As DSAParameters) As Object
+			Return Mono.Security.Cryptography.PKCS8.PrivateKeyInfo.DecodeDSA(CType(keyData, Byte()), parameters)
+		End Function
+
+		Friend Shared Function CreateDsaKey(ByVal keyData As Object, ByVal parameters As DSAParameters) As Object
+			Return Mono.Security.Cryptography.PKCS8.PrivateKeyInfo.DecodeDSA(CType(keyData, Byte()), parameters)
+		End Function
+
+		Friend Shared Function GetKeySize(ByVal key As Object) As Integer
+			Return CType(key, AsymmetricAlgorithm).KeySize
+		End Function
+
+		Friend Shared Function ToXml(ByVal key As Object, ByVal includePrivate As Boolean) As Object
+			Return CType(key, AsymmetricAlgorithm).ToXmlString(includePrivate)
+		End Function
+
+		Friend Shared Sub SetHashName(ByVal setup As Object, ByVal name As Object)
+			CType(setup, CipherSetup).HashName = DirectCast(name, String)
+		End Sub
+
+		Friend Shared Sub SetPassword(ByVal setup As Object, ByVal password As Object)
+			CType(setup, CipherSetup).Password = CType(password, Byte())
+		End Sub
+
+		Friend Shared Sub SetSalt(ByVal setup As Object, ByVal salt As Object)
+			CType(setup, CipherSetup).Salt = CType(salt, Byte())
+		End Sub
+
+		Friend Shared Sub SetIterationCount(ByVal setup As Object, ByVal count As Integer)
+			CType(setup, CipherSetup).IterationCount = count
+		End Sub
+
+		Friend Shared Function DeriveMacKey(ByVal setup As Object, ByVal size As Integer) As Object
+			Return CType(setup, CipherSetup).DeriveMAC(size)
+		End Function
+
+		Friend Shared Function CreateHmac() As Object
+			Return New HMACSHA1()
+		End Function
+
+		Friend Shared Sub SetKey(ByVal hmac As Object, ByVal key As Object)
+			CType(hmac, HMAC).Key = CType(key, Byte())
+		End Sub
+
+		Friend Shared Function ComputeHash(ByVal hmac As Object, ByVal data As Object, ByVal offset As Integer, ByVal count As Integer) As Object
+			Return CType(hmac, HMAC).ComputeHash(CType(data, Byte()), offset, count)
+		End Function
+
+		Friend Shared Function DecodeString(ByVal encoding As Object, ByVal data As Object) As Object
+			Return CType(encoding, Encoding).GetString(CType(data, Byte()))
+		End Function
+
+		Friend Shared Sub SetIterations(ByVal codec As Object, ByVal count As Integer)
+			CType(codec, KeyBlobCodec)._iterations = count
+		End Sub
+
+		Friend Shared Function ReadFileData(ByVal fileName As Object) As Object
+			Return ReadFileBytes(DirectCast(fileName, String))
+		End Function
+
+		Friend Shared Function CreateFile(ByVal fileName As Object) As Object
+			Return File.Create(DirectCast(fileName, String))
+		End Function
+
+		Friend Shared Function OpenFile(ByVal fileName As Object) As Object
+			Return File.Open(DirectCast(fileName, String), FileMode.Open, FileAccess.Read, FileShare.Read)
+		End Function
+
+		Friend Shared Function GetLength(ByVal stream As Object) As Integer
+			Return CInt(CType(stream, Stream).Length)
+		End Function
+
+		Friend Shared Function ReadStream(ByVal stream As Object, ByVal buffer As Object, ByVal offset As Integer, ByVal count As Integer) As Integer
+			Return CType(stream, Stream).Read(CType(buffer, Byte()), offset, count)
+		End Function
+
+		Friend Shared Sub WriteStream(ByVal stream As Object, ByVal buffer As Object, ByVal offset As Integer, ByVal count As Integer)
+			CType(stream, Stream).Write(CType(buffer, Byte()), offset, count)
+		End Sub
+
+		Friend Shared Sub FlushStream(ByVal stream As Object)
+			CType(stream, Stream).Flush()
+		End Sub
+
+		Friend Shared Sub CloseStream(ByVal stream As Object)
+			CType(stream, Stream).Close()
+		End Sub
+
+#End Region
+
+	End Class
+End Namespace

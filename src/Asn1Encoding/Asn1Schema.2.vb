@@ -1,0 +1,80 @@
+Namespace Asn1Encoding
+Partial Friend Class Asn1Schema
+
+    ' Neither the identifier nor the length limit of a variant is given in these files, so both
+    ' come from the caller.
+
+    Partial Public Class StringTypeVariant1
+        Public Sub New(ByVal oid As String, ByVal maxLength As Integer)
+            MyBase.New(oid, maxLength)
+        End Sub
+    End Class
+
+    Partial Public Class StringTypeVariant2
+        Public Sub New(ByVal oid As String, ByVal maxLength As Integer)
+            MyBase.New(oid, maxLength)
+        End Sub
+    End Class
+
+    Partial Public Class StringTypeVariant3
+        Public Sub New(ByVal oid As String, ByVal maxLength As Integer)
+            MyBase.New(oid, maxLength)
+        End Sub
+    End Class
+
+    Partial Public Class StringTypeVariant4
+        Public Sub New(ByVal oid As String, ByVal maxLength As Integer)
+            MyBase.New(oid, maxLength)
+        End Sub
+    End Class
+
+    Partial Public Class StringTypeVariant5
+        Public Sub New(ByVal oid As String, ByVal maxLength As Integer)
+            MyBase.New(oid, maxLength)
+        End Sub
+    End Class
+
+    Partial Public Class StringTypeVariant6
+        Public Sub New(ByVal oid As String, ByVal maxLength As Integer)
+            MyBase.New(oid, maxLength)
+        End Sub
+    End Class
+
+    Partial Public Class StringTypeVariant7
+        Public Sub New(ByVal oid As String, ByVal maxLength As Integer)
+            MyBase.New(oid, maxLength)
+        End Sub
+    End Class
+
+    Partial Public Class StringTypeVariant8
+        Public Sub New(ByVal oid As String, ByVal maxLength As Integer)
+            MyBase.New(oid, maxLength)
+        End Sub
+    End Class
+
+    Partial Public Class StringTypeVariant9
+        Public Sub New(ByVal oid As String, ByVal maxLength As Integer)
+            MyBase.New(oid, maxLength)
+        End Sub
+    End Class
+
+    Partial Public Class StringTypeVariant10
+        Public Sub New(ByVal oid As String, ByVal maxLength As Integer)
+            MyBase.New(oid, maxLength)
+        End Sub
+    End Class
+
+    Partial Public Class StringTypeVariant11
+        Public Sub New(ByVal oid As String, ByVal maxLength As Integer)
+            MyBase.New(oid, maxLength)
+        End Sub
+    End Class
+
+    Partial Public Class StringTypeVariant12
+        Public Sub New(ByVal oid As String, ByVal maxLength As Integer)
+            MyBase.New(oid, maxLength)
+        End Sub
+    End Class
+
+End Class
+End Namespace
