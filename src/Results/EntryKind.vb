@@ -1,0 +1,6 @@
+Namespace Results
+Friend Enum EntryKind
+    Named
+    Numbered
+End Enum
+End Namespace
