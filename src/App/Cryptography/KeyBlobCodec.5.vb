@@ -373,7 +373,7 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function CreateDsaKey(ByVal keyData As Object, ByVal parameters As DSAParameters) As Object
-			Return Mono.Security.Cryptography.PKCS8.PrivateKeyInfo.DecodeDSA(CType(keyData, Byte()), parameters)
+			Return DecodeDsaKey(keyData, parameters)
 		End Function
 
 		Friend Shared Function GetKeySize(ByVal key As Object) As Integer
