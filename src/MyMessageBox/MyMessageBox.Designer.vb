@@ -173,7 +173,7 @@ Namespace MyMessageBox
             Me.Controls.Add(Me.textlabel)
             Me.Controls.Add(Me.stampbox)
             Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Fixed3D
-            Me.Icon = My.Resources.Resources.WatchIt
+            Me.Icon = My.Resources.Resources.WatchItIcon
             Me.MaximizeBox = False
             Me.MinimizeBox = False
             Me.Name = Literals.LiteralTable.getDecryptedString(33030)

@@ -47,6 +47,15 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to Add a file or folder to watch.
+        '''</summary>
+        Friend ReadOnly Property AddButtonTooltip() As String
+            Get
+                Return ResourceManager.GetString("AddButtonTooltip", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
         Friend ReadOnly Property AddIcon() As System.Drawing.Bitmap
@@ -87,6 +96,24 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to \WatchIt.ini.
+        '''</summary>
+        Friend ReadOnly Property dataconfigfilepath() As String
+            Get
+                Return ResourceManager.GetString("dataconfigfilepath", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to \WatchItData.xml.
+        '''</summary>
+        Friend ReadOnly Property DataConfigPath() As String
+            Get
+                Return ResourceManager.GetString("DataConfigPath", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
         Friend ReadOnly Property DeleteIcon() As System.Drawing.Bitmap
@@ -103,6 +130,15 @@ Namespace My.Resources
             Get
                 Dim obj As Object = ResourceManager.GetObject("DownloadIcon", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Edit the selected item.
+        '''</summary>
+        Friend ReadOnly Property EditButtonTooltip() As String
+            Get
+                Return ResourceManager.GetString("EditButtonTooltip", resourceCulture)
             End Get
         End Property
         
@@ -147,12 +183,66 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to Double-click to switch between file and folder.
+        '''</summary>
+        Friend ReadOnly Property FilePictureBoxTooltip() As String
+            Get
+                Return ResourceManager.GetString("FilePictureBoxTooltip", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
         Friend ReadOnly Property FolderIcon() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("FolderIcon", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to How long the item may go without an update before an alert is sent.
+        '''</summary>
+        Friend ReadOnly Property ItemAlertPeriodComboBox() As String
+            Get
+                Return ResourceManager.GetString("ItemAlertPeriodComboBox", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Alert when the item has not been updated within its alert period.
+        '''</summary>
+        Friend ReadOnly Property ItemAlertSendPictureBox() As String
+            Get
+                Return ResourceManager.GetString("ItemAlertSendPictureBox", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to The item&apos;s name.
+        '''</summary>
+        Friend ReadOnly Property ItemNamePictureBox() As String
+            Get
+                Return ResourceManager.GetString("ItemNamePictureBox", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to A unique name for this item.
+        '''</summary>
+        Friend ReadOnly Property ItemNameTextBox() As String
+            Get
+                Return ResourceManager.GetString("ItemNameTextBox", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Number of watched items.
+        '''</summary>
+        Friend ReadOnly Property ItemsSavedDisplay() As String
+            Get
+                Return ResourceManager.GetString("ItemsSavedDisplay", resourceCulture)
             End Get
         End Property
         
@@ -227,6 +317,15 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to SMTP server and e-mail settings.
+        '''</summary>
+        Friend ReadOnly Property SettingsButton() As String
+            Get
+                Return ResourceManager.GetString("SettingsButton", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
         Friend ReadOnly Property SettingsIcon() As System.Drawing.Bitmap
@@ -257,6 +356,15 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  Looks up a localized string similar to \WatchIt.upgrade.
+        '''</summary>
+        Friend ReadOnly Property UpgradeConfigFile() As String
+            Get
+                Return ResourceManager.GetString("UpgradeConfigFile", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Icon similar to (Icon).
         '''</summary>
         Friend ReadOnly Property WatchItIcon() As System.Drawing.Icon
@@ -273,6 +381,15 @@ Namespace My.Resources
             Get
                 Dim obj As Object = ResourceManager.GetObject("WatchItLogo", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to \WatchIt.wcode.
+        '''</summary>
+        Friend ReadOnly Property wCodeConfigFile() As String
+            Get
+                Return ResourceManager.GetString("wCodeConfigFile", resourceCulture)
             End Get
         End Property
     End Module
