@@ -17,38 +17,36 @@ Partial Public Class WatchIt
 
     Public Sub Check_File_Modified_Dates_Of_Monitored_Files()
 
-        ' The Parameters_Files_Folders count only gates the loop; the Files_Search row count sets
-        ' how many rows are checked.
-        If DataSet.Tables("Parameters_Files_Folders").Rows.Count > 0 Then
+        If DataSet.Tables("HistoryData").Rows.Count > 0 Then
 
             ' The counter starts at 1, so every row index uses proc_file - 1.
-            For proc_file As Int32 = 1 To DataSet.Tables("Files_Search").Rows.Count
+            For proc_file As Int32 = 1 To DataSet.Tables("HistoryData").Rows.Count
 
                 ' An error on one row ends only that row's checks; the loop goes on to the next
                 ' row.
                 Try
 
                     ' Rows with an empty file_folders value are skipped.
-                    If DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("file_folders") <> "" Then
+                    If DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("path") <> "" Then
                         ' A False monitor_status checks a file, and False is passed to
                         ' Get_FileFolder_Modified_Date. The Else branch checks a folder and passes
                         ' True.
-                        If DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("monitor_status") = False Then
-                            If File.Exists(DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("folder_path")) Then
-                                DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("is_absent_flag") = False
+                        If DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("IsFolder") = False Then
+                            If File.Exists(DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("path")) Then
+                                DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("is_absent_flag") = False
                                 Try
                                     ' A stored date that is null or cannot be converted throws
                                     ' here and the error is swallowed, so current_date is kept.
                                     ' Otherwise a positive difference clears it; a stored 10:00
                                     ' against a file time of 10:05 gives 5.
-                                    If DateDiff(DateInterval.Minute, DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("new_modified_date"), Get_FileFolder_Modified_Date(DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("folder_path"), False)) > 0 Then
-                                        DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("current_date") = System.DBNull.Value
+                                    If DateDiff(DateInterval.Minute, DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("FirstCheckDateTime"), Get_FileFolder_Modified_Date(DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("path"), False)) > 0 Then
+                                        DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("LastEmailDateTime") = System.DBNull.Value
                                     End If
                                 Catch ex1 As Exception
                                 End Try
                                 ' This must come after the comparison above; storing it first
                                 ' would compare the new time with itself.
-                                DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("new_modified_date") = Get_FileFolder_Modified_Date(DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("folder_path"), False)
+                                DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("FirstCheckDateTime") = Get_FileFolder_Modified_Date(DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("path"), False)
                                 ' The alarm check reads the date refreshed just above.
                                 Check_Alarm_Reached_For_Monitored_File(proc_file - 1)
                             Else
@@ -57,65 +55,65 @@ Partial Public Class WatchIt
                                 ' being replaced) raises no e-mail. Five missing items add 60
                                 ' seconds.
                                 Thread.Sleep(12000)
-                                If File.Exists(DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("folder_path")) Then
-                                    DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("is_absent_flag") = False
+                                If File.Exists(DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("path")) Then
+                                    DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("is_absent_flag") = False
                                     Try
-                                        If DateDiff(DateInterval.Minute, DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("new_modified_date"), Get_FileFolder_Modified_Date(DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("folder_path"), False)) > 0 Then
-                                            DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("current_date") = System.DBNull.Value
+                                        If DateDiff(DateInterval.Minute, DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("FirstCheckDateTime"), Get_FileFolder_Modified_Date(DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("path"), False)) > 0 Then
+                                            DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("LastEmailDateTime") = System.DBNull.Value
                                         End If
                                     Catch ex1 As Exception
                                     End Try
-                                    DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("new_modified_date") = Get_FileFolder_Modified_Date(DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("folder_path"), False)
+                                    DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("FirstCheckDateTime") = Get_FileFolder_Modified_Date(DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("path"), False)
                                     Check_Alarm_Reached_For_Monitored_File(proc_file - 1)
                                 Else
                                     ' One e-mail per absence: a null or False flag sends mail and
                                     ' sets True. Later passes stay silent until the item reappears
                                     ' and the flag is reset to False.
-                                    If DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("is_absent_flag") IsNot System.DBNull.Value Then
-                                        If DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("is_absent_flag") = False Then
+                                    If DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("is_absent_flag") IsNot System.DBNull.Value Then
+                                        If DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("is_absent_flag") = False Then
                                             Send_FileAbsent_Email(proc_file - 1)
-                                            DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("is_absent_flag") = True
+                                            DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("is_absent_flag") = True
                                         End If
                                     Else
                                         Send_FileAbsent_Email(proc_file - 1)
-                                        DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("is_absent_flag") = True
+                                        DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("is_absent_flag") = True
                                     End If
                                 End If
                             End If
                         Else
                             ' This repeats the file branch using Directory.Exists, with the same
                             ' 12-second recheck and one-e-mail rule.
-                            If Directory.Exists(DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("folder_path")) Then
-                                DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("is_absent_flag") = False
+                            If Directory.Exists(DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("path")) Then
+                                DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("is_absent_flag") = False
                                 Try
-                                    If DateDiff(DateInterval.Minute, DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("new_modified_date"), Get_FileFolder_Modified_Date(DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("folder_path"), True)) > 0 Then
-                                        DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("current_date") = System.DBNull.Value
+                                    If DateDiff(DateInterval.Minute, DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("FirstCheckDateTime"), Get_FileFolder_Modified_Date(DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("path"), True)) > 0 Then
+                                        DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("LastEmailDateTime") = System.DBNull.Value
                                     End If
                                 Catch ex1 As Exception
                                 End Try
-                                DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("new_modified_date") = Get_FileFolder_Modified_Date(DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("folder_path"), True)
+                                DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("FirstCheckDateTime") = Get_FileFolder_Modified_Date(DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("path"), True)
                                 Check_Alarm_Reached_For_Monitored_File(proc_file - 1)
                             Else
                                 Thread.Sleep(12000)
-                                If Directory.Exists(DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("folder_path")) Then
-                                    DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("is_absent_flag") = False
+                                If Directory.Exists(DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("path")) Then
+                                    DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("is_absent_flag") = False
                                     Try
-                                        If DateDiff(DateInterval.Minute, DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("new_modified_date"), Get_FileFolder_Modified_Date(DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("folder_path"), True)) > 0 Then
-                                            DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("current_date") = System.DBNull.Value
+                                        If DateDiff(DateInterval.Minute, DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("FirstCheckDateTime"), Get_FileFolder_Modified_Date(DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("path"), True)) > 0 Then
+                                            DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("LastEmailDateTime") = System.DBNull.Value
                                         End If
                                     Catch ex1 As Exception
                                     End Try
-                                    DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("new_modified_date") = Get_FileFolder_Modified_Date(DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("folder_path"), True)
+                                    DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("FirstCheckDateTime") = Get_FileFolder_Modified_Date(DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("path"), True)
                                     Check_Alarm_Reached_For_Monitored_File(proc_file - 1)
                                 Else
-                                    If DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("is_absent_flag") IsNot System.DBNull.Value Then
-                                        If DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("is_absent_flag") = False Then
+                                    If DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("is_absent_flag") IsNot System.DBNull.Value Then
+                                        If DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("is_absent_flag") = False Then
                                             Send_FileAbsent_Email(proc_file - 1)
-                                            DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("is_absent_flag") = True
+                                            DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("is_absent_flag") = True
                                         End If
                                     Else
                                         Send_FileAbsent_Email(proc_file - 1)
-                                        DataSet.Tables("Files_Search").Rows(proc_file - 1).Item("is_absent_flag") = True
+                                        DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("is_absent_flag") = True
                                     End If
                                 End If
                             End If

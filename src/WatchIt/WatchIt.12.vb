@@ -17,21 +17,20 @@ Partial Public Class WatchIt
         Dim ExtraTillShort As Boolean
         Dim WeekCounter As Integer
         Dim ShortHalfCounter As Integer
-        Dim subjectBuild As String = "Document Watch Report - " & DataSet.Tables("TimeChecks").Rows(RowNumber).Item("Name") & ""
+        Dim subjectBuild As String = "Document Watch Report - " & DataSet.Tables("HistoryData").Rows(RowNumber).Item("name") & ""
 
         If IsReminderAlert = True Then
-            subjectBuild = "[Reminder] Document Watch Alert - " & DataSet.Tables("TimeChecks").Rows(RowNumber).Item("Name") & " - No Updates Detected"
+            subjectBuild = "[Reminder] Document Watch Alert - " & DataSet.Tables("HistoryData").Rows(RowNumber).Item("name") & " - No Updates Detected"
         End If
 
         Dim attachment As String = ""
-        ' A file is only attached when the row asks for it and a SystemCheckActivity.txt exists
-        ' under the FileToBeTouched path.
-        If DataSet.Tables("TimeChecks").Rows(RowNumber).Item("AttachFile") = True Then
-            If System.IO.File.Exists(DataSet.Tables("TimeChecks").Rows(RowNumber).Item("FileToBeTouched") & "\SystemCheckActivity.txt") Then
-                attachment = DataSet.Tables("TimeChecks").Rows(RowNumber).Item("FileToBeTouched").ToString
+        ' A file is only attached when the row asks for it and its content file exists.
+        If DataSet.Tables("HistoryData").Rows(RowNumber).Item("SendContentBit") = True Then
+            If System.IO.File.Exists(DataSet.Tables("HistoryData").Rows(RowNumber).Item("SendContentFile")) Then
+                attachment = DataSet.Tables("HistoryData").Rows(RowNumber).Item("SendContentFile").ToString
             End If
         End If
-        fiErrorFileInfo = New System.IO.FileInfo(DataSet.Tables("TimeChecks").Rows(RowNumber).Item("FileToBeTouched"))
+        fiErrorFileInfo = New System.IO.FileInfo(DataSet.Tables("HistoryData").Rows(RowNumber).Item("path"))
         LongWeeks = False
         ExtraTillShort = False
         DaysPlural = False
@@ -56,7 +55,7 @@ Partial Public Class WatchIt
         ShortHalfCounter = TimeDiff - (WeekCounter * 7)
         If ShortHalfCounter > 1 Then DaysPlural = True
 
-        Dim TimeDiffTotalString As String = "It has been " + vbNewLine & DataSet.Tables("TimeChecks").Rows(RowNumber).Item("TimeString") & vbNewLine & ""
+        Dim TimeDiffTotalString As String = "It has been " + vbNewLine & DataSet.Tables("HistoryData").Rows(RowNumber).Item("EmailAlertPeriod") & vbNewLine & ""
         If LongWeeks Then
             TimeDiffTotalString += CType(WeekCounter, String) + " week"
             If ExtraTillShort Then TimeDiffTotalString += "s"
@@ -76,30 +75,30 @@ Partial Public Class WatchIt
 
         ' Each ticked recipient gets a separate message. EmailTo is reset to that one address
         ' before every send. LastEmailed is updated if any single send succeeds.
-        If DataSet.Tables("TimeChecks").Rows(RowNumber).Item("LookAtOnlyFile") = True Then
+        If DataSet.Tables("HistoryData").Rows(RowNumber).Item("Email1") = True Then
             EmailTo(0) = ToEmail1Address
             EmailTo(1) = ""
             EmailTo(2) = ""
             If Send_Email_Simple(subjectBuild, body, attachment) = True Then
-                DataSet.Tables("TimeChecks").Rows(RowNumber).Item("LastEmailed") = DateTime.Now
+                DataSet.Tables("HistoryData").Rows(RowNumber).Item("LastEmailDateTime") = DateTime.Now
                 isItEmailed = True
             End If
         End If
-        If DataSet.Tables("TimeChecks").Rows(RowNumber).Item("LookAtFile2") = True Then
+        If DataSet.Tables("HistoryData").Rows(RowNumber).Item("Email2") = True Then
             EmailTo(0) = ToEmail2Address
             EmailTo(1) = ""
             EmailTo(2) = ""
             If Send_Email_Simple(subjectBuild, body, attachment) = True Then
-                DataSet.Tables("TimeChecks").Rows(RowNumber).Item("LastEmailed") = DateTime.Now
+                DataSet.Tables("HistoryData").Rows(RowNumber).Item("LastEmailDateTime") = DateTime.Now
                 isItEmailed = True
             End If
         End If
-        If DataSet.Tables("TimeChecks").Rows(RowNumber).Item("LookAtFile3") = True Then
+        If DataSet.Tables("HistoryData").Rows(RowNumber).Item("Email3") = True Then
             EmailTo(0) = ToEmail3Address
             EmailTo(1) = ""
             EmailTo(2) = ""
             If Send_Email_Simple(subjectBuild, body, attachment) = True Then
-                DataSet.Tables("TimeChecks").Rows(RowNumber).Item("LastEmailed") = DateTime.Now
+                DataSet.Tables("HistoryData").Rows(RowNumber).Item("LastEmailDateTime") = DateTime.Now
                 isItEmailed = True
             End If
         End If
@@ -115,68 +114,68 @@ Partial Public Class WatchIt
     Sub Send_FileAbsent_Email(ByVal RowNumber As Integer)
 
         ' For an inactive row, nothing is sent, but it is still marked as emailed.
-        If DataSet.Tables("TimeChecks").Rows(RowNumber).Item("FileToBeTouched_Active") = True Then
+        If DataSet.Tables("HistoryData").Rows(RowNumber).Item("EmailUntilAbsense") = True Then
 
             BuildRecipientLists()
             Dim isItEmailed As Boolean = False
             Dim fiErrorFileInfo As System.IO.FileInfo
-            Dim subjectBuild As String = "Document Watch Alert - " & DataSet.Tables("TimeChecks").Rows(RowNumber).Item("Name") & ""
+            Dim subjectBuild As String = "Document Watch Alert - " & DataSet.Tables("HistoryData").Rows(RowNumber).Item("name") & ""
 
-            fiErrorFileInfo = New System.IO.FileInfo(DataSet.Tables("TimeChecks").Rows(RowNumber).Item("FileToBeTouched"))
+            fiErrorFileInfo = New System.IO.FileInfo(DataSet.Tables("HistoryData").Rows(RowNumber).Item("path"))
 
             Dim body As String = "The file to be touched has been moved or deleted:" + vbNewLine
 
 
-            body &= DataSet.Tables("TimeChecks").Rows(RowNumber).Item("FileToBeTouched")
+            body &= DataSet.Tables("HistoryData").Rows(RowNumber).Item("path")
 
 
-            If DataSet.Tables("TimeChecks").Rows(RowNumber).Item("AttachFile") = False Then
-                body = body + vbNewLine + "" + vbNewLine + "This file was not tested for activity so the original file was reattached:" & DataSet.Tables("TimeChecks").Rows(RowNumber).Item("FileToBeTouched") & "" & vbNewLine & "" & fiErrorFileInfo.DirectoryName.ToString() & "\"
+            If DataSet.Tables("HistoryData").Rows(RowNumber).Item("SendContentBit") = False Then
+                body = body + vbNewLine + "" + vbNewLine + "This file was not tested for activity so the original file was reattached:" & DataSet.Tables("HistoryData").Rows(RowNumber).Item("path") & "" & vbNewLine & "" & fiErrorFileInfo.DirectoryName.ToString() & "\"
             Else
-                body = body + vbNewLine + "" + vbNewLine + "" & DataSet.Tables("TimeChecks").Rows(RowNumber).Item("FileToBeTouched") & ""
+                body = body + vbNewLine + "" + vbNewLine + "" & DataSet.Tables("HistoryData").Rows(RowNumber).Item("path") & ""
             End If
 
             body += vbNewLine + vbNewLine + "The following files to be updated have not been updated recently:" + vbNewLine + vbNewLine + ""
 
 
             ' FileToBeTouched_Emailed becomes True if any one of these sends succeeds.
-            If DataSet.Tables("TimeChecks").Rows(RowNumber).Item("LookAtOnlyFile") = True Then
+            If DataSet.Tables("HistoryData").Rows(RowNumber).Item("Email1") = True Then
                 EmailTo(0) = ToEmail1Address
                 EmailTo(1) = ""
                 EmailTo(2) = ""
                 If Send_Email_Simple(subjectBuild, body, "") = True Then
-                    DataSet.Tables("TimeChecks").Rows(RowNumber).Item("FileToBeTouched_Emailed") = True
+                    DataSet.Tables("HistoryData").Rows(RowNumber).Item("is_absent_flag") = True
                 End If
             End If
-            If DataSet.Tables("TimeChecks").Rows(RowNumber).Item("LookAtFile2") = True Then
+            If DataSet.Tables("HistoryData").Rows(RowNumber).Item("Email2") = True Then
                 EmailTo(0) = ToEmail2Address
                 EmailTo(1) = ""
                 EmailTo(2) = ""
                 If Send_Email_Simple(subjectBuild, body, "") = True Then
-                    DataSet.Tables("TimeChecks").Rows(RowNumber).Item("FileToBeTouched_Emailed") = True
+                    DataSet.Tables("HistoryData").Rows(RowNumber).Item("is_absent_flag") = True
                 End If
             End If
-            If DataSet.Tables("TimeChecks").Rows(RowNumber).Item("LookAtFile3") = True Then
+            If DataSet.Tables("HistoryData").Rows(RowNumber).Item("Email3") = True Then
                 EmailTo(0) = ToEmail3Address
                 EmailTo(1) = ""
                 EmailTo(2) = ""
                 If Send_Email_Simple(subjectBuild, body, "") = True Then
-                    DataSet.Tables("TimeChecks").Rows(RowNumber).Item("FileToBeTouched_Emailed") = True
+                    DataSet.Tables("HistoryData").Rows(RowNumber).Item("is_absent_flag") = True
                 End If
             End If
         Else
-            DataSet.Tables("TimeChecks").Rows(RowNumber).Item("FileToBeTouched_Emailed") = True
+            DataSet.Tables("HistoryData").Rows(RowNumber).Item("is_absent_flag") = True
         End If
 
     End Sub
 
     ''' <summary>
-    ''' This returns True when TimeChecks has at least one row.
+    ''' This returns True when HistoryData has at least one row.
     ''' </summary>
     Private Function HasDataRows()
 
         Dim RowExist As Boolean = False
-        If DataSet.Tables("TimeChecks").Rows.Count > 0 Then RowExist = True
+        If DataSet.Tables("HistoryData").Rows.Count > 0 Then RowExist = True
         Return RowExist
 
     End Function

@@ -7,6 +7,12 @@ Partial Public Class WatchIt
     REM Preferences
 
     REM Regular Report Option
+    Private Const TBL_Money_Loss_Process_Status As String = "HistoryData"
+    Private Const Col_Type As String = "name"
+    Private Const Col_End_DateTime As String = "FirstCheckDateTime"
+    Private Const Col_Note As String = "path"
+    Private Const Col_SMS_Text As String = "EmailAlertPeriod"
+    Private Const Config_Regular_Report_To_Email As String = "WatchIt Regular Report"
 
     REM Language
 
@@ -87,7 +93,7 @@ Partial Public Class WatchIt
 #Region "Quit Button And Close Event"
 
 
-    Private Sub ConfirmExit(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub ConfirmExit(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Any answer other than Yes cancels the close and keeps the window open.
         If Not MessageBox.Show(LanguageQuitAskText, LanguageQuitAskTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
             e.Cancel = True

@@ -5,7 +5,7 @@ Partial Public Class WatchIt
     Inherits System.Windows.Forms.Form
 
     'LOAD THE INTERFACE + Resize (YEAH ALOT just for resizing lol)
-    Private Sub OnFormLoad(sender As System.Object, e As System.EventArgs)
+    Private Sub OnFormLoad(sender As System.Object, e As System.EventArgs) Handles Me.Load
 
         Me.Icon = My.Resources.WatchItIcon
 
@@ -249,39 +249,39 @@ Partial Public Class WatchIt
     ''' loading settings, so the lists are full by then.
     ''' </summary>
     Private Sub PopulateComboBoxes()
-        ' "Disabled" is added first, so it sits at index 0 of the report frequency list.
-        RegularReportFrequency.Items.Add("Disabled")
-        RegularReportFrequency.Items.Add("12 Hours")
-        RegularReportFrequency.Items.Add("24 Hours")
-        RegularReportFrequency.Items.Add("1 Week")
-        RegularReportFrequency.Items.Add("1 Month")
-        RegularReportFrequency.Items.Add("1 Quarter")
+        ' "None" is added first, so it sits at index 0 of the report frequency list.
+        RegularReportFrequency.Items.Add("None")
+        RegularReportFrequency.Items.Add("Every 5 Minutes")
+        RegularReportFrequency.Items.Add("Every Other Day")
+        RegularReportFrequency.Items.Add("Twice a Week")
+        RegularReportFrequency.Items.Add("Weekly")
+        RegularReportFrequency.Items.Add("Bi-Weekly")
+        RegularReportFrequency.Items.Add("Monthly")
 
         'Add the items to the RepeatComoboBox and the AlertCombobox
-        AlertPeriodComboBox.Items.Add("5 Minutes")
-        AlertPeriodComboBox.Items.Add("10 Minutes")
-        AlertPeriodComboBox.Items.Add("30 Minutes")
-        AlertPeriodComboBox.Items.Add("1 Hour")
-        AlertPeriodComboBox.Items.Add("12 Hours")
-        AlertPeriodComboBox.Items.Add("24 Hours")
-        AlertPeriodComboBox.Items.Add("1 Week")
-        AlertPeriodComboBox.Items.Add("1 Month")
+        AlertPeriodComboBox.Items.Add("None")
+        AlertPeriodComboBox.Items.Add("Daily Check")
+        AlertPeriodComboBox.Items.Add("Bi-Daily Check")
+        AlertPeriodComboBox.Items.Add("Weekly Check")
+        AlertPeriodComboBox.Items.Add("Bi-Weekly Check")
+        AlertPeriodComboBox.Items.Add("Monthly Check")
+        AlertPeriodComboBox.Items.Add("Bi-Monthly Check")
+        AlertPeriodComboBox.Items.Add("Quarterly Check")
 
-        RepeatPeriodComboBox.Items.Add("5 Minutes")
-        RepeatPeriodComboBox.Items.Add("10 Minutes")
-        RepeatPeriodComboBox.Items.Add("30 Minutes")
-        RepeatPeriodComboBox.Items.Add("1 Hour")
-        RepeatPeriodComboBox.Items.Add("12 Hours")
-        RepeatPeriodComboBox.Items.Add("24 Hours")
-        RepeatPeriodComboBox.Items.Add("1 Week")
-        RepeatPeriodComboBox.Items.Add("1 Month")
+        RepeatPeriodComboBox.Items.Add("None")
+        RepeatPeriodComboBox.Items.Add("Daily Check")
+        RepeatPeriodComboBox.Items.Add("Bi-Daily Check")
+        RepeatPeriodComboBox.Items.Add("Weekly Check")
+        RepeatPeriodComboBox.Items.Add("Bi-Weekly Check")
+        RepeatPeriodComboBox.Items.Add("Monthly Check")
+        RepeatPeriodComboBox.Items.Add("Bi-Monthly Check")
+        RepeatPeriodComboBox.Items.Add("Quarterly Check")
+        RepeatPeriodComboBox.Items.Add("Forever")
 
-        FrequencyComboBox.Items.Add("1 minute")
-        FrequencyComboBox.Items.Add("30 seconds")
-        FrequencyComboBox.Items.Add("No checking")
-        ' The empty entry lets the box be left blank, which its tooltip describes as turning disk
-        ' monitoring off.
-        FrequencyComboBox.Items.Add("")
+        FrequencyComboBox.Items.Add("1 Min")
+        FrequencyComboBox.Items.Add("1 Hour")
+        FrequencyComboBox.Items.Add("12 Hour")
+        FrequencyComboBox.Items.Add("24 Hour")
     End Sub
     ''' <summary>
     ''' AllowDrop must be True on each control or its drag events never fire.

@@ -74,7 +74,7 @@ Partial Public Class WatchIt
 			Dim ToImport As String()
 			' Six slots, indexes 0 to 5, one per line of the settings file.
 			ToImport = New String(5) {}
-			If inputFile.Extension = "wsd" Then
+			If inputFile.Extension = ".txt" Then
 				Dim FileToAdd As New StreamReader(FilePath)
 				Dim ArrayCount As Integer = 0
 				' Lines are stored in file order: server, port, user name, password, sender
@@ -99,56 +99,52 @@ Partial Public Class WatchIt
 	Private Sub CreateItemsTable()
 		' The table name and the column names below are looked up as strings in BindItemsGrid, so
 		' a rename here must be made there too.
-		Dim ItemsTable As New DataTable("Vigilados")
+		Dim ItemsTable As New DataTable("HistoryData")
 		' An Image-typed column makes the bound grid generate an image column for it.
-		Dim ApplicationColumn As New DataColumn("Imagen", GetType(System.Drawing.Image))
+		Dim ApplicationColumn As New DataColumn("icon", GetType(System.Drawing.Image))
 		ItemsTable.Columns.Add(ApplicationColumn)
-		Dim AppColumn As DataColumn = New DataColumn("Aplicación")
+		Dim AppColumn As DataColumn = New DataColumn("name")
 		AppColumn.DataType = System.Type.GetType("System.String")
 		ItemsTable.Columns.Add(AppColumn)
-		Dim FileNameColumn As DataColumn = New DataColumn("ExeName")
+		Dim FileNameColumn As DataColumn = New DataColumn("path")
 		FileNameColumn.DataType = System.Type.GetType("System.String")
 		ItemsTable.Columns.Add(FileNameColumn)
-		Dim DescriptionColumn As New DataColumn("Description")
-		DescriptionColumn.DataType = System.Type.GetType("System.String")
+		Dim DescriptionColumn As New DataColumn("FirstCheckDateTime")
+		DescriptionColumn.DataType = System.Type.GetType("System.DateTime")
 		ItemsTable.Columns.Add(DescriptionColumn)
-		Dim ClassNameColumn As New DataColumn("ClassName")
-		ClassNameColumn.DataType = System.Type.GetType("System.String")
+		Dim ClassNameColumn As New DataColumn("LastEmailDateTime")
+		ClassNameColumn.DataType = System.Type.GetType("System.DateTime")
 		ItemsTable.Columns.Add(ClassNameColumn)
-		Dim WindowTextColumn As New DataColumn("Texto")
-		WindowTextColumn.DataType = System.Type.GetType("System.String")
+		Dim WindowTextColumn As New DataColumn("SendContentBit")
+		WindowTextColumn.DataType = System.Type.GetType("System.Boolean")
 		ItemsTable.Columns.Add(WindowTextColumn)
-		Dim LaunchVisible As DataColumn = New DataColumn("Ejecutar")
-		LaunchVisible.DataType = System.Type.GetType("System.Boolean")
+		Dim LaunchVisible As DataColumn = New DataColumn("SendContentFile")
+		LaunchVisible.DataType = System.Type.GetType("System.String")
 		ItemsTable.Columns.Add(LaunchVisible)
-		Dim ExitVisible As DataColumn = New DataColumn("Salir")
-		ExitVisible.DataType = System.Type.GetType("System.Boolean")
+		Dim ExitVisible As DataColumn = New DataColumn("EmailAlertPeriod")
+		ExitVisible.DataType = System.Type.GetType("System.String")
 		ItemsTable.Columns.Add(ExitVisible)
-		' Conteo, KillCount and LaunchCount are Int32, so values above 2,147,483,647 do not fit.
-		Dim DailyCount As DataColumn = New DataColumn("Conteo")
-		DailyCount.DataType = System.Type.GetType("System.Int32")
+		Dim DailyCount As DataColumn = New DataColumn("EmailUntilAbsense")
+		DailyCount.DataType = System.Type.GetType("System.Boolean")
 		ItemsTable.Columns.Add(DailyCount)
-		Dim LastTimeFound As DataColumn = New DataColumn("LastFound")
-		LastTimeFound.DataType = System.Type.GetType("System.DateTime")
+		Dim LastTimeFound As DataColumn = New DataColumn("CheckPeriod")
+		LastTimeFound.DataType = System.Type.GetType("System.String")
 		ItemsTable.Columns.Add(LastTimeFound)
-		Dim AlreadyLaunched As DataColumn = New DataColumn("LaunchStart")
-		AlreadyLaunched.DataType = System.Type.GetType("System.DateTime")
+		Dim AlreadyLaunched As DataColumn = New DataColumn("IsFolder")
+		AlreadyLaunched.DataType = System.Type.GetType("System.Boolean")
 		ItemsTable.Columns.Add(AlreadyLaunched)
-		Dim ActualLaunchTime As DataColumn = New DataColumn("LastLaunch")
-		ActualLaunchTime.DataType = System.Type.GetType("System.DateTime")
+		Dim ActualLaunchTime As DataColumn = New DataColumn("Email1")
+		ActualLaunchTime.DataType = System.Type.GetType("System.Boolean")
 		ItemsTable.Columns.Add(ActualLaunchTime)
-		Dim ActualKillTime As DataColumn = New DataColumn("LastKill")
-		ActualKillTime.DataType = System.Type.GetType("System.DateTime")
+		Dim ActualKillTime As DataColumn = New DataColumn("Email2")
+		ActualKillTime.DataType = System.Type.GetType("System.Boolean")
 		ItemsTable.Columns.Add(ActualKillTime)
-		Dim DailyKillCount As DataColumn = New DataColumn("KillCount")
-		DailyKillCount.DataType = System.Type.GetType("System.Int32")
+		Dim DailyKillCount As DataColumn = New DataColumn("Email3")
+		DailyKillCount.DataType = System.Type.GetType("System.Boolean")
 		ItemsTable.Columns.Add(DailyKillCount)
-		Dim DailyLaunchCount As DataColumn = New DataColumn("LaunchCount")
-		DailyLaunchCount.DataType = System.Type.GetType("System.Int32")
+		Dim DailyLaunchCount As DataColumn = New DataColumn("is_absent_flag")
+		DailyLaunchCount.DataType = System.Type.GetType("System.Boolean")
 		ItemsTable.Columns.Add(DailyLaunchCount)
-		Dim DateAdded As DataColumn = New DataColumn("AddDate")
-		DateAdded.DataType = System.Type.GetType("System.DateTime")
-		ItemsTable.Columns.Add(DateAdded)
 		DataSet.Tables.Add(ItemsTable)
 	End Sub
 	Private Sub BindItemsGrid()
@@ -157,29 +153,29 @@ Partial Public Class WatchIt
 			' table.
 			.DataSource = Nothing
 			.DataSource = DataSet
-			.DataMember = "Vigilados"
+			.DataMember = "HistoryData"
 		End With
 		' This must follow the binding, because the columns it changes only exist once the grid
 		' has generated them.
 		SetColumnsProgrammaticSort()
-		DataGridView1.Columns("Aplicación").Width = 30
-		' ExeName takes whatever width is left after 450 pixels, e.g. a 900-pixel grid gives it
+		DataGridView1.Columns("icon").Width = 30
+		' path takes whatever width is left after 450 pixels, e.g. a 900-pixel grid gives it
 		' 450.
-		DataGridView1.Columns("ExeName").Width = DataGridView1.Width - 450
-		DataGridView1.Columns("Description").Width = 180
-		DataGridView1.Columns("ClassName").Width = 120
-		DataGridView1.Columns("Texto").Width = 120
-		DataGridView1.Columns("ClassName").Visible = False
-		DataGridView1.Columns("Description").Visible = False
-		DataGridView1.Columns("Texto").Visible = False
-		DataGridView1.Columns("LaunchCount").Visible = False
-		DataGridView1.Columns("LastFound").Visible = False
-		DataGridView1.Columns("LaunchStart").Visible = False
-		DataGridView1.Columns("KillCount").Visible = False
-		DataGridView1.Columns("LastKill").Visible = False
-		DataGridView1.Columns("LastLaunch").Visible = False
-		DataGridView1.Columns("AddDate").Visible = False
-		CType(DataGridView1.Columns("Aplicación"), DataGridViewImageColumn).ImageLayout = DataGridViewImageCellLayout.Zoom
+		DataGridView1.Columns("path").Width = DataGridView1.Width - 450
+		DataGridView1.Columns("name").Width = 180
+		DataGridView1.Columns("EmailAlertPeriod").Width = 120
+		DataGridView1.Columns("CheckPeriod").Width = 120
+		DataGridView1.Columns("FirstCheckDateTime").Visible = False
+		DataGridView1.Columns("LastEmailDateTime").Visible = False
+		DataGridView1.Columns("SendContentFile").Visible = False
+		DataGridView1.Columns("SendContentBit").Visible = False
+		DataGridView1.Columns("EmailUntilAbsense").Visible = False
+		DataGridView1.Columns("IsFolder").Visible = False
+		DataGridView1.Columns("Email1").Visible = False
+		DataGridView1.Columns("Email2").Visible = False
+		DataGridView1.Columns("Email3").Visible = False
+		DataGridView1.Columns("is_absent_flag").Visible = False
+		CType(DataGridView1.Columns("icon"), DataGridViewImageColumn).ImageLayout = DataGridViewImageCellLayout.Zoom
 	End Sub
 	''' <summary>
 	''' With Programmatic sorting, a header click no longer sorts by itself and only raises

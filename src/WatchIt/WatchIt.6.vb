@@ -23,20 +23,20 @@ Partial Public Class WatchIt
 
         Dim IsDBNull As Boolean = False
 
-        For i As Integer = 1 To DataSet.Tables("WatchIt").Rows.Count
+        For i As Integer = 1 To DataSet.Tables("HistoryData").Rows.Count
 
             If ToEmail1Address Is DBNull.Value Or ToEmail1Address = "" Then
-                DataSet.Tables("WatchIt").Rows.Item(i - 1).Item("Regular Report TO 1") = False
+                DataSet.Tables("HistoryData").Rows.Item(i - 1).Item("Email1") = False
                 IsDBNull = True
             End If
 
             If ToEmail2Address Is DBNull.Value Or ToEmail2Address = "" Then
-                DataSet.Tables("WatchIt").Rows.Item(i - 1).Item("Regular Report TO 2") = False
+                DataSet.Tables("HistoryData").Rows.Item(i - 1).Item("Email2") = False
                 IsDBNull = True
             End If
 
             If ToEmail3Address Is DBNull.Value Or ToEmail3Address = "" Then
-                DataSet.Tables("WatchIt").Rows.Item(i - 1).Item("Regular Report TO 3") = False
+                DataSet.Tables("HistoryData").Rows.Item(i - 1).Item("Email3") = False
                 IsDBNull = True
             End If
 
@@ -55,25 +55,25 @@ Partial Public Class WatchIt
             Dim xmlProcessingInstruction As Xml.XmlProcessingInstruction = SaveDoc.CreateProcessingInstruction("xml", "version=""1.0"" encoding=""UTF-8""")
             SaveDoc.InsertBefore(xmlProcessingInstruction, SaveDoc.ChildNodes.Item(0))
 
-            writeXmlTag("NumberOfProcesses", DataSet.Tables("WatchIt").Rows.Count.ToString, 0)
+            writeXmlTag("NumberOfProcesses", DataSet.Tables("HistoryData").Rows.Count.ToString, 0)
             writeXmlTag("CheckFrequencyMinutes", FrequencyMinutes.ToString, 0)
 
-            For i As Integer = 1 To DataSet.Tables("WatchIt").Rows.Count ' For every row in the table do the following ...
+            For i As Integer = 1 To DataSet.Tables("HistoryData").Rows.Count ' For every row in the table do the following ...
 
                 writeXmlTag("Process" & i, "", 0)
-                writeXmlTag("ProcessName", DataSet.Tables("WatchIt").Rows.Item(i - 1).Item("Process Name"), 1)
-                writeXmlTag("ProcessExeName", DataSet.Tables("WatchIt").Rows.Item(i - 1).Item("Process Exe Name"), 1)
-                writeXmlTag("OnSuccessTitle", DataSet.Tables("WatchIt").Rows.Item(i - 1).Item("On Success Email Title"), 1)
-                writeXmlTag("OnSuccessBody", DataSet.Tables("WatchIt").Rows.Item(i - 1).Item("On Success Email Body"), 1)
-                writeXmlTag("OnFailureTitle", DataSet.Tables("WatchIt").Rows.Item(i - 1).Item("On Failure Email Title"), 1)
-                writeXmlTag("OnFailureBody", DataSet.Tables("WatchIt").Rows.Item(i - 1).Item("On Failure Email Body"), 1)
-                writeXmlTag("RegularReportTo1", DataSet.Tables("WatchIt").Rows.Item(i - 1).Item("Regular Report TO 1").ToString, 1)
-                writeXmlTag("RegularReportTo2", DataSet.Tables("WatchIt").Rows.Item(i - 1).Item("Regular Report TO 2").ToString, 1)
-                writeXmlTag("RegularReportTo3", DataSet.Tables("WatchIt").Rows.Item(i - 1).Item("Regular Report TO 3").ToString, 1)
-                writeXmlTag("OnSuccessAction", DataSet.Tables("WatchIt").Rows.Item(i - 1).Item("On Success Action").ToString, 1)
-                writeXmlTag("OnFailureAction", DataSet.Tables("WatchIt").Rows.Item(i - 1).Item("On Failure Action").ToString, 1)
-                writeXmlTag("OnRunExit", DataSet.Tables("WatchIt").Rows.Item(i - 1).Item("On Run Exit").ToString, 1)
-                writeXmlTag("OnFailureRestartLimit", DataSet.Tables("WatchIt").Rows.Item(i - 1).Item("On Failure Restart Limit").ToString, 1)
+                writeXmlTag("ProcessName", DataSet.Tables("HistoryData").Rows.Item(i - 1).Item("name"), 1)
+                writeXmlTag("ProcessExeName", DataSet.Tables("HistoryData").Rows.Item(i - 1).Item("path"), 1)
+                writeXmlTag("OnSuccessTitle", DataSet.Tables("HistoryData").Rows.Item(i - 1).Item("SendContentFile"), 1)
+                writeXmlTag("OnSuccessBody", DataSet.Tables("HistoryData").Rows.Item(i - 1).Item("EmailAlertPeriod"), 1)
+                writeXmlTag("OnFailureTitle", DataSet.Tables("HistoryData").Rows.Item(i - 1).Item("CheckPeriod"), 1)
+                writeXmlTag("OnFailureBody", DataSet.Tables("HistoryData").Rows.Item(i - 1).Item("SendContentBit"), 1)
+                writeXmlTag("RegularReportTo1", DataSet.Tables("HistoryData").Rows.Item(i - 1).Item("Email1").ToString, 1)
+                writeXmlTag("RegularReportTo2", DataSet.Tables("HistoryData").Rows.Item(i - 1).Item("Email2").ToString, 1)
+                writeXmlTag("RegularReportTo3", DataSet.Tables("HistoryData").Rows.Item(i - 1).Item("Email3").ToString, 1)
+                writeXmlTag("OnSuccessAction", DataSet.Tables("HistoryData").Rows.Item(i - 1).Item("EmailUntilAbsense").ToString, 1)
+                writeXmlTag("OnFailureAction", DataSet.Tables("HistoryData").Rows.Item(i - 1).Item("IsFolder").ToString, 1)
+                writeXmlTag("OnRunExit", DataSet.Tables("HistoryData").Rows.Item(i - 1).Item("FirstCheckDateTime").ToString, 1)
+                writeXmlTag("OnFailureRestartLimit", DataSet.Tables("HistoryData").Rows.Item(i - 1).Item("LastEmailDateTime").ToString, 1)
 
             Next
 
@@ -115,7 +115,7 @@ Partial Public Class WatchIt
 
     End Sub
 
-    Private Sub MinimizeToTray(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MinimizeToTray(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
 
         If Me.WindowState = FormWindowState.Minimized Then
 
@@ -279,6 +279,11 @@ Partial Public Class WatchIt
 
     End Sub
 
+    Private Sub HideProcessControls()
+        AddEditPanel.Visible = False
+        FrequencyComboBox.Visible = False
+    End Sub
+
     Private Sub UpdateSettingsControls()
 
         Dim AtLeastOneReportChecked As Boolean
@@ -422,7 +427,7 @@ Partial Public Class WatchIt
 
             If RegularReportTo1.Checked = True Or RegularReportTo2.Checked = True Or RegularReportTo3.Checked = True Then
                 AtLeastOneValidEmailFilledOut = True
-                If RegularReportString = "" Then RegularReportFrequency.SelectedItem = "Don't Send Reports"
+                If RegularReportString = "" Then RegularReportFrequency.SelectedItem = "None"
                 ReportFrequencyPictureBox.Visible = True
                 RegularReportFrequency.Visible = True
             Else

@@ -222,7 +222,7 @@ Partial Public Class WatchIt
         QuantityOfItemsDisplay.Select()
     End Sub
 
-    Private Sub OnTestButtonColourTimerTick(sender As Object, e As EventArgs)
+    Private Sub OnTestButtonColourTimerTick(sender As Object, e As EventArgs) Handles TestButtonColourTimer.Tick
         ' The timer stops itself, so the colour is reset once per test.
         TestButtonColourTimer.Stop()
         SMTPTestButton.BackColor = SMTPTestButton.DefaultBackColor
@@ -372,41 +372,41 @@ Partial Public Class WatchIt
             End If
             NameTextBox.Select()
         Else
-            NameTextBox.Text = DataSet.Tables("WatchedItems").Rows(DataGridView1.CurrentCell.RowIndex).Item(1).ToString  'Get name
-            FilePathTextBox.Text = DataSet.Tables("WatchedItems").Rows(DataGridView1.CurrentCell.RowIndex).Item(2).ToString  'Get file path
+            NameTextBox.Text = DataSet.Tables("HistoryData").Rows(DataGridView1.CurrentCell.RowIndex).Item(1).ToString  'Get name
+            FilePathTextBox.Text = DataSet.Tables("HistoryData").Rows(DataGridView1.CurrentCell.RowIndex).Item(2).ToString  'Get file path
             ' The flag is read through its string form. A missing or unconvertible value counts as
             ' a file.
-            Try : ThisWatchedFileIsFolder = DataSet.Tables("WatchedItems").Rows(DataGridView1.CurrentCell.RowIndex).Item(10).ToString : Catch ex As Exception : ThisWatchedFileIsFolder = False : End Try
+            Try : ThisWatchedFileIsFolder = DataSet.Tables("HistoryData").Rows(DataGridView1.CurrentCell.RowIndex).Item(10).ToString : Catch ex As Exception : ThisWatchedFileIsFolder = False : End Try
 
             If ThisWatchedFileIsFolder = False Then  'Folder icon/file icon
                 FileFolderPictureBox.Image = My.Resources.FileIcon2 'File icon
             Else
                 FileFolderPictureBox.Image = My.Resources.FolderIcon 'Folder icon
             End If
-            Try : FileSendContent.Checked = DataSet.Tables("WatchedItems").Rows(DataGridView1.CurrentCell.RowIndex).Item(5) : Catch ex As Exception : FileSendContent.Checked = False : End Try  'Get file check selection
-            Try : SendContentTextBox.Text = DataSet.Tables("WatchedItems").Rows(DataGridView1.CurrentCell.RowIndex).Item(6).ToString : Catch ex As Exception : End Try 'Get this item content
-            AlertPeriodComboBox.SelectedItem = DataSet.Tables("WatchedItems").Rows(DataGridView1.CurrentCell.RowIndex).Item(7).ToString 'Get alert selection
-            Try : AlertAbsenseCheckBox.Checked = DataSet.Tables("WatchedItems").Rows(DataGridView1.CurrentCell.RowIndex).Item(8) : Catch ex As Exception : AlertAbsenseCheckBox.Checked = True : End Try 'Get absence alert selection
-            RepeatPeriodComboBox.SelectedItem = DataSet.Tables("WatchedItems").Rows(DataGridView1.CurrentCell.RowIndex).Item(9).ToString 'Get repeat selection
+            Try : FileSendContent.Checked = DataSet.Tables("HistoryData").Rows(DataGridView1.CurrentCell.RowIndex).Item(5) : Catch ex As Exception : FileSendContent.Checked = False : End Try  'Get file check selection
+            Try : SendContentTextBox.Text = DataSet.Tables("HistoryData").Rows(DataGridView1.CurrentCell.RowIndex).Item(6).ToString : Catch ex As Exception : End Try 'Get this item content
+            AlertPeriodComboBox.SelectedItem = DataSet.Tables("HistoryData").Rows(DataGridView1.CurrentCell.RowIndex).Item(7).ToString 'Get alert selection
+            Try : AlertAbsenseCheckBox.Checked = DataSet.Tables("HistoryData").Rows(DataGridView1.CurrentCell.RowIndex).Item(8) : Catch ex As Exception : AlertAbsenseCheckBox.Checked = True : End Try 'Get absence alert selection
+            RepeatPeriodComboBox.SelectedItem = DataSet.Tables("HistoryData").Rows(DataGridView1.CurrentCell.RowIndex).Item(9).ToString 'Get repeat selection
             ' While an address is empty, that recipient's stored flag is ignored and the box is
             ' unchecked.
             If ToEmail1Address <> "" Then
                 ItemEmail1.Visible = True
-                ItemEmail1.Checked = DataSet.Tables("WatchedItems").Rows(DataGridView1.CurrentCell.RowIndex).Item(11) 'Get email1 check selection
+                ItemEmail1.Checked = DataSet.Tables("HistoryData").Rows(DataGridView1.CurrentCell.RowIndex).Item(11) 'Get email1 check selection
             Else
                 ItemEmail1.Checked = False
                 ItemEmail1.Visible = False
             End If
             If ToEmail2Address <> "" Then
                 ItemEmail2.Visible = True
-                ItemEmail2.Checked = DataSet.Tables("WatchedItems").Rows(DataGridView1.CurrentCell.RowIndex).Item(12) 'Get email2 check selection
+                ItemEmail2.Checked = DataSet.Tables("HistoryData").Rows(DataGridView1.CurrentCell.RowIndex).Item(12) 'Get email2 check selection
             Else
                 ItemEmail2.Checked = False
                 ItemEmail2.Visible = False
             End If
             If ToEmail3Address <> "" Then
                 ItemEmail3.Visible = True
-                ItemEmail3.Checked = DataSet.Tables("WatchedItems").Rows(DataGridView1.CurrentCell.RowIndex).Item(13) 'Get email3 check selection
+                ItemEmail3.Checked = DataSet.Tables("HistoryData").Rows(DataGridView1.CurrentCell.RowIndex).Item(13) 'Get email3 check selection
             Else
                 ItemEmail3.Checked = False
                 ItemEmail3.Visible = False

@@ -89,7 +89,7 @@ Partial Public Class WatchIt
             ErrorPresent = True
         End If
 
-        ' Name must be non-empty and unique. Rows whose "TextBoxText" is DBNull are not compared.
+        ' Name must be non-empty and unique. Rows whose "name" is DBNull are not compared.
         For i As Integer = 1 To (DataSet.Tables("HistoryData").Rows.Count)
 
             If Trim(NameTextBox.Text) <> "" Then
@@ -98,15 +98,15 @@ Partial Public Class WatchIt
                 Try
                     ' Skips the row being edited so it does not clash with its own name.
                     If (i - 1) <> DataGridView1.CurrentCell.RowIndex Then
-                        If DataSet.Tables("HistoryData").Rows(i - 1)("TextBoxText") IsNot DBNull.Value Then
-                            If DataSet.Tables("HistoryData").Rows(i - 1)("NewName") = NameTextBox.Text Then
+                        If DataSet.Tables("HistoryData").Rows(i - 1)("name") IsNot DBNull.Value Then
+                            If DataSet.Tables("HistoryData").Rows(i - 1)("name") = NameTextBox.Text Then
                                 ErrorPresent = True
                             End If
                         End If
                     End If
                 Catch ex As Exception
-                    If DataSet.Tables("HistoryData").Rows(i - 1)("TextBoxText") IsNot DBNull.Value Then
-                        If DataSet.Tables("HistoryData").Rows(i - 1)("NewName") = NameTextBox.Text Then
+                    If DataSet.Tables("HistoryData").Rows(i - 1)("name") IsNot DBNull.Value Then
+                        If DataSet.Tables("HistoryData").Rows(i - 1)("name") = NameTextBox.Text Then
                             ErrorPresent = True
                         End If
                     End If
@@ -311,7 +311,7 @@ Partial Public Class WatchIt
     End Sub
 
 
-    Private Sub OnCheckingTimerTick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnCheckingTimerTick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckingTimer.Tick
 
         If IsSmtpConfigured() Then
             ' Stopping and restarting around the run measures the next interval from the end of
