@@ -71,7 +71,7 @@ Namespace Identity
         Public Shared Function GetRemainingDays() As Integer
             If Not File.Exists(LicensePath) Then Return 0
             Dim used As Integer = CInt((Date.Now - File.GetCreationTime(LicensePath)).TotalDays)
-            Return Math.Max(0, LoadLicense().Evaluation_Time - used)
+            Return Math.Max(0, CInt(Val(LoadLicense().Evaluation_Time)) - used)
         End Function
     End Class
 End Namespace

@@ -16,7 +16,7 @@ Friend Class LicenseGenerator
     Public Evaluation_Enabled, Individual_Licensing_Behaviour, Number_Of_Uses_Enabled As Boolean
     Public Expiration_Date_Enabled, Number_Of_Instances_Enabled As Boolean
     Public Evaluation_Type As EvaluationType
-    Public Evaluation_Time As Integer
+    Public Evaluation_Time As String = ""
 
     Public Sub New(ByVal key As Byte())
         m_VendorKey = key
@@ -33,7 +33,7 @@ Friend Class LicenseGenerator
         Next
         lines.Add("HardwareID=" & HardwareID)
         lines.Add("Evaluation_Enabled=" & Evaluation_Enabled.ToString)
-        lines.Add("Evaluation_Time=" & Evaluation_Time.ToString)
+        lines.Add("Evaluation_Time=" & Evaluation_Time)
         File.WriteAllLines(path, lines.ToArray)
     End Sub
 
@@ -46,7 +46,7 @@ Friend Class LicenseGenerator
             Select Case name
                 Case "HardwareID" : HardwareID = value
                 Case "Evaluation_Enabled" : Evaluation_Enabled = CBool(value)
-                Case "Evaluation_Time" : Evaluation_Time = CInt(value)
+                Case "Evaluation_Time" : Evaluation_Time = value
                 Case Else : KeyValueTable(name) = value
             End Select
         Next

@@ -6,6 +6,8 @@ Partial Public Class WatchIt
 
     'LOAD THE INTERFACE + Resize (YEAH ALOT just for resizing lol)
     Private Sub OnFormLoad(sender As System.Object, e As System.EventArgs) Handles Me.Load
+        ' Mono raises Load again when ShowInTaskbar or Visible change during Load; only the first runs.
+        Static Started As Boolean : If Started Then Exit Sub Else Started = True
 
         Me.Icon = My.Resources.WatchItIcon
 

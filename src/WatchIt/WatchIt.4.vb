@@ -101,7 +101,7 @@ Partial Public Class WatchIt
 		' a rename here must be made there too.
 		Dim ItemsTable As New DataTable("HistoryData")
 		' An Image-typed column makes the bound grid generate an image column for it.
-		Dim ApplicationColumn As New DataColumn("icon", GetType(System.Drawing.Image))
+		Dim ApplicationColumn As New DataColumn("icon", GetType(System.Drawing.Bitmap))
 		ItemsTable.Columns.Add(ApplicationColumn)
 		Dim AppColumn As DataColumn = New DataColumn("name")
 		AppColumn.DataType = System.Type.GetType("System.String")

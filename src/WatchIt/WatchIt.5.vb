@@ -274,8 +274,7 @@ Partial Public Class WatchIt
         Validator.AddAdditonalLicenseInformation(StringTable.TextLookup.GetString(14396), RegularReportBCC3.Checked.ToString)
         Validator.AddAdditonalLicenseInformation(StringTable.TextLookup.GetString(14430), RegularReportString)
         Validator.Hardware_Enabled = True
-        ' In the non-trial branch ThisLicType is also used as the evaluation time, so it must
-        ' convert to a number; otherwise the implicit conversion throws and no file is written.
+        ' In the non-trial branch ThisLicType is also stored as the evaluation time.
         If ThisLicType = StringTable.TextLookup.GetString(14464) Then
             'trial
             Validator.HardwareID = ThisHardwareID
