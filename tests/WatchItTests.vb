@@ -81,6 +81,27 @@ Public Class WatchItTests
     End Sub
 
     <Fact>
+    Public Sub EditAndDelete_WorkOnTheSelectedRow()
+        Dim form As WatchIt.WatchIt = NewForm()
+        AddItem(form, "First", WatchedFile("first.txt", 0), "Daily Check")
+        AddItem(form, "Second", WatchedFile("second.txt", 0), "Weekly Check")
+        Run(form, "BindItemsGrid")
+        form.DataGridView1.CurrentCell = form.DataGridView1.Rows(1).Cells(1)
+        Run(form, "OnAddButtonClick", Nothing, EventArgs.Empty)
+        Assert.Equal("Second", form.NameTextBox.Text)
+        Assert.Equal("Weekly Check", form.AlertPeriodComboBox.SelectedItem)
+        form.NameTextBox.Text = "Renamed"
+        Run(form, "SaveItem", Nothing, EventArgs.Empty)
+        Assert.Equal("Renamed", form.DataSet.Tables("HistoryData").Rows(1)("name"))
+
+        form.DataGridView1.CurrentCell = form.DataGridView1.Rows(0).Cells(1)
+        Run(form, "DeleteSelectedItem", Nothing, EventArgs.Empty)
+        Assert.Equal("1", form.QuantityOfItemsDisplay.Text)
+        Assert.Contains("<ProcessName>Renamed</ProcessName>", File.ReadAllText(form.DataConfigPath))
+        Assert.DoesNotContain("First", File.ReadAllText(form.DataConfigPath))
+    End Sub
+
+    <Fact>
     Public Sub CheckFrequency_SetsTimerIntervalAndIsSaved()
         Dim form As WatchIt.WatchIt = NewForm()
         form.DoneLoading = True
