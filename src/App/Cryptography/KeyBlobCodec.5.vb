@@ -161,7 +161,7 @@ Namespace App.Cryptography
 		End Sub
 
 		Friend Shared Sub AddItem(ByVal list As Object, ByVal item As Object)
-			CType(list, ArrayList).Add(item)
+			AddListItem(list, item)
 		End Sub
 
 		Friend Shared Sub RemoveListItem(ByVal list As Object, ByVal index As Integer)
@@ -173,7 +173,7 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function GetEnumeratorOf(ByVal list As Object) As Object
-			Return CType(list, ArrayList).GetEnumerator()
+			Return GetListEnumerator(list)
 		End Function
 
 		Friend Shared Function GetDictionaryEnumerator(ByVal dictionary As Object) As Object
@@ -193,7 +193,7 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function MoveNextItem(ByVal enumerator As Object) As Boolean
-			Return CType(enumerator, IEnumerator).MoveNext()
+			Return MoveNext(enumerator)
 		End Function
 
 		Friend Shared Function GetCurrent(ByVal enumerator As Object) As Object
@@ -205,7 +205,7 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function LookupValue(ByVal dictionary As Object, ByVal key As Object) As Object
-			Return CType(dictionary, IDictionary)(key)
+			Return GetValue(dictionary, key)
 		End Function
 
 		Friend Shared Sub StoreValue(ByVal dictionary As Object, ByVal key As Object, ByVal value As Object)
@@ -221,15 +221,15 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function MatchesId(ByVal first As Object, ByVal second As Object) As Boolean
-			Return String.Equals(DirectCast(first, String), DirectCast(second, String))
+			Return StringsEqual(first, second)
 		End Function
 
 		Friend Shared Function AreEqual(ByVal first As Object, ByVal second As Object) As Boolean
-			Return String.Equals(DirectCast(first, String), DirectCast(second, String))
+			Return StringsEqual(first, second)
 		End Function
 
 		Friend Shared Function TextEquals(ByVal first As Object, ByVal second As Object) As Boolean
-			Return String.Equals(DirectCast(first, String), DirectCast(second, String))
+			Return StringsEqual(first, second)
 		End Function
 
 		Friend Shared Function BytesEqual(ByVal first As Object, ByVal second As Object) As Boolean
@@ -241,11 +241,11 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function GetEntryId(ByVal cursor As Object) As Object
-			Return CType(cursor, KeyCursor).BagId
+			Return GetBagId(cursor)
 		End Function
 
 		Friend Shared Function GetKind(ByVal cursor As Object) As Object
-			Return CType(cursor, KeyCursor).BagId
+			Return GetBagId(cursor)
 		End Function
 
 		Friend Shared Function GetElement(ByVal cursor As Object) As Object
@@ -253,11 +253,11 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function GetBagElement(ByVal cursor As Object) As Object
-			Return CType(cursor, KeyCursor).Element
+			Return GetElement(cursor)
 		End Function
 
 		Friend Shared Function GetValue(ByVal cursor As Object) As Object
-			Return CType(cursor, KeyCursor).Element
+			Return GetElement(cursor)
 		End Function
 
 		Friend Shared Function CreateOid(ByVal oid As Object) As DerElement
@@ -293,11 +293,11 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function GetKeyData(ByVal keyInfo As Object) As Object
-			Return CType(keyInfo, ByteReader).PrivateKey
+			Return GetPrivateKey(keyInfo)
 		End Function
 
 		Friend Shared Function ReadPayload(ByVal keyInfo As Object) As Object
-			Return CType(keyInfo, ByteReader).PrivateKey
+			Return GetPrivateKey(keyInfo)
 		End Function
 
 		Friend Shared Function GetAlgorithm(ByVal document As Object) As Object
@@ -305,7 +305,7 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function GetAlgorithmOid(ByVal document As Object) As Object
-			Return CType(document, DerDocument).Algorithm
+			Return GetAlgorithm(document)
 		End Function
 
 		Friend Shared Function GetSalt(ByVal document As Object) As Object
@@ -313,7 +313,7 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function GetSaltOf(ByVal document As Object) As Object
-			Return CType(document, DerDocument).Salt
+			Return GetSalt(document)
 		End Function
 
 		Friend Shared Function GetIterationCount(ByVal document As Object) As Integer
@@ -321,11 +321,11 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function GetIterations(ByVal document As Object) As Integer
-			Return CType(document, DerDocument).IterationCount
+			Return GetIterationCount(document)
 		End Function
 
 		Friend Shared Function GetIterationsOf(ByVal document As Object) As Integer
-			Return CType(document, DerDocument).IterationCount
+			Return GetIterationCount(document)
 		End Function
 
 		Friend Shared Function GetEncryptedData(ByVal document As Object) As Object
@@ -333,7 +333,7 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function GetEncryptedDataOf(ByVal document As Object) As Object
-			Return CType(document, DerDocument).EncryptedData
+			Return GetEncryptedData(document)
 		End Function
 
 		Friend Shared Sub SetContentType(ByVal content As Object, ByVal oid As Object)
@@ -357,11 +357,11 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function DecodeRsaKey(ByVal keyData As Object) As Object
-			Return Mono.Security.Cryptography.PKCS8.PrivateKeyInfo.DecodeRSA(CType(keyData, Byte()))
+			Return DecodeRsa(keyData)
 		End Function
 
 		Friend Shared Function CreateKey(ByVal keyData As Object) As Object
-			Return Mono.Security.Cryptography.PKCS8.PrivateKeyInfo.DecodeRSA(CType(keyData, Byte()))
+			Return DecodeRsa(keyData)
 		End Function
 
 		Friend Shared Function DecodeDsa(ByVal keyData As Object, ByVal parameters As DSAParameters) As Object
@@ -369,11 +369,11 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function DecodeDsaKey(ByVal keyData As Object, ByVal parameters As DSAParameters) As Object
-			Return Mono.Security.Cryptography.PKCS8.PrivateKeyInfo.DecodeDSA(CType(keyData, Byte()), parameters)
+			Return DecodeDsa(keyData, parameters)
 		End Function
 
 		Friend Shared Function CreateDsaKey(ByVal keyData As Object, ByVal parameters As DSAParameters) As Object
-			Return DecodeDsaKey(keyData, parameters)
+			Return DecodeDsa(keyData, parameters)
 		End Function
 
 		Friend Shared Function GetKeySize(ByVal key As Object) As Integer
