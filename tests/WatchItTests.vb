@@ -165,6 +165,20 @@ Public Class WatchItTests
     End Sub
 
     <Fact>
+    Public Sub RegularReport_ListsAnItemWhoseFileWasNeverFound()
+        Dim form As WatchIt.WatchIt = NewForm()
+        Dim watched As String = WatchedFile("gone.txt", 0)
+        AddItem(form, "Gone", watched, "Weekly Check")
+        File.Delete(watched)
+        form.RegularReportTo1.Checked = True
+        form.RegularReportString = "Every 5 Minutes"
+        Run(form, "RunCheckSequence")
+        Assert.Equal({"Subject: Document Watch Alert - Gone", "Subject: WatchIt Regular Report"}, Subjects())
+        Assert.Contains(watched, m_Sink.Messages(1))
+        Assert.False(form.IsRunningCheckSequence)
+    End Sub
+
+    <Fact>
     Public Sub SmtpTest_TurnsButtonGreenOnSendAndRedWhenServerIsDown()
         Dim form As WatchIt.WatchIt = NewForm()
         form.RegularReportTo1.Checked = True

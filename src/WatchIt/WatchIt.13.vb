@@ -40,8 +40,10 @@ Partial Public Class WatchIt
                         MailText = MailText & System.Environment.NewLine & "Remain for:   "
                         ' DateDiff by Day counts midnights crossed since the end time: 23:00
                         ' yesterday to 01:00 today gives 1. An end time later than now gives a
-                        ' negative count.
-                        MailText = MailText & DateDiff(DateInterval.Day, DataSet.Tables(TBL_Money_Loss_Process_Status).Rows(ii - 1).Item(Col_End_DateTime), Date.Now) & "   Days" & vbNewLine & vbNewLine & "Config:   "
+                        ' negative count. An item whose file no pass has found yet has a null end
+                        ' time and gets no count.
+                        If DataSet.Tables(TBL_Money_Loss_Process_Status).Rows(ii - 1).Item(Col_End_DateTime).ToString <> "" Then MailText = MailText & DateDiff(DateInterval.Day, DataSet.Tables(TBL_Money_Loss_Process_Status).Rows(ii - 1).Item(Col_End_DateTime), Date.Now)
+                        MailText = MailText & "   Days" & vbNewLine & vbNewLine & "Config:   "
 
                         ' ToString turns a DBNull note into an empty string.
                         MailText = MailText & DataSet.Tables(TBL_Money_Loss_Process_Status).Rows(ii - 1).Item(Col_Note).ToString & vbNewLine & vbNewLine
