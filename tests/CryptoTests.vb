@@ -40,10 +40,12 @@ Public Class CryptoTests
     End Sub
 
     <Fact>
-    Public Sub EncodeBytes_AtSignForcesBmpString()
+    Public Sub EncodeBytes_CharacterOutsidePrintableStringForcesBmpString()
         Dim name As New Asn1Schema.StringTypeVariant1("2.5.4.3", 64)
         name.Value = "a@"
         Assert.Equal("30-0B-06-03-55-04-03-1E-04-00-61-00-40", Hex(name.EncodeBytes()))
+        name.Value = "a&"
+        Assert.Equal("30-0B-06-03-55-04-03-1E-04-00-61-00-26", Hex(name.EncodeBytes()))
     End Sub
 
     <Fact>
@@ -80,12 +82,19 @@ Public Class CryptoTests
     End Sub
 
     <Fact>
-    Public Sub LoadKey_BadDigitsFallBackToFreshKey()
+    Public Sub LoadKey_BadDigitsOrMissingSeparatorThrow()
         Dim key As New ProtectedKey()
-        key.LoadKey("256" & String.Concat(Enumerable.Repeat("000", 31)))
-        Assert.Equal(32, key.GetKeyBytes().Length)
-        Assert.False(key.GetHexEncoded())
+        Assert.Throws(Of OverflowException)(Sub() key.LoadKey("256" & String.Concat(Enumerable.Repeat("000", 31))))
+        Assert.Throws(Of IndexOutOfRangeException)(Sub() key.LoadKey("QUJD"))
         Assert.False(ProtectedKey.IsValidKey("256" & String.Concat(Enumerable.Repeat("000", 31))))
+    End Sub
+
+    <Fact>
+    Public Sub NewAndEmptyKeysAre2048Bit()
+        Dim key As New ProtectedKey()
+        Assert.Equal(2048, key.GetRsa().KeySize)
+        key.LoadKey("")
+        Assert.Equal(2048, key.GetRsa().KeySize)
     End Sub
 
     <Fact>
@@ -110,6 +119,17 @@ Public Class CryptoTests
         Assert.Throws(Of ArgumentNullException)(Sub()
                                                      Dim key As New ProtectedKey(Nothing)
                                                  End Sub)
+    End Sub
+
+    ' OrderedDictionary
+
+    <Fact>
+    Public Sub OrderedDictionary_RemoveIgnoresAMissingKey()
+        Dim entries As New App.Collections.OrderedDictionary()
+        entries.Add("a", 1)
+        entries.Remove("b")
+        entries.Remove("a")
+        Assert.Equal(0, entries.Count)
     End Sub
 
     ' KeyBlobCodec

@@ -72,12 +72,33 @@ Public Class WatchItTests
         Assert.Equal("1", form.QuantityOfItemsDisplay.Text)
         Assert.Equal(True, table.Rows(0)("Email1"))
         Assert.Contains("<ProcessName>Ledger</ProcessName>", File.ReadAllText(form.DataConfigPath))
+        Dim unwritable As DataRow = table.NewRow()
+        table.Rows.InsertAt(unwritable, 0)
+        Run(form, "SaveConfigXml")
+        Assert.Contains("<ProcessName>Ledger</ProcessName>", File.ReadAllText(form.DataConfigPath))
+        table.Rows.Remove(unwritable)
 
         Run(form, "CancelAddEdit")
         form.NameTextBox.Text = "Ledger"
         Assert.Equal(SystemColors.Window, form.NameTextBox.BackColor)
         form.NameTextBox.Text = "Ledger 2"
         Assert.Equal(Color.LightGreen, form.NameTextBox.BackColor)
+    End Sub
+
+    <Fact>
+    Public Sub Start_WithSmtpSetStaysInTheTray()
+        Dim form As New WatchIt.WatchIt()
+        form.SMTPServerAddress = "127.0.0.1" : form.SMTPUserName = "user" : form.SMTPPassword = "pass" : form.FromEmailAddress = "watchit@example.com"
+        Try
+            form.Show()
+            Application.DoEvents()
+            Assert.False(form.Visible)
+            Assert.True(form.NotifyIcon.Visible)
+        Finally
+            form.NotifyIcon.Visible = False
+            form.Dispose()
+            File.Delete(Application.StartupPath & "\WatchItData.xml")
+        End Try
     End Sub
 
     <Fact>

@@ -81,9 +81,9 @@ Partial Friend Class Asn1Schema
             Dim text As String = m_value
             For i As Integer = 0 To text.Length - 1
                 Dim c As Char = text(i)
-                ' PrintableString (tag 19) cannot hold '@' or '_', so these force tag 30 even
-                ' though they are ASCII.
-                If c = "@"c OrElse c = "_"c OrElse AscW(c) > 127 Then
+                ' PrintableString (tag 19) holds only letters, digits and " '()+,-./:=?", so any
+                ' other character, '@' or '&' among them, forces tag 30.
+                If AscW(c) > 127 OrElse Not (Char.IsLetterOrDigit(c) OrElse " '()+,-./:=?".IndexOf(c) >= 0) Then
                     Return 30
                 End If
             Next

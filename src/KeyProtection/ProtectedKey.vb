@@ -15,9 +15,9 @@ Namespace KeyProtection
             Dim rng As New RNGCryptoServiceProvider()
             m_KeyBytes = New Byte(31) {}
             rng.GetBytes(m_KeyBytes)
-            ' This creates a fresh 1024-bit pair. If exporting it fails, m_RsaXml keeps its
+            ' This creates a fresh 2048-bit pair. If exporting it fails, m_RsaXml keeps its
             ' earlier value, which is empty for a new instance.
-            SetRsa(New RSACryptoServiceProvider(1024))
+            SetRsa(New RSACryptoServiceProvider(2048))
             Try
                 m_RsaXml = GetRsa().ToXmlString(True)
             Catch 'ignore all exceptions
@@ -135,7 +135,7 @@ Namespace KeyProtection
                     Dim rng As New RNGCryptoServiceProvider()
                     m_KeyBytes = New Byte(31) {}
                     rng.GetBytes(m_KeyBytes)
-                    SetRsa(New RSACryptoServiceProvider(1024))
+                    SetRsa(New RSACryptoServiceProvider(2048))
                     Try
                         m_RsaXml = GetRsa().ToXmlString(True)
                     Catch 'ignore all exceptions
@@ -145,7 +145,7 @@ Namespace KeyProtection
                     Dim rng2 As New RNGCryptoServiceProvider()
                     m_KeyBytes = New Byte(31) {}
                     rng2.GetBytes(m_KeyBytes)
-                    SetRsa(New RSACryptoServiceProvider(1024))
+                    SetRsa(New RSACryptoServiceProvider(2048))
                     Try
                         m_RsaXml = GetRsa().ToXmlString(True)
                     Catch 'ignore all exceptions
@@ -161,7 +161,7 @@ Namespace KeyProtection
                     m_KeyBytes = New Byte(31) {}
                     For i As Integer = 0 To 31
                         ' Each 3-digit group is one decimal byte: "007" gives 7 and "255" gives
-                        ' 255. "256" or non-digits throw, which leads to the Catch below.
+                        ' 255. "256" or non-digits throw through the Catch below to the caller.
                         m_KeyBytes(i) = Convert.ToByte(keyText.Substring(i * 3, 3))
                     Next
                     m_HexEncoded = True
@@ -177,12 +177,13 @@ Namespace KeyProtection
                 Dim rng3 As New RNGCryptoServiceProvider()
                 m_KeyBytes = New Byte(31) {}
                 rng3.GetBytes(m_KeyBytes)
-                SetRsa(New RSACryptoServiceProvider(1024))
+                SetRsa(New RSACryptoServiceProvider(2048))
                 Try
                     m_RsaXml = GetRsa().ToXmlString(True)
                 Catch 'ignore all exceptions
                 End Try
                 m_HexEncoded = False
+                Throw
             End Try
         End Sub
 

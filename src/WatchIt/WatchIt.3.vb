@@ -83,6 +83,8 @@ Partial Public Class WatchIt
         ' the tray on the settings panel so the server details can be entered.
         If IsSmtpConfigured() Then
             StartCheckingTimer()
+            ' Showing the form after Load makes it visible again, so it is hidden once shown.
+            BeginInvoke(New MethodInvoker(AddressOf Hide))
         Else
             ShowSettingsPanel()
             RestoreFromTray()
@@ -215,7 +217,7 @@ Partial Public Class WatchIt
             ' The quit confirmation title and text are only set here, so they stay unset when
             ' another language is passed in.
             LanguageQuitAskTitle = "Exit Confirmation"
-            LanguageQuitAskText = "You are about to close WatchIt, " & Chr(10) & Chr(13) & ("Stopping the service entirely, If you are sure you want to close it down, click yes below, if not click no to return WatchItPro running in the background to where it was")
+            LanguageQuitAskText = "You are about to close WatchIt, " & Chr(13) & Chr(10) & ("Stopping the service entirely, If you are sure you want to close it down, click yes below, if not click no to return WatchItPro running in the background to where it was")
 
         End If
 
@@ -235,7 +237,7 @@ Partial Public Class WatchIt
         AddEditPanel.Top = DataGridView1.Top
         SettingsPanel.Parent = DatagridPanel
         SettingsPanel.Visible = False
-        AddEditPanel.Height = DataGridView1.Height
+        SettingsPanel.Height = DataGridView1.Height
         SettingsPanel.Width = DataGridView1.Width
         SettingsPanel.Left = DataGridView1.Left
         SettingsPanel.Top = DataGridView1.Top

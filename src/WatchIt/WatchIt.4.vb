@@ -55,7 +55,8 @@ Partial Public Class WatchIt
 	End Sub
 	Private Sub HandleDragEnterFileCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
 		' Only the first entry of the file list decides the drag effect, and a folder path gets
-		' None because File.Exists is False for directories.
+		' None because File.Exists is False for directories. Data with no file list gets None.
+		If Not e.Data.GetDataPresent(DataFormats.FileDrop) Then e.Effect = DragDropEffects.None : Exit Sub
 		Dim DroppedPath As String = CType(e.Data.GetData(DataFormats.FileDrop), System.Array).GetValue(0).ToString
 		Dim inputFile As New IO.FileInfo(DroppedPath)
 		Dim ButReally As Boolean = IO.File.Exists(DroppedPath)
@@ -78,11 +79,12 @@ Partial Public Class WatchIt
 				Dim FileToAdd As New StreamReader(FilePath)
 				Dim ArrayCount As Integer = 0
 				' Lines are stored in file order: server, port, user name, password, sender
-				' address. A sixth line is read but not used.
-				Do While FileToAdd.Peek <> -1
+				' address. A sixth line is read but not used, and lines after it are not read.
+				Do While FileToAdd.Peek <> -1 AndAlso ArrayCount < ToImport.Length
 					ToImport(ArrayCount) = FileToAdd.ReadLine
 					ArrayCount = ArrayCount + 1
 				Loop
+				FileToAdd.Close()
 			End If
 			' Slots for lines the file does not have stay Nothing, and assigning Nothing to Text
 			' leaves that box empty.

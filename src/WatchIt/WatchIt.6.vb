@@ -78,11 +78,11 @@ Partial Public Class WatchIt
             Next
 
         Catch ex As Exception
-
+            Exit Sub
         End Try
 
         Try
-            Make_File_Visible(DataConfigPath & "\WatchItData.xml")
+            Make_File_Visible(DataConfigPath)
         Catch ex As Exception
 
         End Try
@@ -199,6 +199,9 @@ Partial Public Class WatchIt
                 If File.Exists(AttachmentFile) Then MailMessage.Attachments.Add(New Mail.Attachment(AttachmentFile))
             End If
             oSmtpClient.Send(MailMessage)
+            ' Closes the attached file, which Mono's MailMessage.Dispose leaves open.
+            MailMessage.Attachments.Dispose()
+            oSmtpClient.Dispose()
 
             SuccessfulSent = True
 
@@ -249,6 +252,7 @@ Partial Public Class WatchIt
         Try
             ThisXMLDocument.Save(ThisSaveLocation)
         Catch ex As Exception
+            Exit Sub
         End Try
 
         'deletes the backup

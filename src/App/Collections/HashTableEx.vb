@@ -139,6 +139,7 @@ Friend NotInheritable Class OrderedDictionary
     End Sub
 
     Public Sub Remove(ByVal key As Object) Implements IDictionary.Remove
+        If Not hash.Contains(key) Then Return
         hash.Remove(key)
         entries.RemoveAt(IndexOfKey(key))
     End Sub

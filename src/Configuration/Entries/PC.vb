@@ -195,7 +195,7 @@ Partial Friend Class SettingEntryCollection
     End Property
 
     Public Sub Add(entry As SettingEntry)
-        If items.Contains(entry) Then Throw New ArgumentException(Messages.StringDecoder.GetString(24616))
+        If items.Contains(entry.GetName) Then Throw New ArgumentException(Messages.StringDecoder.GetString(24616))
         ' Entries are keyed by their name as it stands when added.
         items.Add(entry.GetName, entry)
     End Sub
