@@ -1,10 +1,10 @@
 Namespace Results
 Friend Class ResultInfo
     Private _kind As EntryKind
-    Private _description As String = ""
-    Private _key As String = ""
+    Private _name As String = ""
+    Private _value As String = ""
     ''' <summary>
-    ''' Source starts as Nothing, unlike the empty-string defaults of key and description.
+    ''' Source starts as Nothing, unlike the empty-string defaults of name and value.
     ''' </summary>
     Private _source As String = Nothing
 
@@ -17,21 +17,21 @@ Friend Class ResultInfo
         End Set
     End Property
 
-    Public Property Key As String
+    Public Property Value As String
         Get
-            Return _key
+            Return _value
         End Get
         Set(ByVal value As String)
-            _key = value
+            _value = value
         End Set
     End Property
 
     ''' <summary>
-    ''' There is no setter, so only the constructor sets the description.
+    ''' There is no setter, so only the constructor sets the name.
     ''' </summary>
-    Public ReadOnly Property Description As String
+    Public ReadOnly Property Name As String
         Get
-            Return _description
+            Return _name
         End Get
     End Property
 
@@ -48,12 +48,12 @@ Friend Class ResultInfo
     ''' Protected Friend limits construction to this assembly and derived types. Arguments are
     ''' stored as given, without null checks.
     ''' </summary>
-    Protected Friend Sub New(ByVal description As String,
-                             ByVal key As String,
+    Protected Friend Sub New(ByVal name As String,
+                             ByVal value As String,
                              ByVal kind As EntryKind,
                              ByVal source As String)
-        _description = description
-        _key = key
+        _name = name
+        _value = value
         _kind = kind
         _source = source
     End Sub

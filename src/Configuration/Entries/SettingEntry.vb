@@ -53,15 +53,15 @@ Partial Friend NotInheritable Class SettingEntry
     End Property
 
     ''' <summary>
-    ''' Returns the record's Key field, which SetEntry and AddEntry fill with the value. Returns
-    ''' Nothing when the name is absent.
+    ''' Returns the record's Value, which SetEntry and AddEntry fill. Returns Nothing when the name
+    ''' is absent.
     ''' </summary>
     Public Function GetValue(name As String) As String
         Dim result As String = Nothing
         Dim item As ResultInfo = Nothing
         If HasEntry(name) Then
             item = CType(entries(name), ResultInfo)
-            result = item.Key
+            result = item.Value
         End If
         Return result
     End Function
@@ -78,7 +78,7 @@ Partial Friend NotInheritable Class SettingEntry
             item = CType(entries.ValueAt(i), ResultInfo)
             ' Numbered records are left out, so the array can be shorter than GetCount.
             If item.Kind = EntryKind.Named Then
-                items.Add(item.Description)
+                items.Add(item.Name)
             End If
             i += 1
         Loop
@@ -104,7 +104,7 @@ Partial Friend NotInheritable Class SettingEntry
             entries.Add(name, item)
         Else
             item = CType(entries(name), ResultInfo)
-            item.Key = value
+            item.Value = value
             item.Source = source
         End If
     End Sub
@@ -120,7 +120,7 @@ Partial Friend NotInheritable Class SettingEntry
             entries.Add(name, item)
         Else
             item = CType(entries(name), ResultInfo)
-            item.Key = value
+            item.Value = value
             item.Source = defaultValue
         End If
     End Sub
@@ -200,7 +200,7 @@ Partial Friend Class SettingEntryCollection
         items.Add(entry.GetName, entry)
     End Sub
 
-    Public Sub Remove3(name As String)
+    Public Sub Remove(name As String)
         items.Remove(name)
     End Sub
 
