@@ -7,12 +7,12 @@ Partial Public Class WatchIt
     REM Preferences
 
     REM Regular Report Option
-    Private Const TBL_Money_Loss_Process_Status As String = "HistoryData"
-    Private Const Col_Type As String = "name"
-    Private Const Col_End_DateTime As String = "FirstCheckDateTime"
-    Private Const Col_Note As String = "path"
-    Private Const Col_SMS_Text As String = "EmailAlertPeriod"
-    Private Const Config_Regular_Report_To_Email As String = "WatchIt Regular Report"
+    Private Const TBL_Items As String = "HistoryData"
+    Private Const Col_Name As String = "name"
+    Private Const Col_FirstCheckDateTime As String = "FirstCheckDateTime"
+    Private Const Col_Path As String = "path"
+    Private Const Col_EmailAlertPeriod As String = "EmailAlertPeriod"
+    Private Const Regular_Report_Subject As String = "WatchIt Regular Report"
 
     REM Language
 
@@ -22,7 +22,7 @@ Partial Public Class WatchIt
     ''' Sends only when rows exist, SMTP is configured and a report is due, checked in that order.
     ''' </summary>
     Private Sub SendActivityReport()
-        Dim ii, EachCall As Integer
+        Dim ii As Integer
         Dim MailText As String
 
         If HasDataRows() = True Then
@@ -30,24 +30,22 @@ Partial Public Class WatchIt
                 If IsRegularReportDue() = True Then
                     MailText = "Money Loss Process Performed" & System.Environment.NewLine
 
-                    EachCall = 1
-
                     ' The counter runs from 1 to Count, so each row is read at index ii - 1.
-                    For ii = EachCall To DataSet.Tables(TBL_Money_Loss_Process_Status).Rows.Count
+                    For ii = 1 To DataSet.Tables(TBL_Items).Rows.Count
 
-                        MailText = MailText & System.Environment.NewLine & DataSet.Tables(TBL_Money_Loss_Process_Status).Rows(ii - 1).Item(Col_Type)
+                        MailText = MailText & System.Environment.NewLine & DataSet.Tables(TBL_Items).Rows(ii - 1).Item(Col_Name)
 
                         MailText = MailText & System.Environment.NewLine & "Remain for:   "
-                        ' DateDiff by Day counts midnights crossed since the end time: 23:00
-                        ' yesterday to 01:00 today gives 1. An end time later than now gives a
-                        ' negative count. An item whose file no pass has found yet has a null end
-                        ' time and gets no count.
-                        If DataSet.Tables(TBL_Money_Loss_Process_Status).Rows(ii - 1).Item(Col_End_DateTime).ToString <> "" Then MailText = MailText & DateDiff(DateInterval.Day, DataSet.Tables(TBL_Money_Loss_Process_Status).Rows(ii - 1).Item(Col_End_DateTime), Date.Now)
+                        ' DateDiff by Day counts midnights crossed since the first check time:
+                        ' 23:00 yesterday to 01:00 today gives 1. A time later than now gives a
+                        ' negative count. An item whose file no pass has found yet has a null
+                        ' first check time and gets no count.
+                        If DataSet.Tables(TBL_Items).Rows(ii - 1).Item(Col_FirstCheckDateTime).ToString <> "" Then MailText = MailText & DateDiff(DateInterval.Day, DataSet.Tables(TBL_Items).Rows(ii - 1).Item(Col_FirstCheckDateTime), Date.Now)
                         MailText = MailText & "   Days" & vbNewLine & vbNewLine & "Config:   "
 
-                        ' ToString turns a DBNull note into an empty string.
-                        MailText = MailText & DataSet.Tables(TBL_Money_Loss_Process_Status).Rows(ii - 1).Item(Col_Note).ToString & vbNewLine & vbNewLine
-                        MailText = MailText & System.Environment.NewLine & "SMS Text:   " & DataSet.Tables(TBL_Money_Loss_Process_Status).Rows(ii - 1).Item(Col_SMS_Text) & "  " & "---------------------------------------------" & vbNewLine
+                        ' ToString turns a DBNull path into an empty string.
+                        MailText = MailText & DataSet.Tables(TBL_Items).Rows(ii - 1).Item(Col_Path).ToString & vbNewLine & vbNewLine
+                        MailText = MailText & System.Environment.NewLine & "SMS Text:   " & DataSet.Tables(TBL_Items).Rows(ii - 1).Item(Col_EmailAlertPeriod) & "  " & "---------------------------------------------" & vbNewLine
 
                         MailText = MailText & System.Environment.NewLine
 
@@ -58,7 +56,7 @@ Partial Public Class WatchIt
                     BuildRecipientLists()
 
                     ' The last-sent time changes only when the send returns True.
-                    If Send_Email_Simple(Config_Regular_Report_To_Email, MailText, "") = True Then
+                    If Send_Email_Simple(Regular_Report_Subject, MailText, "") = True Then
                         RegularReportLastSent = Date.Now
                     End If
 
