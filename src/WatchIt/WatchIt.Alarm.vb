@@ -34,8 +34,6 @@ Partial Public Class WatchIt
 
                 ' If date is never checked and file was added to monitoring - It push date to 1970
 
-                Dim Time_Passed_Since_Last_Process As String
-                Time_Passed_Since_Last_Process = ""
                 Dim Time_Passed_Since_Last_Change As Long
                 ' Each label is compared with "=" as plain text, so it must match the stored value
                 ' exactly as written here. The labels are tried in order, and the first one that
@@ -151,8 +149,6 @@ Partial Public Class WatchIt
                 Alarm_Is_Triggered = DataSet.Tables("HistoryData").Rows(RowNumber).Item("FirstCheckDateTime").ToString <> ""
                 If Alarm_Is_Triggered = True Then
 
-                    Dim Time_Passed_Since_Last_Process As String
-                    Time_Passed_Since_Last_Process = ""
 
                     ' The chain of labels and thresholds repeats the DBNull branch above. A change
                     ' to one period must be made in both places, or the two kinds of row will

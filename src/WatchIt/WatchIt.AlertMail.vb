@@ -12,7 +12,6 @@ Partial Public Class WatchIt
         BuildRecipientLists()
         Dim isItEmailed As Boolean = False
         Dim DaysPlural As Boolean
-        Dim fiErrorFileInfo As System.IO.FileInfo
         Dim LongWeeks As Boolean
         Dim ExtraTillShort As Boolean
         Dim WeekCounter As Integer
@@ -30,7 +29,6 @@ Partial Public Class WatchIt
                 attachment = DataSet.Tables("HistoryData").Rows(RowNumber).Item("SendContentFile").ToString
             End If
         End If
-        fiErrorFileInfo = New System.IO.FileInfo(DataSet.Tables("HistoryData").Rows(RowNumber).Item("path"))
         LongWeeks = False
         ExtraTillShort = False
         DaysPlural = False
@@ -74,7 +72,7 @@ Partial Public Class WatchIt
         Dim body As String = TimeDiffTotalString + ". " + vbNewLine + "" + vbNewLine + vbNewLine + "The following files have not been updated recently:" + vbNewLine + vbNewLine
 
         ' Each ticked recipient gets a separate message. EmailTo is reset to that one address
-        ' before every send. LastEmailed is updated if any single send succeeds.
+        ' before every send. LastEmailDateTime is updated if any single send succeeds.
         If DataSet.Tables("HistoryData").Rows(RowNumber).Item("Email1") = True Then
             EmailTo(0) = ToEmail1Address
             EmailTo(1) = ""
@@ -138,7 +136,7 @@ Partial Public Class WatchIt
             body += vbNewLine + vbNewLine + "The following files to be updated have not been updated recently:" + vbNewLine + vbNewLine + ""
 
 
-            ' FileToBeTouched_Emailed becomes True if any one of these sends succeeds.
+            ' is_absent_flag becomes True if any one of these sends succeeds.
             If DataSet.Tables("HistoryData").Rows(RowNumber).Item("Email1") = True Then
                 EmailTo(0) = ToEmail1Address
                 EmailTo(1) = ""

@@ -26,9 +26,9 @@ Partial Public Class WatchIt
                 ' row.
                 Try
 
-                    ' Rows with an empty file_folders value are skipped.
+                    ' Rows with an empty path are skipped.
                     If DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("path") <> "" Then
-                        ' A False monitor_status checks a file, and False is passed to
+                        ' A False IsFolder checks a file, and False is passed to
                         ' Get_FileFolder_Modified_Date. The Else branch checks a folder and passes
                         ' True.
                         If DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("IsFolder") = False Then
@@ -36,7 +36,7 @@ Partial Public Class WatchIt
                                 DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("is_absent_flag") = False
                                 Try
                                     ' A stored date that is null or cannot be converted throws
-                                    ' here and the error is swallowed, so current_date is kept.
+                                    ' here and the error is swallowed, so LastEmailDateTime is kept.
                                     ' Otherwise a positive difference clears it; a stored 10:00
                                     ' against a file time of 10:05 gives 5.
                                     If DateDiff(DateInterval.Minute, DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("FirstCheckDateTime"), Get_FileFolder_Modified_Date(DataSet.Tables("HistoryData").Rows(proc_file - 1).Item("path"), False)) > 0 Then
