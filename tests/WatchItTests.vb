@@ -42,7 +42,7 @@ Public Class WatchItTests
 
     ''' <summary>What the Add button and a filled-in panel do.</summary>
     Private Sub AddItem(ByVal form As WatchIt.WatchIt, ByVal name As String, ByVal itemPath As String, ByVal alertPeriod As String, Optional ByVal contentFile As String = "")
-        Run(form, "CancelAddEdit")
+        Run(form, "BeginAddItem")
         form.NameTextBox.Text = name
         form.FilePathTextBox.Text = itemPath
         form.AlertPeriodComboBox.SelectedItem = alertPeriod
@@ -78,7 +78,7 @@ Public Class WatchItTests
         Assert.Contains("<ProcessName>Ledger</ProcessName>", File.ReadAllText(form.DataConfigPath))
         table.Rows.Remove(unwritable)
 
-        Run(form, "CancelAddEdit")
+        Run(form, "BeginAddItem")
         form.NameTextBox.Text = "Ledger"
         Assert.Equal(SystemColors.Window, form.NameTextBox.BackColor)
         form.NameTextBox.Text = "Ledger 2"
@@ -108,7 +108,7 @@ Public Class WatchItTests
         AddItem(form, "Second", WatchedFile("second.txt", 0), "Weekly Check")
         Run(form, "BindItemsGrid")
         form.DataGridView1.CurrentCell = form.DataGridView1.Rows(1).Cells(1)
-        Run(form, "OnAddButtonClick", Nothing, EventArgs.Empty)
+        Run(form, "OnEditButtonClick", Nothing, EventArgs.Empty)
         Assert.Equal("Second", form.NameTextBox.Text)
         Assert.Equal("Weekly Check", form.AlertPeriodComboBox.SelectedItem)
         form.NameTextBox.Text = "Renamed"

@@ -29,23 +29,18 @@ Partial Public Class WatchIt
 			' A VB string comparison treats Nothing as "", so this is False for both an empty and
 			' an unset path.
 			If FilePassingToAdd > "" Then
-				CancelAddEdit()
+				BeginAddItem()
 			End If
 		End If
 	End Sub
-	Private Sub HandleDragEnterCopy(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
-		e.Effect = DragDropEffects.Copy
-	End Sub
 	Private Sub HandleFileDropForLoad(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
-		Dim FilesReceived As String
 		Dim FileNamesII As String()
 		If e.Data.GetDataPresent(DataFormats.FileDrop) Then
 			FileNamesII = CType(e.Data.GetData(DataFormats.FileDrop), String())
 			' Takes the first dropped path with no existence check here; LoadSettingsFromFile does
 			' that check itself.
 			For Each FilePassed As String In FileNamesII
-				FilesReceived = FilePassed
-				FilePassingToAdd = FilesReceived
+				FilePassingToAdd = FilePassed
 				Exit For
 			Next
 		End If
@@ -58,9 +53,7 @@ Partial Public Class WatchIt
 		' None because File.Exists is False for directories. Data with no file list gets None.
 		If Not e.Data.GetDataPresent(DataFormats.FileDrop) Then e.Effect = DragDropEffects.None : Exit Sub
 		Dim DroppedPath As String = CType(e.Data.GetData(DataFormats.FileDrop), System.Array).GetValue(0).ToString
-		Dim inputFile As New IO.FileInfo(DroppedPath)
-		Dim ButReally As Boolean = IO.File.Exists(DroppedPath)
-		If ButReally = True Then
+		If IO.File.Exists(DroppedPath) Then
 			e.Effect = DragDropEffects.Copy
 		Else
 			e.Effect = DragDropEffects.None
@@ -103,50 +96,50 @@ Partial Public Class WatchIt
 		' a rename here must be made there too.
 		Dim ItemsTable As New DataTable("HistoryData")
 		' An Image-typed column makes the bound grid generate an image column for it.
-		Dim ApplicationColumn As New DataColumn("icon", GetType(System.Drawing.Bitmap))
-		ItemsTable.Columns.Add(ApplicationColumn)
-		Dim AppColumn As DataColumn = New DataColumn("name")
-		AppColumn.DataType = System.Type.GetType("System.String")
-		ItemsTable.Columns.Add(AppColumn)
-		Dim FileNameColumn As DataColumn = New DataColumn("path")
-		FileNameColumn.DataType = System.Type.GetType("System.String")
-		ItemsTable.Columns.Add(FileNameColumn)
-		Dim DescriptionColumn As New DataColumn("FirstCheckDateTime")
-		DescriptionColumn.DataType = System.Type.GetType("System.DateTime")
-		ItemsTable.Columns.Add(DescriptionColumn)
-		Dim ClassNameColumn As New DataColumn("LastEmailDateTime")
-		ClassNameColumn.DataType = System.Type.GetType("System.DateTime")
-		ItemsTable.Columns.Add(ClassNameColumn)
-		Dim WindowTextColumn As New DataColumn("SendContentBit")
-		WindowTextColumn.DataType = System.Type.GetType("System.Boolean")
-		ItemsTable.Columns.Add(WindowTextColumn)
-		Dim LaunchVisible As DataColumn = New DataColumn("SendContentFile")
-		LaunchVisible.DataType = System.Type.GetType("System.String")
-		ItemsTable.Columns.Add(LaunchVisible)
-		Dim ExitVisible As DataColumn = New DataColumn("EmailAlertPeriod")
-		ExitVisible.DataType = System.Type.GetType("System.String")
-		ItemsTable.Columns.Add(ExitVisible)
-		Dim DailyCount As DataColumn = New DataColumn("EmailUntilAbsense")
-		DailyCount.DataType = System.Type.GetType("System.Boolean")
-		ItemsTable.Columns.Add(DailyCount)
-		Dim LastTimeFound As DataColumn = New DataColumn("CheckPeriod")
-		LastTimeFound.DataType = System.Type.GetType("System.String")
-		ItemsTable.Columns.Add(LastTimeFound)
-		Dim AlreadyLaunched As DataColumn = New DataColumn("IsFolder")
-		AlreadyLaunched.DataType = System.Type.GetType("System.Boolean")
-		ItemsTable.Columns.Add(AlreadyLaunched)
-		Dim ActualLaunchTime As DataColumn = New DataColumn("Email1")
-		ActualLaunchTime.DataType = System.Type.GetType("System.Boolean")
-		ItemsTable.Columns.Add(ActualLaunchTime)
-		Dim ActualKillTime As DataColumn = New DataColumn("Email2")
-		ActualKillTime.DataType = System.Type.GetType("System.Boolean")
-		ItemsTable.Columns.Add(ActualKillTime)
-		Dim DailyKillCount As DataColumn = New DataColumn("Email3")
-		DailyKillCount.DataType = System.Type.GetType("System.Boolean")
-		ItemsTable.Columns.Add(DailyKillCount)
-		Dim DailyLaunchCount As DataColumn = New DataColumn("is_absent_flag")
-		DailyLaunchCount.DataType = System.Type.GetType("System.Boolean")
-		ItemsTable.Columns.Add(DailyLaunchCount)
+		Dim IconColumn As New DataColumn("icon", GetType(System.Drawing.Bitmap))
+		ItemsTable.Columns.Add(IconColumn)
+		Dim NameColumn As DataColumn = New DataColumn("name")
+		NameColumn.DataType = System.Type.GetType("System.String")
+		ItemsTable.Columns.Add(NameColumn)
+		Dim PathColumn As DataColumn = New DataColumn("path")
+		PathColumn.DataType = System.Type.GetType("System.String")
+		ItemsTable.Columns.Add(PathColumn)
+		Dim FirstCheckDateTimeColumn As New DataColumn("FirstCheckDateTime")
+		FirstCheckDateTimeColumn.DataType = System.Type.GetType("System.DateTime")
+		ItemsTable.Columns.Add(FirstCheckDateTimeColumn)
+		Dim LastEmailDateTimeColumn As New DataColumn("LastEmailDateTime")
+		LastEmailDateTimeColumn.DataType = System.Type.GetType("System.DateTime")
+		ItemsTable.Columns.Add(LastEmailDateTimeColumn)
+		Dim SendContentBitColumn As New DataColumn("SendContentBit")
+		SendContentBitColumn.DataType = System.Type.GetType("System.Boolean")
+		ItemsTable.Columns.Add(SendContentBitColumn)
+		Dim SendContentFileColumn As DataColumn = New DataColumn("SendContentFile")
+		SendContentFileColumn.DataType = System.Type.GetType("System.String")
+		ItemsTable.Columns.Add(SendContentFileColumn)
+		Dim EmailAlertPeriodColumn As DataColumn = New DataColumn("EmailAlertPeriod")
+		EmailAlertPeriodColumn.DataType = System.Type.GetType("System.String")
+		ItemsTable.Columns.Add(EmailAlertPeriodColumn)
+		Dim EmailUntilAbsenseColumn As DataColumn = New DataColumn("EmailUntilAbsense")
+		EmailUntilAbsenseColumn.DataType = System.Type.GetType("System.Boolean")
+		ItemsTable.Columns.Add(EmailUntilAbsenseColumn)
+		Dim CheckPeriodColumn As DataColumn = New DataColumn("CheckPeriod")
+		CheckPeriodColumn.DataType = System.Type.GetType("System.String")
+		ItemsTable.Columns.Add(CheckPeriodColumn)
+		Dim IsFolderColumn As DataColumn = New DataColumn("IsFolder")
+		IsFolderColumn.DataType = System.Type.GetType("System.Boolean")
+		ItemsTable.Columns.Add(IsFolderColumn)
+		Dim Email1Column As DataColumn = New DataColumn("Email1")
+		Email1Column.DataType = System.Type.GetType("System.Boolean")
+		ItemsTable.Columns.Add(Email1Column)
+		Dim Email2Column As DataColumn = New DataColumn("Email2")
+		Email2Column.DataType = System.Type.GetType("System.Boolean")
+		ItemsTable.Columns.Add(Email2Column)
+		Dim Email3Column As DataColumn = New DataColumn("Email3")
+		Email3Column.DataType = System.Type.GetType("System.Boolean")
+		ItemsTable.Columns.Add(Email3Column)
+		Dim AbsentFlagColumn As DataColumn = New DataColumn("is_absent_flag")
+		AbsentFlagColumn.DataType = System.Type.GetType("System.Boolean")
+		ItemsTable.Columns.Add(AbsentFlagColumn)
 		DataSet.Tables.Add(ItemsTable)
 	End Sub
 	Private Sub BindItemsGrid()
@@ -192,10 +185,10 @@ Partial Public Class WatchIt
 	''' Header clicks drop the current cell and hide the Edit button, so no edit starts from a stale
 	''' selection.
 	''' </summary>
-	Private Sub HandleGridCellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView1.ColumnHeaderMouseClick
+	Private Sub OnGridColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView1.ColumnHeaderMouseClick
 		ClearGridSelection()
 	End Sub
-	Private Sub HandleGridCellSelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
+	Private Sub OnGridCellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
 		' Clicks made before loading ends do not show the Edit button.
 		If DoneLoading = True Then
 			EditButton.Visible = True

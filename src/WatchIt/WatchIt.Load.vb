@@ -295,7 +295,7 @@ Partial Public Class WatchIt
         ' The add button accepts files dropped onto it and uses separate handlers for enter and
         ' over.
         AddHandler AddButton.DragDrop, AddressOf HandleFileDropAndAdd
-        AddHandler AddButton.DragOver, AddressOf HandleDragEnterCopy
+        AddHandler AddButton.DragOver, AddressOf HandleDragOverCopy
         AddHandler AddButton.DragEnter, AddressOf AcceptFileDragEnter
         MailSettingPictureBox.AllowDrop = True
         ServerSettingsPictureBox.AllowDrop = True
@@ -322,7 +322,6 @@ Partial Public Class WatchIt
         End If
         ' The file drop data is an array of paths, and only element 0 is taken.
         Dim files As String = DirectCast(e.Data.GetData(DataFormats.FileDrop), Array).GetValue(0).ToString()
-        Dim fileInf As New FileInfo(files)
         If File.Exists(files) Then
             e.Effect = DragDropEffects.Copy
         Else

@@ -92,39 +92,39 @@ Partial Public Class WatchIt
         UpdateSettingsControls()
     End Sub
 
-    Private Sub OnRecipientOptionChanged1(sender As Object, e As EventArgs) Handles RegularReportTo1.CheckedChanged
+    Private Sub OnRegularReportTo1Changed(sender As Object, e As EventArgs) Handles RegularReportTo1.CheckedChanged
         UpdateSettingsControls()
     End Sub
 
-    Private Sub OnRecipientOptionChanged2(sender As Object, e As EventArgs) Handles RegularReportTo2.CheckedChanged
+    Private Sub OnRegularReportTo2Changed(sender As Object, e As EventArgs) Handles RegularReportTo2.CheckedChanged
         UpdateSettingsControls()
     End Sub
 
-    Private Sub OnRecipientOptionChanged3(sender As Object, e As EventArgs) Handles RegularReportTo3.CheckedChanged
+    Private Sub OnRegularReportTo3Changed(sender As Object, e As EventArgs) Handles RegularReportTo3.CheckedChanged
         UpdateSettingsControls()
     End Sub
 
-    Private Sub OnRecipientOptionChanged4(sender As Object, e As EventArgs) Handles RegularReportCC1.CheckedChanged
+    Private Sub OnRegularReportCC1Changed(sender As Object, e As EventArgs) Handles RegularReportCC1.CheckedChanged
         UpdateSettingsControls()
     End Sub
 
-    Private Sub OnRecipientOptionChanged5(sender As Object, e As EventArgs) Handles RegularReportBCC1.CheckedChanged
+    Private Sub OnRegularReportBCC1Changed(sender As Object, e As EventArgs) Handles RegularReportBCC1.CheckedChanged
         UpdateSettingsControls()
     End Sub
 
-    Private Sub OnRecipientOptionChanged6(sender As Object, e As EventArgs) Handles RegularReportCC2.CheckedChanged
+    Private Sub OnRegularReportCC2Changed(sender As Object, e As EventArgs) Handles RegularReportCC2.CheckedChanged
         UpdateSettingsControls()
     End Sub
 
-    Private Sub OnRecipientOptionChanged7(sender As Object, e As EventArgs) Handles RegularReportBCC2.CheckedChanged
+    Private Sub OnRegularReportBCC2Changed(sender As Object, e As EventArgs) Handles RegularReportBCC2.CheckedChanged
         UpdateSettingsControls()
     End Sub
 
-    Private Sub OnRecipientOptionChanged8(sender As Object, e As EventArgs) Handles RegularReportCC3.CheckedChanged
+    Private Sub OnRegularReportCC3Changed(sender As Object, e As EventArgs) Handles RegularReportCC3.CheckedChanged
         UpdateSettingsControls()
     End Sub
 
-    Private Sub OnRecipientOptionChanged9(sender As Object, e As EventArgs) Handles RegularReportBCC3.CheckedChanged
+    Private Sub OnRegularReportBCC3Changed(sender As Object, e As EventArgs) Handles RegularReportBCC3.CheckedChanged
         UpdateSettingsControls()
     End Sub
 
@@ -207,7 +207,7 @@ Partial Public Class WatchIt
         ' The lists are rebuilt from the current check boxes before the test is sent.
         BuildRecipientLists()
 
-        If Send_Email_Simple("Watch IT Server Test", "This is a test from welsavex watching tool :)" & Environment.NewLine & "If you get this, then your settings are correct.", "") = True Then
+        If Send_Email_Simple("Watch IT Server Test", SMTPTestBody, "") = True Then
             SMTPTestButton.BackColor = Color.PaleGreen
         Else
             SMTPTestButton.BackColor = Color.PaleVioletRed
@@ -252,7 +252,7 @@ Partial Public Class WatchIt
     ''' While DoneLoading is False, a selection neither changes the interval nor saves the config,
     ''' but the box is still hidden.
     ''' </summary>
-    Private Sub OnFrequencyComboBoxLeave(sender As Object, e As EventArgs) Handles FrequencyComboBox.SelectedIndexChanged
+    Private Sub OnFrequencyComboBoxChanged(sender As Object, e As EventArgs) Handles FrequencyComboBox.SelectedIndexChanged
         If DoneLoading = True Then
             ' An unrecognised item leaves FrequencyMinutes unchanged.
             If FrequencyComboBox.SelectedItem = "1 Min" Then
@@ -277,7 +277,7 @@ Partial Public Class WatchIt
     End Sub
 
     ''' <summary>
-    ''' Setting SelectedItem here raises OnFrequencyComboBoxLeave. Once DoneLoading is True, that
+    ''' Setting SelectedItem here raises OnFrequencyComboBoxChanged. Once DoneLoading is True, that
     ''' handler also saves the config and hides the box.
     ''' </summary>
     Private Sub SyncFrequencyComboBoxToMinutes()
@@ -298,11 +298,11 @@ Partial Public Class WatchIt
         CheckingTimer.Interval = FrequencyMinutes * 60000
     End Sub
 
-    Private Sub OnCancelButtonClick(sender As Object, e As EventArgs) Handles AddButton.Click
+    Private Sub OnAddButtonClick(sender As Object, e As EventArgs) Handles AddButton.Click
         ' Opens the item panel in add mode, with the fields cleared.
-        CancelAddEdit()
+        BeginAddItem()
     End Sub
-    Private Sub CancelAddEdit()
+    Private Sub BeginAddItem()
         SettingsPanel.Visible = False
         SettingsButton.Visible = False
         AddButton.Visible = False
@@ -311,7 +311,7 @@ Partial Public Class WatchIt
         PopulateAddEditPanel()
     End Sub
 
-    Private Sub OnAddButtonClick(sender As Object, e As EventArgs) Handles EditButton.Click
+    Private Sub OnEditButtonClick(sender As Object, e As EventArgs) Handles EditButton.Click
 
         AddButton.Visible = False
         EditButton.Visible = False
@@ -449,15 +449,15 @@ Partial Public Class WatchIt
         QuantityOfItemsDisplay.Select()
     End Sub
 
-    Private Sub OnItemFieldChanged1(sender As Object, e As EventArgs) Handles NameTextBox.TextChanged
+    Private Sub OnNameTextChanged(sender As Object, e As EventArgs) Handles NameTextBox.TextChanged
         Check_Edit_New_Item_Complete_For_Save()
     End Sub
 
-    Private Sub OnItemFieldChanged2(sender As Object, e As EventArgs) Handles FilePathTextBox.TextChanged
+    Private Sub OnFilePathTextChanged(sender As Object, e As EventArgs) Handles FilePathTextBox.TextChanged
         Check_Edit_New_Item_Complete_For_Save()
     End Sub
 
-    Private Sub OnItemFieldChanged3(sender As Object, e As EventArgs) Handles SendContentTextBox.TextChanged
+    Private Sub OnSendContentTextChanged(sender As Object, e As EventArgs) Handles SendContentTextBox.TextChanged
         Check_Edit_New_Item_Complete_For_Save()
     End Sub
 End Class
