@@ -2,6 +2,7 @@ Imports System.IO
 Imports App.Cryptography
 Imports Asn1Encoding
 Imports KeyProtection
+Imports Mono.Security
 Imports Xunit
 
 Public Class CryptoTests
@@ -13,21 +14,21 @@ Public Class CryptoTests
     ' DER
 
     <Fact>
-    Public Sub DerElement_ParsesAndEncodesNestedLongForm()
+    Public Sub Asn1_ParsesAndEncodesNestedLongForm()
         Dim long200 As Byte() = Enumerable.Repeat(CByte(7), 200).ToArray()
-        Dim inner As New DerElement(CByte(4), long200)
-        Dim root As New DerElement(CByte(48))
-        root.Add(New DerElement(CByte(2), New Byte() {5}))
+        Dim inner As New ASN1(CByte(4), long200)
+        Dim root As New ASN1(CByte(48))
+        root.Add(New ASN1(CByte(2), New Byte() {5}))
         root.Add(inner)
-        Dim encoded As Byte() = root.Encode()
+        Dim encoded As Byte() = root.GetBytes()
         Assert.Equal("30-81-CE-02-01-05-04-81-C8", Hex(encoded.Take(9).ToArray()))
 
-        Dim parsed As New DerElement(encoded)
-        Assert.Equal(CByte(48), parsed.GetTag())
-        Assert.Equal(2, parsed.GetChildCount())
-        Assert.Equal(5, AsnConvert.ToInt32(parsed.GetChild(0)))
-        Assert.Equal(long200, parsed.GetChild(1).GetData())
-        Assert.Equal(encoded, parsed.Encode())
+        Dim parsed As New ASN1(encoded)
+        Assert.Equal(CByte(48), parsed.Tag)
+        Assert.Equal(2, parsed.Count)
+        Assert.Equal(5, ASN1Convert.ToInt32(parsed(0)))
+        Assert.Equal(long200, parsed(1).Value)
+        Assert.Equal(encoded, parsed.GetBytes())
     End Sub
 
     ' Asn1Schema
@@ -136,23 +137,23 @@ Public Class CryptoTests
 
     ' A PFX without MAC whose one plain content holds one bag of type 1.2.3.
     Private Shared Function OneBagPfx() As Byte()
-        Dim bag As New DerElement(CByte(48))
-        bag.Add(AsnConvert.FromOid("1.2.3"))
-        bag.Add(New DerElement(CByte(160))).Add(New DerElement(CByte(4), New Byte() {1, 2}))
-        Dim bags As New DerElement(CByte(48))
+        Dim bag As New ASN1(CByte(48))
+        bag.Add(ASN1Convert.FromOid("1.2.3"))
+        bag.Add(New ASN1(CByte(160))).Add(New ASN1(CByte(4), New Byte() {1, 2}))
+        Dim bags As New ASN1(CByte(48))
         bags.Add(bag)
         Dim safe As New AsnWriter()
         safe.ContentType = Mono.Security.PKCS7.Oid.data
-        safe.GetElements().Add(New DerElement(CByte(4), bags.Encode()))
-        Dim safes As New DerElement(CByte(48))
+        safe.GetElements().Add(New ASN1(CByte(4), bags.GetBytes()))
+        Dim safes As New ASN1(CByte(48))
         safes.Add(KeyBlobCodec.GetAsn(safe))
         Dim authSafe As New AsnWriter()
         authSafe.ContentType = Mono.Security.PKCS7.Oid.data
-        authSafe.GetElements().Add(New DerElement(CByte(4), safes.Encode()))
-        Dim pfx As New DerElement(CByte(48))
-        pfx.Add(New DerElement(CByte(2), New Byte() {3}))
+        authSafe.GetElements().Add(New ASN1(CByte(4), safes.GetBytes()))
+        Dim pfx As New ASN1(CByte(48))
+        pfx.Add(New ASN1(CByte(2), New Byte() {3}))
         pfx.Add(KeyBlobCodec.GetAsn(authSafe))
-        Return pfx.Encode()
+        Return pfx.GetBytes()
     End Function
 
     <Fact>

@@ -1,3 +1,5 @@
+Imports Mono.Security
+
 Namespace Asn1Encoding
 Partial Friend Class Asn1Schema
 
@@ -36,45 +38,45 @@ Partial Friend Class Asn1Schema
             End Set
         End Property
 
-        Public ReadOnly Property Element() As DerElement
+        Public ReadOnly Property Element() As ASN1
             Get
                 Return BuildNode()
             End Get
         End Property
 
-        Friend Function BuildNode(ByVal tag As Byte) As DerElement
+        Friend Function BuildNode(ByVal tag As Byte) As ASN1
             Dim stringTag As Byte = tag
             If stringTag = 255 Then
                 stringTag = ChooseStringTag()
             End If
             ' Tag 48 is a DER SEQUENCE that holds the identifier and then the string value.
-            Dim node As DerElement = New DerElement(CByte(48))
-            node.Add(AsnConvert.FromOid(m_oid))
+            Dim node As ASN1 = New ASN1(CByte(48))
+            node.Add(ASN1Convert.FromOid(m_oid))
             Select Case stringTag
                 Case 19
                     ' Encoding.ASCII turns any character above 127 into '?', so a forced tag of 19
                     ' or 22 loses non-ASCII text.
-                    node.Add(New DerElement(CByte(19), System.Text.Encoding.ASCII.GetBytes(m_value)))
+                    node.Add(New ASN1(CByte(19), System.Text.Encoding.ASCII.GetBytes(m_value)))
                 Case 22
-                    node.Add(New DerElement(CByte(22), System.Text.Encoding.ASCII.GetBytes(m_value)))
+                    node.Add(New ASN1(CByte(22), System.Text.Encoding.ASCII.GetBytes(m_value)))
                 Case 30
                     ' BMPString uses two big-endian bytes per character, so "ab" becomes 00 61 00
                     ' 62.
-                    node.Add(New DerElement(CByte(30), System.Text.Encoding.BigEndianUnicode.GetBytes(m_value)))
+                    node.Add(New ASN1(CByte(30), System.Text.Encoding.BigEndianUnicode.GetBytes(m_value)))
             End Select
             Return node
         End Function
 
-        Friend Function BuildNode() As DerElement
+        Friend Function BuildNode() As ASN1
             Return BuildNode(m_tag)
         End Function
 
         Public Function EncodeBytes(ByVal tag As Byte) As Byte()
-            Return BuildNode(tag).Encode()
+            Return BuildNode(tag).GetBytes()
         End Function
 
         Public Function EncodeBytes() As Byte()
-            Return BuildNode().Encode()
+            Return BuildNode().GetBytes()
         End Function
 
         Private Function ChooseStringTag() As Byte

@@ -1,3 +1,4 @@
+Imports Mono.Security
 Imports System.Security.Cryptography
 
 Namespace App.Cryptography
@@ -20,8 +21,8 @@ Namespace App.Cryptography
 			While index = -1 AndAlso i < GetListCount(_entries)
 				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
 				If MatchesId(GetEntryId(cursor), Messages.StringDecoder.GetString(30812)) Then
-					Dim element As DerElement = DirectCast(GetElement(cursor), DerElement)
-					Dim value As DerElement = DirectCast(GetItem(element, 1), DerElement)
+					Dim element As ASN1 = DirectCast(GetElement(cursor), ASN1)
+					Dim value As ASN1 = DirectCast(GetItem(element, 1), ASN1)
 					Dim writer As New AsnWriter(DirectCast(GetBytes(value), Byte()))
 					Dim other As New Entry(DirectCast(GetBytes(GetItem(GetRawItems(writer), 0)), Byte()))
 					If BytesEqual(DirectCast(GetRawData(entry), Byte()), DirectCast(GetRawData(other), Byte())) Then
@@ -30,7 +31,7 @@ Namespace App.Cryptography
 						' one never matches.
 						If attributes IsNot Nothing Then
 							If GetCount(element) = 3 Then
-								Dim entryAttributes As DerElement = DirectCast(GetItem(element, 2), DerElement)
+								Dim entryAttributes As ASN1 = DirectCast(GetItem(element, 2), ASN1)
 								Dim attributesFound As Integer = 0
 								Dim j As Integer = 0
 								' Each stored attribute needs an expected list under its OID with
@@ -38,17 +39,17 @@ Namespace App.Cryptography
 								' Dictionary keys the entry lacks are ignored, and an empty stored
 								' set matches any dictionary.
 								While j < GetCount(entryAttributes)
-									Dim attribute As DerElement = DirectCast(GetItem(entryAttributes, j), DerElement)
-									Dim attributeId As DerElement = DirectCast(GetItem(attribute, 0), DerElement)
+									Dim attribute As ASN1 = DirectCast(GetItem(entryAttributes, j), ASN1)
+									Dim attributeId As ASN1 = DirectCast(GetItem(attribute, 0), ASN1)
 									Dim oid As String = DirectCast(ResolveString(attributeId), String)
 									Dim expectedValues As ArrayList = DirectCast(GetValue(attributes, oid), ArrayList)
 									If expectedValues IsNot Nothing Then
-										Dim attributeValues As DerElement = DirectCast(GetItem(attribute, 1), DerElement)
+										Dim attributeValues As ASN1 = DirectCast(GetItem(attribute, 1), ASN1)
 										If GetListCount(expectedValues) = GetCount(attributeValues) Then
 											Dim valuesFound As Integer = 0
 											Dim k As Integer = 0
 											While k < GetCount(attributeValues)
-												Dim attributeValue As DerElement = DirectCast(GetItem(attributeValues, k), DerElement)
+												Dim attributeValue As ASN1 = DirectCast(GetItem(attributeValues, k), ASN1)
 												Dim expected As Byte() = DirectCast(GetListItem(expectedValues, k), Byte())
 												If BytesEqual(expected, DirectCast(GetBytes(attributeValue), Byte())) Then
 													valuesFound += 1
@@ -105,7 +106,7 @@ Namespace App.Cryptography
 			While Not found AndAlso i < GetListCount(_entries)
 				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
 				If MatchesId(GetEntryId(cursor), Messages.StringDecoder.GetString(30868)) Then
-					Dim value As DerElement = DirectCast(GetItem(GetElement(cursor), 1), DerElement)
+					Dim value As ASN1 = DirectCast(GetItem(GetElement(cursor), 1), ASN1)
 					Dim document As New DerDocument(DirectCast(GetBytes(value), Byte()))
 					Dim decrypted As Byte() = Decrypt(DirectCast(GetAlgorithm(document), String), DirectCast(GetSalt(document), Byte()), GetIterationCount(document), DirectCast(GetEncryptedData(document), Byte()))
 					Dim reader As New ByteReader(decrypted)
@@ -153,7 +154,7 @@ Namespace App.Cryptography
 			While index = -1 AndAlso i < GetListCount(_entries)
 				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
 				If MatchesId(GetEntryId(cursor), Messages.StringDecoder.GetString(31036)) Then
-					Dim value As DerElement = DirectCast(GetItem(GetElement(cursor), 1), DerElement)
+					Dim value As ASN1 = DirectCast(GetItem(GetElement(cursor), 1), ASN1)
 					Dim document As New DerDocument(DirectCast(GetBytes(value), Byte()))
 					Dim decrypted As Byte() = Decrypt(DirectCast(GetAlgorithm(document), String), DirectCast(GetSalt(document), Byte()), GetIterationCount(document), DirectCast(GetEncryptedData(document), Byte()))
 					Dim reader As New ByteReader(decrypted)
@@ -201,7 +202,7 @@ Namespace App.Cryptography
 			While Not found AndAlso i < GetListCount(_entries)
 				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
 				If MatchesId(GetEntryId(cursor), Messages.StringDecoder.GetString(31148)) Then
-					Dim value As DerElement = DirectCast(GetItem(GetElement(cursor), 1), DerElement)
+					Dim value As ASN1 = DirectCast(GetItem(GetElement(cursor), 1), ASN1)
 					Dim reader As New ByteReader(DirectCast(GetBytes(value), Byte()))
 					Dim privateKey As Byte() = DirectCast(GetPrivateKey(reader), Byte())
 					Dim candidate As AsymmetricAlgorithm = Nothing

@@ -1,3 +1,4 @@
+Imports Mono.Security
 Imports System.Security.Cryptography
 
 Namespace App.Cryptography
@@ -11,7 +12,7 @@ Namespace App.Cryptography
             Do While foundIndex = -1 AndAlso i < GetListCount(_entries)
                 Dim bag As KeyCursor = CType(GetListItem(_entries, i), KeyCursor)
                 If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31316)) Then
-                    Dim bagValue As DerElement = CType(GetItem(GetBagElement(bag), 1), DerElement)
+                    Dim bagValue As ASN1 = CType(GetItem(GetBagElement(bag), 1), ASN1)
                     Dim reader As New ByteReader(CType(GetBytes(bagValue), Byte()))
                     Dim keyData As Byte() = CType(GetKeyData(reader), Byte())
                     Dim candidate As AsymmetricAlgorithm = Nothing
@@ -48,27 +49,27 @@ Namespace App.Cryptography
         Public Function ReadAsymmetricKey(attributes As IDictionary) As AsymmetricAlgorithm
             For Each bag As KeyCursor In _entries
                 If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31428)) OrElse StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31484)) Then
-                    Dim element As DerElement = CType(GetBagElement(bag), DerElement)
+                    Dim element As ASN1 = CType(GetBagElement(bag), ASN1)
                     ' Only elements with exactly three items are checked, with item 1 as the value
                     ' and item 2 as the attributes. Any other shape is skipped rather than
                     ' rejected.
                     If GetCount(element) = 3 Then
-                        Dim bagAttributes As DerElement = CType(GetItem(element, 2), DerElement)
+                        Dim bagAttributes As ASN1 = CType(GetItem(element, 2), ASN1)
                         Dim matchCount As Integer = 0
                         For i As Integer = 0 To GetCount(bagAttributes) - 1
-                            Dim attribute As DerElement = CType(GetItem(bagAttributes, i), DerElement)
-                            Dim attributeName As DerElement = CType(GetItem(attribute, 0), DerElement)
+                            Dim attribute As ASN1 = CType(GetItem(bagAttributes, i), ASN1)
+                            Dim attributeName As ASN1 = CType(GetItem(attribute, 0), ASN1)
                             Dim name As String = CStr(ResolveString(attributeName))
                             Dim expected As ArrayList = CType(LookupValue(attributes, name), ArrayList)
                             If expected IsNot Nothing Then
-                                Dim values As DerElement = CType(GetItem(attribute, 1), DerElement)
+                                Dim values As ASN1 = CType(GetItem(attribute, 1), ASN1)
                                 ' Values are compared by position, so the same values in a
                                 ' different order do not match. For example, two expected values
                                 ' against three stored ones fail on the count check alone.
                                 If GetListCount(expected) = GetCount(values) Then
                                     Dim valueMatches As Integer = 0
                                     For j As Integer = 0 To GetCount(values) - 1
-                                        Dim value As DerElement = CType(GetItem(values, j), DerElement)
+                                        Dim value As ASN1 = CType(GetItem(values, j), ASN1)
                                         Dim data As Byte() = CType(GetListItem(expected, j), Byte())
                                         If BytesEqual(data, CType(GetBytes(value), Byte())) Then
                                             valueMatches += 1
@@ -85,7 +86,7 @@ Namespace App.Cryptography
                         ' bag lacks are ignored, and a bag with no attributes matches anything (0
                         ' = 0).
                         If matchCount = GetCount(bagAttributes) Then
-                            Dim bagValue As DerElement = CType(GetItem(element, 1), DerElement)
+                            Dim bagValue As ASN1 = CType(GetItem(element, 1), ASN1)
                             Dim result As AsymmetricAlgorithm = Nothing
                             If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31540)) Then
                                 Dim reader As New ByteReader(CType(GetBytes(bagValue), Byte()))
@@ -134,21 +135,21 @@ Namespace App.Cryptography
         Public Function ReadEncodedKey(attributes As IDictionary) As Entry
             For Each bag As KeyCursor In _entries
                 If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31652)) Then
-                    Dim element As DerElement = CType(GetBagElement(bag), DerElement)
+                    Dim element As ASN1 = CType(GetBagElement(bag), ASN1)
                     If GetCount(element) = 3 Then
-                        Dim bagAttributes As DerElement = CType(GetItem(element, 2), DerElement)
+                        Dim bagAttributes As ASN1 = CType(GetItem(element, 2), ASN1)
                         Dim matchCount As Integer = 0
                         For i As Integer = 0 To GetCount(bagAttributes) - 1
-                            Dim attribute As DerElement = CType(GetItem(bagAttributes, i), DerElement)
-                            Dim attributeName As DerElement = CType(GetItem(attribute, 0), DerElement)
+                            Dim attribute As ASN1 = CType(GetItem(bagAttributes, i), ASN1)
+                            Dim attributeName As ASN1 = CType(GetItem(attribute, 0), ASN1)
                             Dim name As String = CStr(ResolveString(attributeName))
                             Dim expected As ArrayList = CType(LookupValue(attributes, name), ArrayList)
                             If expected IsNot Nothing Then
-                                Dim values As DerElement = CType(GetItem(attribute, 1), DerElement)
+                                Dim values As ASN1 = CType(GetItem(attribute, 1), ASN1)
                                 If GetListCount(expected) = GetCount(values) Then
                                     Dim valueMatches As Integer = 0
                                     For j As Integer = 0 To GetCount(values) - 1
-                                        Dim value As DerElement = CType(GetItem(values, j), DerElement)
+                                        Dim value As ASN1 = CType(GetItem(values, j), ASN1)
                                         Dim data As Byte() = CType(GetListItem(expected, j), Byte())
                                         If BytesEqual(data, CType(GetBytes(value), Byte())) Then
                                             valueMatches += 1
@@ -161,7 +162,7 @@ Namespace App.Cryptography
                             End If
                         Next
                         If matchCount = GetCount(bagAttributes) Then
-                            Dim bagValue As DerElement = CType(GetItem(element, 1), DerElement)
+                            Dim bagValue As ASN1 = CType(GetItem(element, 1), ASN1)
                             Dim writer As New AsnWriter(CType(GetBytes(bagValue), Byte()))
                             ' Only the first item inside the bag value becomes the returned entry.
                             Return New Entry(CType(GetBytes(GetItem(GetRawItems(writer), 0)), Byte()))

@@ -1,3 +1,4 @@
+Imports Mono.Security
 Imports System.IO
 Imports System.Security.Cryptography
 Imports System.Text
@@ -30,8 +31,8 @@ Namespace App.Cryptography
 				While MoveNextItem(enumerator)
 					Dim cursor As KeyCursor = CType(GetCurrent(enumerator), KeyCursor)
 					If AreEqual(GetKind(cursor), Messages.StringDecoder.GetString(31708)) OrElse AreEqual(GetKind(cursor), Messages.StringDecoder.GetString(31764)) Then
-						Dim bagValue As DerElement = CType(GetValue(cursor), DerElement)
-						Dim keyData As DerElement = CType(GetItem(bagValue, 1), DerElement)
+						Dim bagValue As ASN1 = CType(GetValue(cursor), ASN1)
+						Dim keyData As ASN1 = CType(GetItem(bagValue, 1), ASN1)
 						Dim foundKey As AsymmetricAlgorithm = Nothing
 						If AreEqual(GetKind(cursor), Messages.StringDecoder.GetString(31820)) Then
 							Dim reader As New ByteReader(CType(GetBytes(keyData), Byte()))
@@ -73,19 +74,19 @@ Namespace App.Cryptography
 							' Attributes are an optional third child. An entry with two children
 							' adds nothing, even when its key matches.
 							If GetCount(bagValue) = 3 Then
-								Dim attributes As DerElement = CType(GetItem(bagValue, 2), DerElement)
+								Dim attributes As ASN1 = CType(GetItem(bagValue, 2), ASN1)
 								Dim i As Integer = 0
 								' In each attribute, child 0 names it and child 1 is the set of
 								' its values.
 								While i < GetCount(attributes)
-									Dim attribute As DerElement = CType(GetItem(attributes, i), DerElement)
-									Dim typeElement As DerElement = CType(GetItem(attribute, 0), DerElement)
+									Dim attribute As ASN1 = CType(GetItem(attributes, i), ASN1)
+									Dim typeElement As ASN1 = CType(GetItem(attribute, 0), ASN1)
 									Dim attributeName As String = CStr(ResolveString(typeElement))
 									Dim values As New ArrayList()
-									Dim valueSet As DerElement = CType(GetItem(attribute, 1), DerElement)
+									Dim valueSet As ASN1 = CType(GetItem(attribute, 1), ASN1)
 									Dim j As Integer = 0
 									While j < GetCount(valueSet)
-										Dim valueElement As DerElement = CType(GetItem(valueSet, j), DerElement)
+										Dim valueElement As ASN1 = CType(GetItem(valueSet, j), ASN1)
 										AddItem(values, GetBytes(valueElement))
 										j += 1
 									End While
@@ -118,23 +119,23 @@ Namespace App.Cryptography
 				While MoveNextItem(enumerator)
 					Dim cursor As KeyCursor = CType(GetCurrent(enumerator), KeyCursor)
 					If AreEqual(GetKind(cursor), Messages.StringDecoder.GetString(31932)) Then
-						Dim bagValue As DerElement = CType(GetValue(cursor), DerElement)
-						Dim certData As DerElement = CType(GetItem(bagValue, 1), DerElement)
+						Dim bagValue As ASN1 = CType(GetValue(cursor), ASN1)
+						Dim certData As ASN1 = CType(GetItem(bagValue, 1), ASN1)
 						Dim writer As New AsnWriter(CType(GetBytes(certData), Byte()))
 						Dim bagEntry As New Entry(CType(GetBytes(GetItem(GetRawItems(writer), 0)), Byte()))
 						If BytesEqual(CType(GetRawData(certificate), Byte()), CType(GetRawData(bagEntry), Byte())) Then
 							If GetCount(bagValue) = 3 Then
-								Dim attributes As DerElement = CType(GetItem(bagValue, 2), DerElement)
+								Dim attributes As ASN1 = CType(GetItem(bagValue, 2), ASN1)
 								Dim i As Integer = 0
 								While i < GetCount(attributes)
-									Dim attribute As DerElement = CType(GetItem(attributes, i), DerElement)
-									Dim typeElement As DerElement = CType(GetItem(attribute, 0), DerElement)
+									Dim attribute As ASN1 = CType(GetItem(attributes, i), ASN1)
+									Dim typeElement As ASN1 = CType(GetItem(attribute, 0), ASN1)
 									Dim attributeName As String = CStr(ResolveString(typeElement))
 									Dim values As New ArrayList()
-									Dim valueSet As DerElement = CType(GetItem(attribute, 1), DerElement)
+									Dim valueSet As ASN1 = CType(GetItem(attribute, 1), ASN1)
 									Dim j As Integer = 0
 									While j < GetCount(valueSet)
-										Dim valueElement As DerElement = CType(GetItem(valueSet, j), DerElement)
+										Dim valueElement As ASN1 = CType(GetItem(valueSet, j), ASN1)
 										AddItem(values, GetBytes(valueElement))
 										j += 1
 									End While
@@ -255,11 +256,11 @@ Namespace App.Cryptography
 #Region "Helpers"
 
 		Friend Shared Function ReadByteValue(ByVal element As Object) As Byte
-			Return CType(element, DerElement).GetTag()
+			Return CType(element, ASN1).Tag
 		End Function
 
 		Friend Shared Function GetItem(ByVal element As Object, ByVal index As Integer) As Object
-			Return CType(element, DerElement).GetChild(index)
+			Return CType(element, ASN1)(index)
 		End Function
 
 		Friend Shared Function GetPayload(ByVal writer As Object) As Object
@@ -272,19 +273,19 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function GetCount(ByVal element As Object) As Integer
-			Return CType(element, DerElement).GetChildCount()
+			Return CType(element, ASN1).Count
 		End Function
 
 		Friend Shared Function ResolveString(ByVal element As Object) As Object
-			Return AsnConvert.ToText(CType(element, DerElement))
+			Return ASN1Convert.ToOid(CType(element, ASN1))
 		End Function
 
 		Friend Shared Function GetBytes(ByVal element As Object) As Object
-			Return CType(element, DerElement).GetData()
+			Return CType(element, ASN1).Value
 		End Function
 
 		Friend Shared Function GetSize(ByVal element As Object) As Integer
-			Return AsnConvert.ToInt32(CType(element, DerElement))
+			Return ASN1Convert.ToInt32(CType(element, ASN1))
 		End Function
 
 		Friend Shared Function GetRawItems(ByVal writer As Object) As Object

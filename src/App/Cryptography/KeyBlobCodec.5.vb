@@ -1,3 +1,4 @@
+Imports Mono.Security
 Imports System.IO
 Imports System.Security.Cryptography
 Imports System.Text
@@ -36,32 +37,32 @@ Namespace App.Cryptography
 					_initVector = Encoding.BigEndianUnicode.GetBytes(password.Substring(0, size))
 				End If
 			End If
-			Dim pfx As New DerElement(data)
-			Dim authSafe As New AsnWriter(pfx.GetChild(1).Encode())
-			Dim safeData As Byte() = authSafe.GetContent().GetData()
-			If pfx.GetChildCount() > 2 Then
-				Dim macData As DerElement = pfx.GetChild(2)
+			Dim pfx As New ASN1(data)
+			Dim authSafe As New AsnWriter(pfx(1).GetBytes())
+			Dim safeData As Byte() = authSafe.GetContent().Value
+			If pfx.Count > 2 Then
+				Dim macData As ASN1 = pfx(2)
 				_iterations = 1
-				If macData.GetChildCount() > 2 Then
-					_iterations = GetSize(macData.GetChild(2))
+				If macData.Count > 2 Then
+					_iterations = GetSize(macData(2))
 				End If
-				Dim expected As Byte() = macData.GetChild(0).GetChild(1).GetData()
-				If Not BytesEqual(expected, DeriveHmacSha1Key(_initVector, macData.GetChild(1).GetData(), _iterations, safeData)) Then
+				Dim expected As Byte() = macData(0)(1).Value
+				If Not BytesEqual(expected, DeriveHmacSha1Key(_initVector, macData(1).Value, _iterations, safeData)) Then
 					Throw New CryptographicException()
 				End If
 			End If
-			Dim safes As New DerElement(safeData)
-			For i As Integer = 0 To safes.GetChildCount() - 1
-				Dim safe As New AsnWriter(safes.GetChild(i).Encode())
-				Dim bags As DerElement = Nothing
+			Dim safes As New ASN1(safeData)
+			For i As Integer = 0 To safes.Count - 1
+				Dim safe As New AsnWriter(safes(i).GetBytes())
+				Dim bags As ASN1 = Nothing
 				If safe.ContentType = Mono.Security.PKCS7.Oid.data Then
-					bags = New DerElement(safe.GetContent().GetData())
+					bags = New ASN1(safe.GetContent().Value)
 				ElseIf safe.ContentType = Mono.Security.PKCS7.Oid.encryptedData Then
-					bags = New DerElement(CipherStore().Decrypt(New Mono.Security.PKCS7.EncryptedData(safe.GetContent().Encode())))
+					bags = New ASN1(CipherStore().Decrypt(New Mono.Security.PKCS7.EncryptedData(safe.GetContent().GetBytes())))
 				End If
-				For j As Integer = 0 To If(bags Is Nothing, 0, bags.GetChildCount()) - 1
-					Dim bag As DerElement = bags.GetChild(j)
-					AddListItem(_entries, New KeyCursor(AsnConvert.ToText(bag.GetChild(0)), bag))
+				For j As Integer = 0 To If(bags Is Nothing, 0, bags.Count) - 1
+					Dim bag As ASN1 = bags(j)
+					AddListItem(_entries, New KeyCursor(ASN1Convert.ToOid(bag(0)), bag))
 				Next
 			Next
 		End Sub
@@ -71,38 +72,38 @@ Namespace App.Cryptography
 		''' set.
 		''' </summary>
 		Public Function ToBytes() As Byte()
-			Dim bags As New DerElement(CByte(48))
+			Dim bags As New ASN1(CByte(48))
 			For Each cursor As KeyCursor In _entries
 				bags.Add(cursor.Element)
 			Next
 			Dim safe As New AsnWriter()
 			safe.ContentType = Mono.Security.PKCS7.Oid.data
-			safe.GetElements().Add(New DerElement(CByte(4), bags.Encode()))
-			Dim safes As New DerElement(CByte(48))
+			safe.GetElements().Add(New ASN1(CByte(4), bags.GetBytes()))
+			Dim safes As New ASN1(CByte(48))
 			safes.Add(GetAsn(safe))
 			Dim authSafe As New AsnWriter()
 			authSafe.ContentType = Mono.Security.PKCS7.Oid.data
-			authSafe.GetElements().Add(New DerElement(CByte(4), safes.Encode()))
-			Dim pfx As New DerElement(CByte(48))
-			pfx.Add(New DerElement(CByte(2), New Byte() {3}))
+			authSafe.GetElements().Add(New ASN1(CByte(4), safes.GetBytes()))
+			Dim pfx As New ASN1(CByte(48))
+			pfx.Add(New ASN1(CByte(2), New Byte() {3}))
 			pfx.Add(GetAsn(authSafe))
 			If _initVector IsNot Nothing Then
 				Dim salt As Byte() = New Byte(19) {}
 				RandomNumberGenerator.Create().GetBytes(salt)
-				Dim macValue As Byte() = DeriveHmacSha1Key(_initVector, salt, _iterations, safes.Encode())
-				Dim algorithm As New DerElement(CByte(48))
-				algorithm.Add(AsnConvert.FromOid(CryptoConfig.MapNameToOID(GetType(SHA1).Name)))
-				algorithm.Add(New DerElement(CByte(5)))
-				Dim mac As New DerElement(CByte(48))
+				Dim macValue As Byte() = DeriveHmacSha1Key(_initVector, salt, _iterations, safes.GetBytes())
+				Dim algorithm As New ASN1(CByte(48))
+				algorithm.Add(ASN1Convert.FromOid(CryptoConfig.MapNameToOID(GetType(SHA1).Name)))
+				algorithm.Add(New ASN1(CByte(5)))
+				Dim mac As New ASN1(CByte(48))
 				mac.Add(algorithm)
-				mac.Add(New DerElement(CByte(4), macValue))
-				Dim macData As New DerElement(CByte(48))
+				mac.Add(New ASN1(CByte(4), macValue))
+				Dim macData As New ASN1(CByte(48))
 				macData.Add(mac)
-				macData.Add(New DerElement(CByte(4), salt))
-				macData.Add(AsnConvert.FromInt32(_iterations))
+				macData.Add(New ASN1(CByte(4), salt))
+				macData.Add(ASN1Convert.FromInt32(_iterations))
 				pfx.Add(macData)
 			End If
-			Return pfx.Encode()
+			Return pfx.GetBytes()
 		End Function
 
 		''' <summary>A Mono.Security store holding only this password, for its ciphers.</summary>
@@ -122,20 +123,20 @@ Namespace App.Cryptography
 		''' The plain bag of EncodePrivateKey with its key info encrypted under the password and
 		''' the instance's iteration count (three-key triple DES); its attributes are kept.
 		''' </summary>
-		Private Function EncodeProtectedKey(ByVal key As AsymmetricAlgorithm, ByVal attributes As IDictionary) As DerElement
-			Dim plain As DerElement = EncodePrivateKey(key, attributes)
+		Private Function EncodeProtectedKey(ByVal key As AsymmetricAlgorithm, ByVal attributes As IDictionary) As ASN1
+			Dim plain As ASN1 = EncodePrivateKey(key, attributes)
 			Dim info As New DerDocument()
 			info.Algorithm = Mono.Security.X509.PKCS12.pbeWithSHAAnd3KeyTripleDESCBC
 			info.IterationCount = _iterations
-			info.EncryptedData = CipherStore().Encrypt(info.Algorithm, info.Salt, _iterations, plain.GetChild(1).GetData())
-			Dim bagValue As New DerElement(CByte(160))
-			bagValue.Add(New DerElement(info.GetBytes()))
+			info.EncryptedData = CipherStore().Encrypt(info.Algorithm, info.Salt, _iterations, plain(1).Value)
+			Dim bagValue As New ASN1(CByte(160))
+			bagValue.Add(New ASN1(info.GetBytes()))
 			' The same bag type Encode files the result under.
-			Dim safeBag As New DerElement(CByte(48))
+			Dim safeBag As New ASN1(CByte(48))
 			safeBag.Add(CreateOid(Messages.StringDecoder.GetString(30980)))
 			safeBag.Add(bagValue)
-			If plain.GetChildCount() = 3 Then
-				safeBag.Add(plain.GetChild(2))
+			If plain.Count = 3 Then
+				safeBag.Add(plain(2))
 			End If
 			Return safeBag
 		End Function
@@ -260,16 +261,16 @@ Namespace App.Cryptography
 			Return GetElement(cursor)
 		End Function
 
-		Friend Shared Function CreateOid(ByVal oid As Object) As DerElement
-			Return AsnConvert.FromOid(DirectCast(oid, String))
+		Friend Shared Function CreateOid(ByVal oid As Object) As ASN1
+			Return ASN1Convert.FromOid(DirectCast(oid, String))
 		End Function
 
 		Friend Shared Sub AddElement(ByVal parent As Object, ByVal child As Object)
-			CType(parent, DerElement).Add(CType(child, DerElement))
+			CType(parent, ASN1).Add(CType(child, ASN1))
 		End Sub
 
 		Friend Shared Sub SetValue(ByVal element As Object, ByVal data As Object)
-			CType(element, DerElement).SetData(CType(data, Byte()))
+			CType(element, ASN1).Value = CType(data, Byte())
 		End Sub
 
 		Friend Shared Function GetRawData(ByVal entry As Object) As Object
@@ -340,8 +341,8 @@ Namespace App.Cryptography
 			CType(content, AsnWriter).ContentType = DirectCast(oid, String)
 		End Sub
 
-		Friend Shared Function GetAsn(ByVal content As Object) As DerElement
-			Return New DerElement(CType(content, AsnWriter).ASN1)
+		Friend Shared Function GetAsn(ByVal content As Object) As ASN1
+			Return CType(content, AsnWriter).ASN1
 		End Function
 
 		Friend Shared Function EncodeRsaKey(ByVal key As RSA) As Byte()

@@ -1,3 +1,4 @@
+Imports Mono.Security
 Imports System.Runtime.CompilerServices
 Imports System.Security.Cryptography
 
@@ -13,7 +14,7 @@ Namespace App.Cryptography
         ''' attributes. Only RSA and DSA keys are accepted.
         ''' </summary>
         <MethodImpl(MethodImplOptions.NoInlining)>
-        Private Function EncodePrivateKey(ByVal key As AsymmetricAlgorithm, ByVal attributes As IDictionary) As DerElement
+        Private Function EncodePrivateKey(ByVal key As AsymmetricAlgorithm, ByVal attributes As IDictionary) As ASN1
             Dim keyInfo As New ByteReader()
             If TypeOf key Is RSA Then
                 SetAlgorithm(keyInfo, Literals.LiteralTable.GetString(29106))
@@ -29,16 +30,16 @@ Namespace App.Cryptography
 
             ' Order inside the bag matters to readers of the structure: identifier first, wrapped
             ' key second, attributes last.
-            Dim safeBag As New DerElement(CByte(48))
+            Dim safeBag As New ASN1(CByte(48))
             AddElement(safeBag, CreateOid(Literals.LiteralTable.GetString(29356)))
-            Dim bagValue As New DerElement(CByte(160))
-            AddElement(bagValue, New DerElement(DirectCast(GetBytes(keyInfo), Byte())))
+            Dim bagValue As New ASN1(CByte(160))
+            AddElement(bagValue, New ASN1(DirectCast(GetBytes(keyInfo), Byte())))
             AddElement(safeBag, bagValue)
 
             ' Null attributes give a bag without an attribute set. Names matching neither case are
             ' skipped without error.
             If attributes IsNot Nothing Then
-                Dim bagAttributes As New DerElement(CByte(49))
+                Dim bagAttributes As New ASN1(CByte(49))
                 Dim entries As IDictionaryEnumerator = DirectCast(GetDictionaryEnumerator(attributes), IDictionaryEnumerator)
                 While MoveNext(entries)
                     ' Dictionary keys must be strings and each value an ArrayList of byte arrays.
@@ -50,16 +51,16 @@ Namespace App.Cryptography
                             ' An empty list adds nothing, rather than an attribute whose value set
                             ' is empty.
                             If GetListCount(names) > 0 Then
-                                Dim nameAttribute As New DerElement(CByte(48))
+                                Dim nameAttribute As New ASN1(CByte(48))
                                 AddElement(nameAttribute, CreateOid(Literals.LiteralTable.GetString(29060)))
-                                Dim nameValues As New DerElement(CByte(49))
+                                Dim nameValues As New ASN1(CByte(49))
                                 Dim values As IEnumerator = DirectCast(GetListEnumerator(names), IEnumerator)
                                 Try
                                     While MoveNext(values)
                                         Dim value As Byte() = DirectCast(GetCurrent(values), Byte())
                                         ' Each name becomes a BMPString element (tag 30), a type
                                         ' whose content is two-byte characters.
-                                        Dim nameValue As New DerElement(CByte(30))
+                                        Dim nameValue As New ASN1(CByte(30))
                                         SetValue(nameValue, value)
                                         AddElement(nameValues, nameValue)
                                     End While
@@ -77,16 +78,16 @@ Namespace App.Cryptography
                         Case Literals.LiteralTable.GetString(29310)
                             Dim keyIds As ArrayList = DirectCast(GetEntryValue(entries), ArrayList)
                             If GetListCount(keyIds) > 0 Then
-                                Dim keyIdAttribute As New DerElement(CByte(48))
+                                Dim keyIdAttribute As New ASN1(CByte(48))
                                 AddElement(keyIdAttribute, CreateOid(Literals.LiteralTable.GetString(29264)))
-                                Dim keyIdValues As New DerElement(CByte(49))
+                                Dim keyIdValues As New ASN1(CByte(49))
                                 Dim values As IEnumerator = DirectCast(GetListEnumerator(keyIds), IEnumerator)
                                 Try
                                     While MoveNext(values)
                                         Dim value As Byte() = DirectCast(GetCurrent(values), Byte())
                                         ' Each identifier becomes its own OCTET STRING (tag 4).
                                         ' Duplicates are written as given.
-                                        Dim keyIdValue As New DerElement(CByte(4))
+                                        Dim keyIdValue As New ASN1(CByte(4))
                                         SetValue(keyIdValue, value)
                                         AddElement(keyIdValues, keyIdValue)
                                     End While
@@ -117,22 +118,22 @@ Namespace App.Cryptography
         ''' bag around it. Attributes follow the same rules as in EncodePrivateKey.
         ''' </summary>
         <MethodImpl(MethodImplOptions.NoInlining)>
-        Private Function DecodeKeyData(ByVal entry As Entry, ByVal attributes As IDictionary) As DerElement
-            Dim rawData As New DerElement(CByte(4), DirectCast(GetRawData(entry), Byte()))
+        Private Function DecodeKeyData(ByVal entry As Entry, ByVal attributes As IDictionary) As ASN1
+            Dim rawData As New ASN1(CByte(4), DirectCast(GetRawData(entry), Byte()))
             Dim content As New AsnWriter()
             SetContentType(content, Literals.LiteralTable.GetString(29734))
             AddElement(GetRawItems(content), rawData)
-            Dim bagValue As New DerElement(CByte(160))
+            Dim bagValue As New ASN1(CByte(160))
             ' The content is serialized here, so anything added to it afterwards would not reach
             ' the bag.
             AddElement(bagValue, GetAsn(content))
 
-            Dim safeBag As New DerElement(CByte(48))
+            Dim safeBag As New ASN1(CByte(48))
             AddElement(safeBag, CreateOid(Literals.LiteralTable.GetString(29830)))
             AddElement(safeBag, bagValue)
 
             If attributes IsNot Nothing Then
-                Dim bagAttributes As New DerElement(CByte(49))
+                Dim bagAttributes As New ASN1(CByte(49))
                 Dim entries As IDictionaryEnumerator = DirectCast(GetDictionaryEnumerator(attributes), IDictionaryEnumerator)
                 While MoveNext(entries)
                     Dim attributeName As String = DirectCast(GetEntryKey(entries), String)
@@ -140,14 +141,14 @@ Namespace App.Cryptography
                         Case Literals.LiteralTable.GetString(29642)
                             Dim names As ArrayList = DirectCast(GetEntryValue(entries), ArrayList)
                             If GetListCount(names) > 0 Then
-                                Dim nameAttribute As New DerElement(CByte(48))
+                                Dim nameAttribute As New ASN1(CByte(48))
                                 AddElement(nameAttribute, CreateOid(Literals.LiteralTable.GetString(29784)))
-                                Dim nameValues As New DerElement(CByte(49))
+                                Dim nameValues As New ASN1(CByte(49))
                                 Dim values As IEnumerator = DirectCast(GetListEnumerator(names), IEnumerator)
                                 Try
                                     While MoveNext(values)
                                         Dim value As Byte() = DirectCast(GetCurrent(values), Byte())
-                                        Dim nameValue As New DerElement(CByte(30))
+                                        Dim nameValue As New ASN1(CByte(30))
                                         SetValue(nameValue, value)
                                         AddElement(nameValues, nameValue)
                                     End While
@@ -163,14 +164,14 @@ Namespace App.Cryptography
                         Case Literals.LiteralTable.GetString(29688)
                             Dim keyIds As ArrayList = DirectCast(GetEntryValue(entries), ArrayList)
                             If GetListCount(keyIds) > 0 Then
-                                Dim keyIdAttribute As New DerElement(CByte(48))
+                                Dim keyIdAttribute As New ASN1(CByte(48))
                                 AddElement(keyIdAttribute, CreateOid(Literals.LiteralTable.GetString(29504)))
-                                Dim keyIdValues As New DerElement(CByte(49))
+                                Dim keyIdValues As New ASN1(CByte(49))
                                 Dim values As IEnumerator = DirectCast(GetListEnumerator(keyIds), IEnumerator)
                                 Try
                                     While MoveNext(values)
                                         Dim value As Byte() = DirectCast(GetCurrent(values), Byte())
-                                        Dim keyIdValue As New DerElement(CByte(4))
+                                        Dim keyIdValue As New ASN1(CByte(4))
                                         SetValue(keyIdValue, value)
                                         AddElement(keyIdValues, keyIdValue)
                                     End While

@@ -1,5 +1,7 @@
 ' The structures KeyBlobCodec builds and reads. The PKCS#8 and PKCS#7 ones hand their work on to
 ' Mono.Security, whose classes they extend unchanged.
+Imports Mono.Security
+
 Namespace App.Cryptography
 
     ''' <summary>Private-key info: algorithm and private key.</summary>
@@ -38,21 +40,21 @@ Namespace App.Cryptography
         End Sub
 
         ''' <summary>The [0] element; the content is its first child.</summary>
-        Public Function GetElements() As DerElement
-            Return New DerElement(Content)
+        Public Function GetElements() As ASN1
+            Return Content
         End Function
 
-        Public Function GetContent() As DerElement
-            Return GetElements().GetChild(0)
+        Public Function GetContent() As ASN1
+            Return GetElements()(0)
         End Function
     End Class
 
     ''' <summary>A bag: its type identifier and its whole element.</summary>
     Friend NotInheritable Class KeyCursor
         Public ReadOnly BagId As String
-        Public ReadOnly Element As DerElement
+        Public ReadOnly Element As ASN1
 
-        Public Sub New(ByVal bagId As String, ByVal element As DerElement)
+        Public Sub New(ByVal bagId As String, ByVal element As ASN1)
             Me.BagId = bagId
             Me.Element = element
         End Sub
