@@ -142,14 +142,14 @@ Public Class CryptoTests
         bag.Add(New ASN1(CByte(160))).Add(New ASN1(CByte(4), New Byte() {1, 2}))
         Dim bags As New ASN1(CByte(48))
         bags.Add(bag)
-        Dim safe As New AsnWriter()
-        safe.ContentType = Mono.Security.PKCS7.Oid.data
-        safe.GetElements().Add(New ASN1(CByte(4), bags.GetBytes()))
+        Dim safe As New PKCS7.ContentInfo()
+        safe.ContentType = PKCS7.Oid.data
+        safe.Content.Add(New ASN1(CByte(4), bags.GetBytes()))
         Dim safes As New ASN1(CByte(48))
         safes.Add(KeyBlobCodec.GetAsn(safe))
-        Dim authSafe As New AsnWriter()
-        authSafe.ContentType = Mono.Security.PKCS7.Oid.data
-        authSafe.GetElements().Add(New ASN1(CByte(4), safes.GetBytes()))
+        Dim authSafe As New PKCS7.ContentInfo()
+        authSafe.ContentType = PKCS7.Oid.data
+        authSafe.Content.Add(New ASN1(CByte(4), safes.GetBytes()))
         Dim pfx As New ASN1(CByte(48))
         pfx.Add(New ASN1(CByte(2), New Byte() {3}))
         pfx.Add(KeyBlobCodec.GetAsn(authSafe))

@@ -1,4 +1,5 @@
 Imports Mono.Security
+Imports Mono.Security.Cryptography
 Imports System.Security.Cryptography
 
 Namespace App.Cryptography
@@ -23,7 +24,7 @@ Namespace App.Cryptography
 				If MatchesId(GetEntryId(cursor), Messages.StringDecoder.GetString(30812)) Then
 					Dim element As ASN1 = DirectCast(GetElement(cursor), ASN1)
 					Dim value As ASN1 = DirectCast(GetItem(element, 1), ASN1)
-					Dim writer As New AsnWriter(DirectCast(GetBytes(value), Byte()))
+					Dim writer As New PKCS7.ContentInfo(DirectCast(GetBytes(value), Byte()))
 					Dim other As New Entry(DirectCast(GetBytes(GetItem(GetRawItems(writer), 0)), Byte()))
 					If BytesEqual(DirectCast(GetRawData(entry), Byte()), DirectCast(GetRawData(other), Byte())) Then
 						' With Nothing attributes the data match alone decides. Otherwise the
@@ -107,9 +108,9 @@ Namespace App.Cryptography
 				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
 				If MatchesId(GetEntryId(cursor), Messages.StringDecoder.GetString(30868)) Then
 					Dim value As ASN1 = DirectCast(GetItem(GetElement(cursor), 1), ASN1)
-					Dim document As New DerDocument(DirectCast(GetBytes(value), Byte()))
+					Dim document As New PKCS8.EncryptedPrivateKeyInfo(DirectCast(GetBytes(value), Byte()))
 					Dim decrypted As Byte() = Decrypt(DirectCast(GetAlgorithm(document), String), DirectCast(GetSalt(document), Byte()), GetIterationCount(document), DirectCast(GetEncryptedData(document), Byte()))
-					Dim reader As New ByteReader(decrypted)
+					Dim reader As New PKCS8.PrivateKeyInfo(decrypted)
 					Dim privateKey As Byte() = DirectCast(GetPrivateKey(reader), Byte())
 					Dim candidate As AsymmetricAlgorithm = Nothing
 					' The first byte selects the decoder. An unknown value wipes both buffers
@@ -155,9 +156,9 @@ Namespace App.Cryptography
 				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
 				If MatchesId(GetEntryId(cursor), Messages.StringDecoder.GetString(31036)) Then
 					Dim value As ASN1 = DirectCast(GetItem(GetElement(cursor), 1), ASN1)
-					Dim document As New DerDocument(DirectCast(GetBytes(value), Byte()))
+					Dim document As New PKCS8.EncryptedPrivateKeyInfo(DirectCast(GetBytes(value), Byte()))
 					Dim decrypted As Byte() = Decrypt(DirectCast(GetAlgorithm(document), String), DirectCast(GetSalt(document), Byte()), GetIterationCount(document), DirectCast(GetEncryptedData(document), Byte()))
-					Dim reader As New ByteReader(decrypted)
+					Dim reader As New PKCS8.PrivateKeyInfo(decrypted)
 					Dim privateKey As Byte() = DirectCast(GetPrivateKey(reader), Byte())
 					Dim candidate As AsymmetricAlgorithm = Nothing
 					Select Case privateKey(0)
@@ -203,7 +204,7 @@ Namespace App.Cryptography
 				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
 				If MatchesId(GetEntryId(cursor), Messages.StringDecoder.GetString(31148)) Then
 					Dim value As ASN1 = DirectCast(GetItem(GetElement(cursor), 1), ASN1)
-					Dim reader As New ByteReader(DirectCast(GetBytes(value), Byte()))
+					Dim reader As New PKCS8.PrivateKeyInfo(DirectCast(GetBytes(value), Byte()))
 					Dim privateKey As Byte() = DirectCast(GetPrivateKey(reader), Byte())
 					Dim candidate As AsymmetricAlgorithm = Nothing
 					' An unknown first byte wipes privateKey before throwing, since the wipe below

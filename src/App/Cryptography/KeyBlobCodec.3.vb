@@ -1,4 +1,5 @@
 Imports Mono.Security
+Imports Mono.Security.Cryptography
 Imports System.Security.Cryptography
 
 Namespace App.Cryptography
@@ -13,7 +14,7 @@ Namespace App.Cryptography
                 Dim bag As KeyCursor = CType(GetListItem(_entries, i), KeyCursor)
                 If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31316)) Then
                     Dim bagValue As ASN1 = CType(GetItem(GetBagElement(bag), 1), ASN1)
-                    Dim reader As New ByteReader(CType(GetBytes(bagValue), Byte()))
+                    Dim reader As New PKCS8.PrivateKeyInfo(CType(GetBytes(bagValue), Byte()))
                     Dim keyData As Byte() = CType(GetKeyData(reader), Byte())
                     Dim candidate As AsymmetricAlgorithm = Nothing
                     ' The lead byte of the decoded key picks the decoder: 2 goes to the DSA path
@@ -89,7 +90,7 @@ Namespace App.Cryptography
                             Dim bagValue As ASN1 = CType(GetItem(element, 1), ASN1)
                             Dim result As AsymmetricAlgorithm = Nothing
                             If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31540)) Then
-                                Dim reader As New ByteReader(CType(GetBytes(bagValue), Byte()))
+                                Dim reader As New PKCS8.PrivateKeyInfo(CType(GetBytes(bagValue), Byte()))
                                 Dim keyData As Byte() = CType(GetKeyData(reader), Byte())
                                 ' Unlike ReadKeyInto, an unrecognised lead byte here does not
                                 ' throw and leaves result as Nothing.
@@ -102,12 +103,12 @@ Namespace App.Cryptography
                                 End Select
                                 ClearBuffer(keyData, 0, keyData.Length)
                             ElseIf StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31596)) Then
-                                Dim document As New DerDocument(CType(GetBytes(bagValue), Byte()))
+                                Dim document As New PKCS8.EncryptedPrivateKeyInfo(CType(GetBytes(bagValue), Byte()))
                                 ' Salt, iteration count and algorithm all come from the stored
                                 ' document, so the same password gives different keys for
                                 ' different entries.
                                 Dim decrypted As Byte() = Decrypt(CStr(GetAlgorithmOid(document)), CType(GetSalt(document), Byte()), GetIterations(document), CType(GetEncryptedData(document), Byte()))
-                                Dim reader As New ByteReader(decrypted)
+                                Dim reader As New PKCS8.PrivateKeyInfo(decrypted)
                                 Dim keyData As Byte() = CType(GetKeyData(reader), Byte())
                                 Select Case keyData(0)
                                     Case 2
@@ -163,7 +164,7 @@ Namespace App.Cryptography
                         Next
                         If matchCount = GetCount(bagAttributes) Then
                             Dim bagValue As ASN1 = CType(GetItem(element, 1), ASN1)
-                            Dim writer As New AsnWriter(CType(GetBytes(bagValue), Byte()))
+                            Dim writer As New PKCS7.ContentInfo(CType(GetBytes(bagValue), Byte()))
                             ' Only the first item inside the bag value becomes the returned entry.
                             Return New Entry(CType(GetBytes(GetItem(GetRawItems(writer), 0)), Byte()))
                         End If

@@ -1,4 +1,5 @@
 Imports Mono.Security
+Imports Mono.Security.Cryptography
 Imports System.IO
 Imports System.Security.Cryptography
 Imports System.Text
@@ -35,7 +36,7 @@ Namespace App.Cryptography
 						Dim keyData As ASN1 = CType(GetItem(bagValue, 1), ASN1)
 						Dim foundKey As AsymmetricAlgorithm = Nothing
 						If AreEqual(GetKind(cursor), Messages.StringDecoder.GetString(31820)) Then
-							Dim reader As New ByteReader(CType(GetBytes(keyData), Byte()))
+							Dim reader As New PKCS8.PrivateKeyInfo(CType(GetBytes(keyData), Byte()))
 							Dim privateKey As Byte() = CType(ReadPayload(reader), Byte())
 							' The first byte picks the builder: 2 goes to CreateDsaKey and 48 to
 							' CreateKey. Any other value leaves foundKey Nothing, so the entry
@@ -51,11 +52,11 @@ Namespace App.Cryptography
 							' does not stay in the array.
 							ClearBuffer(privateKey, 0, privateKey.Length)
 						ElseIf AreEqual(GetKind(cursor), Messages.StringDecoder.GetString(31876)) Then
-							Dim document As New DerDocument(CType(GetBytes(keyData), Byte()))
+							Dim document As New PKCS8.EncryptedPrivateKeyInfo(CType(GetBytes(keyData), Byte()))
 							' Algorithm, salt and iteration count come from this entry's own
 							' document, not from the instance defaults.
 							Dim decrypted As Byte() = Decrypt(CStr(GetAlgorithmOid(document)), CType(GetSaltOf(document), Byte()), GetIterationsOf(document), CType(GetEncryptedDataOf(document), Byte()))
-							Dim reader As New ByteReader(decrypted)
+							Dim reader As New PKCS8.PrivateKeyInfo(decrypted)
 							Dim privateKey As Byte() = CType(ReadPayload(reader), Byte())
 							Dim keyType As Byte = privateKey(0)
 							If keyType = 2 Then
@@ -121,7 +122,7 @@ Namespace App.Cryptography
 					If AreEqual(GetKind(cursor), Messages.StringDecoder.GetString(31932)) Then
 						Dim bagValue As ASN1 = CType(GetValue(cursor), ASN1)
 						Dim certData As ASN1 = CType(GetItem(bagValue, 1), ASN1)
-						Dim writer As New AsnWriter(CType(GetBytes(certData), Byte()))
+						Dim writer As New PKCS7.ContentInfo(CType(GetBytes(certData), Byte()))
 						Dim bagEntry As New Entry(CType(GetBytes(GetItem(GetRawItems(writer), 0)), Byte()))
 						If BytesEqual(CType(GetRawData(certificate), Byte()), CType(GetRawData(bagEntry), Byte())) Then
 							If GetCount(bagValue) = 3 Then
@@ -264,7 +265,7 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function GetPayload(ByVal writer As Object) As Object
-			Return CType(writer, AsnWriter).GetContent()
+			Return CType(writer, PKCS7.ContentInfo).Content(0)
 		End Function
 
 		Friend Shared Function IsNotEqual(ByVal first As Object, ByVal second As Object) As Boolean
@@ -289,7 +290,7 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function GetRawItems(ByVal writer As Object) As Object
-			Return CType(writer, AsnWriter).GetElements()
+			Return CType(writer, PKCS7.ContentInfo).Content
 		End Function
 
 		Friend Shared Function InternString(ByVal text As Object) As Object

@@ -1,4 +1,6 @@
 Imports Mono.Security
+Imports Mono.Security.Cryptography
+Imports Mono.Security.X509
 Imports System.IO
 Imports System.Security.Cryptography
 Imports System.Text
@@ -38,8 +40,8 @@ Namespace App.Cryptography
 				End If
 			End If
 			Dim pfx As New ASN1(data)
-			Dim authSafe As New AsnWriter(pfx(1).GetBytes())
-			Dim safeData As Byte() = authSafe.GetContent().Value
+			Dim authSafe As New PKCS7.ContentInfo(pfx(1).GetBytes())
+			Dim safeData As Byte() = authSafe.Content(0).Value
 			If pfx.Count > 2 Then
 				Dim macData As ASN1 = pfx(2)
 				_iterations = 1
@@ -53,12 +55,12 @@ Namespace App.Cryptography
 			End If
 			Dim safes As New ASN1(safeData)
 			For i As Integer = 0 To safes.Count - 1
-				Dim safe As New AsnWriter(safes(i).GetBytes())
+				Dim safe As New PKCS7.ContentInfo(safes(i).GetBytes())
 				Dim bags As ASN1 = Nothing
-				If safe.ContentType = Mono.Security.PKCS7.Oid.data Then
-					bags = New ASN1(safe.GetContent().Value)
-				ElseIf safe.ContentType = Mono.Security.PKCS7.Oid.encryptedData Then
-					bags = New ASN1(CipherStore().Decrypt(New Mono.Security.PKCS7.EncryptedData(safe.GetContent().GetBytes())))
+				If safe.ContentType = PKCS7.Oid.data Then
+					bags = New ASN1(safe.Content(0).Value)
+				ElseIf safe.ContentType = PKCS7.Oid.encryptedData Then
+					bags = New ASN1(CipherStore().Decrypt(New PKCS7.EncryptedData(safe.Content(0).GetBytes())))
 				End If
 				For j As Integer = 0 To If(bags Is Nothing, 0, bags.Count) - 1
 					Dim bag As ASN1 = bags(j)
@@ -76,14 +78,14 @@ Namespace App.Cryptography
 			For Each cursor As KeyCursor In _entries
 				bags.Add(cursor.Element)
 			Next
-			Dim safe As New AsnWriter()
-			safe.ContentType = Mono.Security.PKCS7.Oid.data
-			safe.GetElements().Add(New ASN1(CByte(4), bags.GetBytes()))
+			Dim safe As New PKCS7.ContentInfo()
+			safe.ContentType = PKCS7.Oid.data
+			safe.Content.Add(New ASN1(CByte(4), bags.GetBytes()))
 			Dim safes As New ASN1(CByte(48))
 			safes.Add(GetAsn(safe))
-			Dim authSafe As New AsnWriter()
-			authSafe.ContentType = Mono.Security.PKCS7.Oid.data
-			authSafe.GetElements().Add(New ASN1(CByte(4), safes.GetBytes()))
+			Dim authSafe As New PKCS7.ContentInfo()
+			authSafe.ContentType = PKCS7.Oid.data
+			authSafe.Content.Add(New ASN1(CByte(4), safes.GetBytes()))
 			Dim pfx As New ASN1(CByte(48))
 			pfx.Add(New ASN1(CByte(2), New Byte() {3}))
 			pfx.Add(GetAsn(authSafe))
@@ -107,8 +109,8 @@ Namespace App.Cryptography
 		End Function
 
 		''' <summary>A Mono.Security store holding only this password, for its ciphers.</summary>
-		Private Function CipherStore() As Mono.Security.X509.PKCS12
-			Dim store As New Mono.Security.X509.PKCS12()
+		Private Function CipherStore() As PKCS12
+			Dim store As New PKCS12()
 			If _initVector IsNot Nothing Then
 				store.Password = Encoding.BigEndianUnicode.GetString(_initVector)
 			End If
@@ -125,8 +127,8 @@ Namespace App.Cryptography
 		''' </summary>
 		Private Function EncodeProtectedKey(ByVal key As AsymmetricAlgorithm, ByVal attributes As IDictionary) As ASN1
 			Dim plain As ASN1 = EncodePrivateKey(key, attributes)
-			Dim info As New DerDocument()
-			info.Algorithm = Mono.Security.X509.PKCS12.pbeWithSHAAnd3KeyTripleDESCBC
+			Dim info As New PKCS8.EncryptedPrivateKeyInfo()
+			info.Algorithm = PKCS12.pbeWithSHAAnd3KeyTripleDESCBC
 			info.IterationCount = _iterations
 			info.EncryptedData = CipherStore().Encrypt(info.Algorithm, info.Salt, _iterations, plain(1).Value)
 			Dim bagValue As New ASN1(CByte(160))
@@ -277,20 +279,20 @@ Namespace App.Cryptography
 			Return CType(entry, Entry).RawData
 		End Function
 
-		Friend Shared Function GetBytes(ByVal keyInfo As ByteReader) As Object
+		Friend Shared Function GetBytes(ByVal keyInfo As PKCS8.PrivateKeyInfo) As Object
 			Return keyInfo.GetBytes()
 		End Function
 
 		Friend Shared Sub SetAlgorithm(ByVal keyInfo As Object, ByVal oid As Object)
-			CType(keyInfo, ByteReader).Algorithm = DirectCast(oid, String)
+			CType(keyInfo, PKCS8.PrivateKeyInfo).Algorithm = DirectCast(oid, String)
 		End Sub
 
 		Friend Shared Sub SetPrivateKey(ByVal keyInfo As Object, ByVal key As Object)
-			CType(keyInfo, ByteReader).PrivateKey = CType(key, Byte())
+			CType(keyInfo, PKCS8.PrivateKeyInfo).PrivateKey = CType(key, Byte())
 		End Sub
 
 		Friend Shared Function GetPrivateKey(ByVal keyInfo As Object) As Object
-			Return CType(keyInfo, ByteReader).PrivateKey
+			Return CType(keyInfo, PKCS8.PrivateKeyInfo).PrivateKey
 		End Function
 
 		Friend Shared Function GetKeyData(ByVal keyInfo As Object) As Object
@@ -302,7 +304,7 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function GetAlgorithm(ByVal document As Object) As Object
-			Return CType(document, DerDocument).Algorithm
+			Return CType(document, PKCS8.EncryptedPrivateKeyInfo).Algorithm
 		End Function
 
 		Friend Shared Function GetAlgorithmOid(ByVal document As Object) As Object
@@ -310,7 +312,7 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function GetSalt(ByVal document As Object) As Object
-			Return CType(document, DerDocument).Salt
+			Return CType(document, PKCS8.EncryptedPrivateKeyInfo).Salt
 		End Function
 
 		Friend Shared Function GetSaltOf(ByVal document As Object) As Object
@@ -318,7 +320,7 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function GetIterationCount(ByVal document As Object) As Integer
-			Return CType(document, DerDocument).IterationCount
+			Return CType(document, PKCS8.EncryptedPrivateKeyInfo).IterationCount
 		End Function
 
 		Friend Shared Function GetIterations(ByVal document As Object) As Integer
@@ -330,7 +332,7 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function GetEncryptedData(ByVal document As Object) As Object
-			Return CType(document, DerDocument).EncryptedData
+			Return CType(document, PKCS8.EncryptedPrivateKeyInfo).EncryptedData
 		End Function
 
 		Friend Shared Function GetEncryptedDataOf(ByVal document As Object) As Object
@@ -338,23 +340,23 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Sub SetContentType(ByVal content As Object, ByVal oid As Object)
-			CType(content, AsnWriter).ContentType = DirectCast(oid, String)
+			CType(content, PKCS7.ContentInfo).ContentType = DirectCast(oid, String)
 		End Sub
 
 		Friend Shared Function GetAsn(ByVal content As Object) As ASN1
-			Return CType(content, AsnWriter).ASN1
+			Return CType(content, PKCS7.ContentInfo).ASN1
 		End Function
 
 		Friend Shared Function EncodeRsaKey(ByVal key As RSA) As Byte()
-			Return Mono.Security.Cryptography.PKCS8.PrivateKeyInfo.Encode(key)
+			Return PKCS8.PrivateKeyInfo.Encode(key)
 		End Function
 
 		Friend Shared Function EncodeDsaKey(ByVal key As DSA) As Byte()
-			Return Mono.Security.Cryptography.PKCS8.PrivateKeyInfo.Encode(key)
+			Return PKCS8.PrivateKeyInfo.Encode(key)
 		End Function
 
 		Friend Shared Function DecodeRsa(ByVal keyData As Object) As Object
-			Return Mono.Security.Cryptography.PKCS8.PrivateKeyInfo.DecodeRSA(CType(keyData, Byte()))
+			Return PKCS8.PrivateKeyInfo.DecodeRSA(CType(keyData, Byte()))
 		End Function
 
 		Friend Shared Function DecodeRsaKey(ByVal keyData As Object) As Object
@@ -366,7 +368,7 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Function DecodeDsa(ByVal keyData As Object, ByVal parameters As DSAParameters) As Object
-			Return Mono.Security.Cryptography.PKCS8.PrivateKeyInfo.DecodeDSA(CType(keyData, Byte()), parameters)
+			Return PKCS8.PrivateKeyInfo.DecodeDSA(CType(keyData, Byte()), parameters)
 		End Function
 
 		Friend Shared Function DecodeDsaKey(ByVal keyData As Object, ByVal parameters As DSAParameters) As Object
@@ -386,23 +388,23 @@ Namespace App.Cryptography
 		End Function
 
 		Friend Shared Sub SetHashName(ByVal setup As Object, ByVal name As Object)
-			CType(setup, CipherSetup).HashName = DirectCast(name, String)
+			CType(setup, PKCS12.DeriveBytes).HashName = DirectCast(name, String)
 		End Sub
 
 		Friend Shared Sub SetPassword(ByVal setup As Object, ByVal password As Object)
-			CType(setup, CipherSetup).Password = CType(password, Byte())
+			CType(setup, PKCS12.DeriveBytes).Password = CType(password, Byte())
 		End Sub
 
 		Friend Shared Sub SetSalt(ByVal setup As Object, ByVal salt As Object)
-			CType(setup, CipherSetup).Salt = CType(salt, Byte())
+			CType(setup, PKCS12.DeriveBytes).Salt = CType(salt, Byte())
 		End Sub
 
 		Friend Shared Sub SetIterationCount(ByVal setup As Object, ByVal count As Integer)
-			CType(setup, CipherSetup).IterationCount = count
+			CType(setup, PKCS12.DeriveBytes).IterationCount = count
 		End Sub
 
 		Friend Shared Function DeriveMacKey(ByVal setup As Object, ByVal size As Integer) As Object
-			Return CType(setup, CipherSetup).DeriveMAC(size)
+			Return CType(setup, PKCS12.DeriveBytes).DeriveMAC(size)
 		End Function
 
 		Friend Shared Function CreateHmac() As Object

@@ -1,4 +1,6 @@
 Imports Mono.Security
+Imports Mono.Security.Cryptography
+Imports Mono.Security.X509
 Imports System.Runtime.CompilerServices
 Imports System.Security.Cryptography
 
@@ -15,7 +17,7 @@ Namespace App.Cryptography
         ''' </summary>
         <MethodImpl(MethodImplOptions.NoInlining)>
         Private Function EncodePrivateKey(ByVal key As AsymmetricAlgorithm, ByVal attributes As IDictionary) As ASN1
-            Dim keyInfo As New ByteReader()
+            Dim keyInfo As New PKCS8.PrivateKeyInfo()
             If TypeOf key Is RSA Then
                 SetAlgorithm(keyInfo, Literals.LiteralTable.GetString(29106))
                 SetPrivateKey(keyInfo, EncodeRsaKey(DirectCast(key, RSA)))
@@ -120,7 +122,7 @@ Namespace App.Cryptography
         <MethodImpl(MethodImplOptions.NoInlining)>
         Private Function DecodeKeyData(ByVal entry As Entry, ByVal attributes As IDictionary) As ASN1
             Dim rawData As New ASN1(CByte(4), DirectCast(GetRawData(entry), Byte()))
-            Dim content As New AsnWriter()
+            Dim content As New PKCS7.ContentInfo()
             SetContentType(content, Literals.LiteralTable.GetString(29734))
             AddElement(GetRawItems(content), rawData)
             Dim bagValue As New ASN1(CByte(160))
@@ -204,7 +206,7 @@ Namespace App.Cryptography
         ''' </summary>
         <MethodImpl(MethodImplOptions.NoInlining)>
         Private Function DeriveHmacSha1Key(ByVal password As Byte(), ByVal salt As Byte(), ByVal iterations As Integer, ByVal data As Byte()) As Byte()
-            Dim setup As New CipherSetup()
+            Dim setup As New PKCS12.DeriveBytes()
             SetHashName(setup, Messages.StringDecoder.GetString(30158))
             SetPassword(setup, password)
             SetSalt(setup, salt)
