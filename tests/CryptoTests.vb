@@ -160,7 +160,7 @@ Public Class CryptoTests
     Public Sub WorkFactor_BelowThirtyTwoThrows()
         Try
             KeyBlobCodec.SetWorkFactor(32)
-            Assert.Equal(32, KeyBlobCodec.ReadWorkFactor())
+            Assert.Equal(32, KeyBlobCodec.GetWorkFactor())
             Assert.Throws(Of ArgumentOutOfRangeException)(Sub() KeyBlobCodec.SetWorkFactor(31))
             Assert.Equal(32, KeyBlobCodec.GetWorkFactor())
         Finally

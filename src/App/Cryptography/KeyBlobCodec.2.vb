@@ -21,7 +21,7 @@ Namespace App.Cryptography
 			Dim i As Integer = 0
 			While index = -1 AndAlso i < GetListCount(_entries)
 				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
-				If MatchesId(GetEntryId(cursor), Messages.StringDecoder.GetString(30812)) Then
+				If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(30812)) Then
 					Dim element As ASN1 = DirectCast(GetElement(cursor), ASN1)
 					Dim value As ASN1 = DirectCast(GetItem(element, 1), ASN1)
 					Dim writer As New PKCS7.ContentInfo(DirectCast(GetBytes(value), Byte()))
@@ -43,7 +43,7 @@ Namespace App.Cryptography
 									Dim attribute As ASN1 = DirectCast(GetItem(entryAttributes, j), ASN1)
 									Dim attributeId As ASN1 = DirectCast(GetItem(attribute, 0), ASN1)
 									Dim oid As String = DirectCast(ResolveString(attributeId), String)
-									Dim expectedValues As ArrayList = DirectCast(GetValue(attributes, oid), ArrayList)
+									Dim expectedValues As ArrayList = DirectCast(LookupValue(attributes, oid), ArrayList)
 									If expectedValues IsNot Nothing Then
 										Dim attributeValues As ASN1 = DirectCast(GetItem(attribute, 1), ASN1)
 										If GetListCount(expectedValues) = GetCount(attributeValues) Then
@@ -89,7 +89,7 @@ Namespace App.Cryptography
 			If GetKeySize(first) <> GetKeySize(second) Then
 				Return False
 			End If
-			Return TextEquals(ToXml(first, False), ToXml(second, False))
+			Return StringsEqual(ToXml(first, False), ToXml(second, False))
 		End Function
 
 		Public Sub Encode(key As AsymmetricAlgorithm)
@@ -106,7 +106,7 @@ Namespace App.Cryptography
 			Dim i As Integer = 0
 			While Not found AndAlso i < GetListCount(_entries)
 				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
-				If MatchesId(GetEntryId(cursor), Messages.StringDecoder.GetString(30868)) Then
+				If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(30868)) Then
 					Dim value As ASN1 = DirectCast(GetItem(GetElement(cursor), 1), ASN1)
 					Dim document As New PKCS8.EncryptedPrivateKeyInfo(DirectCast(GetBytes(value), Byte()))
 					Dim decrypted As Byte() = Decrypt(DirectCast(GetAlgorithm(document), String), DirectCast(GetSalt(document), Byte()), GetIterationCount(document), DirectCast(GetEncryptedData(document), Byte()))
@@ -154,7 +154,7 @@ Namespace App.Cryptography
 			Dim i As Integer = 0
 			While index = -1 AndAlso i < GetListCount(_entries)
 				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
-				If MatchesId(GetEntryId(cursor), Messages.StringDecoder.GetString(31036)) Then
+				If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31036)) Then
 					Dim value As ASN1 = DirectCast(GetItem(GetElement(cursor), 1), ASN1)
 					Dim document As New PKCS8.EncryptedPrivateKeyInfo(DirectCast(GetBytes(value), Byte()))
 					Dim decrypted As Byte() = Decrypt(DirectCast(GetAlgorithm(document), String), DirectCast(GetSalt(document), Byte()), GetIterationCount(document), DirectCast(GetEncryptedData(document), Byte()))
@@ -202,7 +202,7 @@ Namespace App.Cryptography
 			Dim i As Integer = 0
 			While Not found AndAlso i < GetListCount(_entries)
 				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
-				If MatchesId(GetEntryId(cursor), Messages.StringDecoder.GetString(31148)) Then
+				If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31148)) Then
 					Dim value As ASN1 = DirectCast(GetItem(GetElement(cursor), 1), ASN1)
 					Dim reader As New PKCS8.PrivateKeyInfo(DirectCast(GetBytes(value), Byte()))
 					Dim privateKey As Byte() = DirectCast(GetPrivateKey(reader), Byte())

@@ -13,9 +13,9 @@ Namespace App.Cryptography
             Do While foundIndex = -1 AndAlso i < GetListCount(_entries)
                 Dim bag As KeyCursor = CType(GetListItem(_entries, i), KeyCursor)
                 If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31316)) Then
-                    Dim bagValue As ASN1 = CType(GetItem(GetBagElement(bag), 1), ASN1)
+                    Dim bagValue As ASN1 = CType(GetItem(GetElement(bag), 1), ASN1)
                     Dim reader As New PKCS8.PrivateKeyInfo(CType(GetBytes(bagValue), Byte()))
-                    Dim keyData As Byte() = CType(GetKeyData(reader), Byte())
+                    Dim keyData As Byte() = CType(GetPrivateKey(reader), Byte())
                     Dim candidate As AsymmetricAlgorithm = Nothing
                     ' The lead byte of the decoded key picks the decoder: 2 goes to the DSA path
                     ' and &H30 to the RSA path. Any other value clears the buffer before throwing,
@@ -23,9 +23,9 @@ Namespace App.Cryptography
                     Select Case keyData(0)
                         Case 2
                             Dim dsaParams As New DSAParameters()
-                            candidate = CType(DecodeDsaKey(keyData, dsaParams), AsymmetricAlgorithm)
+                            candidate = CType(DecodeDsa(keyData, dsaParams), AsymmetricAlgorithm)
                         Case &H30
-                            candidate = CType(DecodeRsaKey(keyData), AsymmetricAlgorithm)
+                            candidate = CType(DecodeRsa(keyData), AsymmetricAlgorithm)
                         Case Else
                             ClearBuffer(keyData, 0, keyData.Length)
                             Throw New CryptographicException(Messages.StringDecoder.GetString(31372))
@@ -50,7 +50,7 @@ Namespace App.Cryptography
         Public Function ReadAsymmetricKey(attributes As IDictionary) As AsymmetricAlgorithm
             For Each bag As KeyCursor In _entries
                 If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31428)) OrElse StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31484)) Then
-                    Dim element As ASN1 = CType(GetBagElement(bag), ASN1)
+                    Dim element As ASN1 = CType(GetElement(bag), ASN1)
                     ' Only elements with exactly three items are checked, with item 1 as the value
                     ' and item 2 as the attributes. Any other shape is skipped rather than
                     ' rejected.
@@ -91,15 +91,15 @@ Namespace App.Cryptography
                             Dim result As AsymmetricAlgorithm = Nothing
                             If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31540)) Then
                                 Dim reader As New PKCS8.PrivateKeyInfo(CType(GetBytes(bagValue), Byte()))
-                                Dim keyData As Byte() = CType(GetKeyData(reader), Byte())
+                                Dim keyData As Byte() = CType(GetPrivateKey(reader), Byte())
                                 ' Unlike ReadKeyInto, an unrecognised lead byte here does not
                                 ' throw and leaves result as Nothing.
                                 Select Case keyData(0)
                                     Case 2
                                         Dim dsaParams As New DSAParameters()
-                                        result = CType(DecodeDsaKey(keyData, dsaParams), AsymmetricAlgorithm)
+                                        result = CType(DecodeDsa(keyData, dsaParams), AsymmetricAlgorithm)
                                     Case &H30
-                                        result = CType(DecodeRsaKey(keyData), AsymmetricAlgorithm)
+                                        result = CType(DecodeRsa(keyData), AsymmetricAlgorithm)
                                 End Select
                                 ClearBuffer(keyData, 0, keyData.Length)
                             ElseIf StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31596)) Then
@@ -107,15 +107,15 @@ Namespace App.Cryptography
                                 ' Salt, iteration count and algorithm all come from the stored
                                 ' document, so the same password gives different keys for
                                 ' different entries.
-                                Dim decrypted As Byte() = Decrypt(CStr(GetAlgorithmOid(document)), CType(GetSalt(document), Byte()), GetIterations(document), CType(GetEncryptedData(document), Byte()))
+                                Dim decrypted As Byte() = Decrypt(CStr(GetAlgorithm(document)), CType(GetSalt(document), Byte()), GetIterationCount(document), CType(GetEncryptedData(document), Byte()))
                                 Dim reader As New PKCS8.PrivateKeyInfo(decrypted)
-                                Dim keyData As Byte() = CType(GetKeyData(reader), Byte())
+                                Dim keyData As Byte() = CType(GetPrivateKey(reader), Byte())
                                 Select Case keyData(0)
                                     Case 2
                                         Dim dsaParams As New DSAParameters()
-                                        result = CType(DecodeDsaKey(keyData, dsaParams), AsymmetricAlgorithm)
+                                        result = CType(DecodeDsa(keyData, dsaParams), AsymmetricAlgorithm)
                                     Case &H30
-                                        result = CType(DecodeRsaKey(keyData), AsymmetricAlgorithm)
+                                        result = CType(DecodeRsa(keyData), AsymmetricAlgorithm)
                                 End Select
                                 ClearBuffer(keyData, 0, keyData.Length)
                                 ' Both the decrypted blob and the extracted key bytes are wiped
@@ -136,7 +136,7 @@ Namespace App.Cryptography
         Public Function ReadEncodedKey(attributes As IDictionary) As Entry
             For Each bag As KeyCursor In _entries
                 If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31652)) Then
-                    Dim element As ASN1 = CType(GetBagElement(bag), ASN1)
+                    Dim element As ASN1 = CType(GetElement(bag), ASN1)
                     If GetCount(element) = 3 Then
                         Dim bagAttributes As ASN1 = CType(GetItem(element, 2), ASN1)
                         Dim matchCount As Integer = 0

@@ -27,43 +27,43 @@ Namespace App.Cryptography
 		''' </summary>
 		Public Function ExtractAsymmetricEntries(ByVal key As AsymmetricAlgorithm) As IDictionary
 			Dim result As IDictionary = New Hashtable()
-			Dim enumerator As IEnumerator = CType(GetEnumeratorOf(_entries), IEnumerator)
+			Dim enumerator As IEnumerator = CType(GetListEnumerator(_entries), IEnumerator)
 			Try
-				While MoveNextItem(enumerator)
+				While MoveNext(enumerator)
 					Dim cursor As KeyCursor = CType(GetCurrent(enumerator), KeyCursor)
-					If AreEqual(GetKind(cursor), Messages.StringDecoder.GetString(31708)) OrElse AreEqual(GetKind(cursor), Messages.StringDecoder.GetString(31764)) Then
-						Dim bagValue As ASN1 = CType(GetValue(cursor), ASN1)
+					If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31708)) OrElse StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31764)) Then
+						Dim bagValue As ASN1 = CType(GetElement(cursor), ASN1)
 						Dim keyData As ASN1 = CType(GetItem(bagValue, 1), ASN1)
 						Dim foundKey As AsymmetricAlgorithm = Nothing
-						If AreEqual(GetKind(cursor), Messages.StringDecoder.GetString(31820)) Then
+						If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31820)) Then
 							Dim reader As New PKCS8.PrivateKeyInfo(CType(GetBytes(keyData), Byte()))
-							Dim privateKey As Byte() = CType(ReadPayload(reader), Byte())
-							' The first byte picks the builder: 2 goes to CreateDsaKey and 48 to
-							' CreateKey. Any other value leaves foundKey Nothing, so the entry
+							Dim privateKey As Byte() = CType(GetPrivateKey(reader), Byte())
+							' The first byte picks the builder: 2 goes to DecodeDsa and 48 to
+							' DecodeRsa. Any other value leaves foundKey Nothing, so the entry
 							' fails the check below.
 							Dim keyType As Byte = privateKey(0)
 							If keyType = 2 Then
 								Dim dsaParams As New DSAParameters()
-								foundKey = CType(CreateDsaKey(privateKey, dsaParams), AsymmetricAlgorithm)
+								foundKey = CType(DecodeDsa(privateKey, dsaParams), AsymmetricAlgorithm)
 							ElseIf keyType = 48 Then
-								foundKey = CType(CreateKey(privateKey), AsymmetricAlgorithm)
+								foundKey = CType(DecodeRsa(privateKey), AsymmetricAlgorithm)
 							End If
 							' Zeroes the key bytes once the key object exists, so the plaintext
 							' does not stay in the array.
 							ClearBuffer(privateKey, 0, privateKey.Length)
-						ElseIf AreEqual(GetKind(cursor), Messages.StringDecoder.GetString(31876)) Then
+						ElseIf StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31876)) Then
 							Dim document As New PKCS8.EncryptedPrivateKeyInfo(CType(GetBytes(keyData), Byte()))
 							' Algorithm, salt and iteration count come from this entry's own
 							' document, not from the instance defaults.
-							Dim decrypted As Byte() = Decrypt(CStr(GetAlgorithmOid(document)), CType(GetSaltOf(document), Byte()), GetIterationsOf(document), CType(GetEncryptedDataOf(document), Byte()))
+							Dim decrypted As Byte() = Decrypt(CStr(GetAlgorithm(document)), CType(GetSalt(document), Byte()), GetIterationCount(document), CType(GetEncryptedData(document), Byte()))
 							Dim reader As New PKCS8.PrivateKeyInfo(decrypted)
-							Dim privateKey As Byte() = CType(ReadPayload(reader), Byte())
+							Dim privateKey As Byte() = CType(GetPrivateKey(reader), Byte())
 							Dim keyType As Byte = privateKey(0)
 							If keyType = 2 Then
 								Dim dsaParams As New DSAParameters()
-								foundKey = CType(CreateDsaKey(privateKey, dsaParams), AsymmetricAlgorithm)
+								foundKey = CType(DecodeDsa(privateKey, dsaParams), AsymmetricAlgorithm)
 							ElseIf keyType = 48 Then
-								foundKey = CType(CreateKey(privateKey), AsymmetricAlgorithm)
+								foundKey = CType(DecodeRsa(privateKey), AsymmetricAlgorithm)
 							End If
 							ClearBuffer(privateKey, 0, privateKey.Length)
 							' Both the extracted payload and the whole decrypted buffer are
@@ -88,7 +88,7 @@ Namespace App.Cryptography
 									Dim j As Integer = 0
 									While j < GetCount(valueSet)
 										Dim valueElement As ASN1 = CType(GetItem(valueSet, j), ASN1)
-										AddItem(values, GetBytes(valueElement))
+										AddListItem(values, GetBytes(valueElement))
 										j += 1
 									End While
 									StoreValue(result, attributeName, values)
@@ -115,12 +115,12 @@ Namespace App.Cryptography
 		''' </summary>
 		Public Function ExtractSecretEntries(ByVal certificate As Entry) As IDictionary
 			Dim result As IDictionary = New Hashtable()
-			Dim enumerator As IEnumerator = CType(GetEnumeratorOf(_entries), IEnumerator)
+			Dim enumerator As IEnumerator = CType(GetListEnumerator(_entries), IEnumerator)
 			Try
-				While MoveNextItem(enumerator)
+				While MoveNext(enumerator)
 					Dim cursor As KeyCursor = CType(GetCurrent(enumerator), KeyCursor)
-					If AreEqual(GetKind(cursor), Messages.StringDecoder.GetString(31932)) Then
-						Dim bagValue As ASN1 = CType(GetValue(cursor), ASN1)
+					If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31932)) Then
+						Dim bagValue As ASN1 = CType(GetElement(cursor), ASN1)
 						Dim certData As ASN1 = CType(GetItem(bagValue, 1), ASN1)
 						Dim writer As New PKCS7.ContentInfo(CType(GetBytes(certData), Byte()))
 						Dim bagEntry As New Entry(CType(GetBytes(GetItem(GetRawItems(writer), 0)), Byte()))
@@ -137,7 +137,7 @@ Namespace App.Cryptography
 									Dim j As Integer = 0
 									While j < GetCount(valueSet)
 										Dim valueElement As ASN1 = CType(GetItem(valueSet, j), ASN1)
-										AddItem(values, GetBytes(valueElement))
+										AddListItem(values, GetBytes(valueElement))
 										j += 1
 									End While
 									StoreValue(result, attributeName, values)
@@ -200,14 +200,14 @@ Namespace App.Cryptography
 			If fileName Is Nothing Then
 				Throw New ArgumentNullException(Messages.StringDecoder.GetString(32104))
 			End If
-			Return New KeyBlobCodec(CType(ReadFileData(fileName), Byte()))
+			Return New KeyBlobCodec(CType(ReadFileBytes(fileName), Byte()))
 		End Function
 
 		Public Shared Function LoadFromFileWithPassword(ByVal fileName As String, ByVal password As String) As KeyBlobCodec
 			If fileName Is Nothing Then
 				Throw New ArgumentNullException(Messages.StringDecoder.GetString(32124))
 			End If
-			Return New KeyBlobCodec(CType(ReadFileData(fileName), Byte()), password)
+			Return New KeyBlobCodec(CType(ReadFileBytes(fileName), Byte()), password)
 		End Function
 
 #End Region
@@ -247,10 +247,6 @@ Namespace App.Cryptography
 			End If
 			_workFactor = value
 		End Sub
-
-		Friend Shared Function ReadWorkFactor() As Integer
-			Return GetWorkFactor()
-		End Function
 
 #End Region
 

@@ -163,20 +163,12 @@ Namespace App.Cryptography
 			CType(list, ArrayList).Add(item)
 		End Sub
 
-		Friend Shared Sub AddItem(ByVal list As Object, ByVal item As Object)
-			AddListItem(list, item)
-		End Sub
-
 		Friend Shared Sub RemoveListItem(ByVal list As Object, ByVal index As Integer)
 			CType(list, ArrayList).RemoveAt(index)
 		End Sub
 
 		Friend Shared Function GetListEnumerator(ByVal list As Object) As Object
 			Return CType(list, ArrayList).GetEnumerator()
-		End Function
-
-		Friend Shared Function GetEnumeratorOf(ByVal list As Object) As Object
-			Return GetListEnumerator(list)
 		End Function
 
 		Friend Shared Function GetDictionaryEnumerator(ByVal dictionary As Object) As Object
@@ -195,20 +187,12 @@ Namespace App.Cryptography
 			Return CType(enumerator, IEnumerator).MoveNext()
 		End Function
 
-		Friend Shared Function MoveNextItem(ByVal enumerator As Object) As Boolean
-			Return MoveNext(enumerator)
-		End Function
-
 		Friend Shared Function GetCurrent(ByVal enumerator As Object) As Object
 			Return CType(enumerator, IEnumerator).Current
 		End Function
 
-		Friend Shared Function GetValue(ByVal dictionary As Object, ByVal key As Object) As Object
-			Return CType(dictionary, IDictionary)(key)
-		End Function
-
 		Friend Shared Function LookupValue(ByVal dictionary As Object, ByVal key As Object) As Object
-			Return GetValue(dictionary, key)
+			Return CType(dictionary, IDictionary)(key)
 		End Function
 
 		Friend Shared Sub StoreValue(ByVal dictionary As Object, ByVal key As Object, ByVal value As Object)
@@ -223,18 +207,6 @@ Namespace App.Cryptography
 			Return String.Equals(DirectCast(first, String), DirectCast(second, String))
 		End Function
 
-		Friend Shared Function MatchesId(ByVal first As Object, ByVal second As Object) As Boolean
-			Return StringsEqual(first, second)
-		End Function
-
-		Friend Shared Function AreEqual(ByVal first As Object, ByVal second As Object) As Boolean
-			Return StringsEqual(first, second)
-		End Function
-
-		Friend Shared Function TextEquals(ByVal first As Object, ByVal second As Object) As Boolean
-			Return StringsEqual(first, second)
-		End Function
-
 		Friend Shared Function BytesEqual(ByVal first As Object, ByVal second As Object) As Boolean
 			Return CType(first, Byte()).SequenceEqual(CType(second, Byte()))
 		End Function
@@ -243,24 +215,8 @@ Namespace App.Cryptography
 			Return CType(cursor, KeyCursor).BagId
 		End Function
 
-		Friend Shared Function GetEntryId(ByVal cursor As Object) As Object
-			Return GetBagId(cursor)
-		End Function
-
-		Friend Shared Function GetKind(ByVal cursor As Object) As Object
-			Return GetBagId(cursor)
-		End Function
-
 		Friend Shared Function GetElement(ByVal cursor As Object) As Object
 			Return CType(cursor, KeyCursor).Element
-		End Function
-
-		Friend Shared Function GetBagElement(ByVal cursor As Object) As Object
-			Return GetElement(cursor)
-		End Function
-
-		Friend Shared Function GetValue(ByVal cursor As Object) As Object
-			Return GetElement(cursor)
 		End Function
 
 		Friend Shared Function CreateOid(ByVal oid As Object) As ASN1
@@ -295,48 +251,20 @@ Namespace App.Cryptography
 			Return CType(keyInfo, PKCS8.PrivateKeyInfo).PrivateKey
 		End Function
 
-		Friend Shared Function GetKeyData(ByVal keyInfo As Object) As Object
-			Return GetPrivateKey(keyInfo)
-		End Function
-
-		Friend Shared Function ReadPayload(ByVal keyInfo As Object) As Object
-			Return GetPrivateKey(keyInfo)
-		End Function
-
 		Friend Shared Function GetAlgorithm(ByVal document As Object) As Object
 			Return CType(document, PKCS8.EncryptedPrivateKeyInfo).Algorithm
-		End Function
-
-		Friend Shared Function GetAlgorithmOid(ByVal document As Object) As Object
-			Return GetAlgorithm(document)
 		End Function
 
 		Friend Shared Function GetSalt(ByVal document As Object) As Object
 			Return CType(document, PKCS8.EncryptedPrivateKeyInfo).Salt
 		End Function
 
-		Friend Shared Function GetSaltOf(ByVal document As Object) As Object
-			Return GetSalt(document)
-		End Function
-
 		Friend Shared Function GetIterationCount(ByVal document As Object) As Integer
 			Return CType(document, PKCS8.EncryptedPrivateKeyInfo).IterationCount
 		End Function
 
-		Friend Shared Function GetIterations(ByVal document As Object) As Integer
-			Return GetIterationCount(document)
-		End Function
-
-		Friend Shared Function GetIterationsOf(ByVal document As Object) As Integer
-			Return GetIterationCount(document)
-		End Function
-
 		Friend Shared Function GetEncryptedData(ByVal document As Object) As Object
 			Return CType(document, PKCS8.EncryptedPrivateKeyInfo).EncryptedData
-		End Function
-
-		Friend Shared Function GetEncryptedDataOf(ByVal document As Object) As Object
-			Return GetEncryptedData(document)
 		End Function
 
 		Friend Shared Sub SetContentType(ByVal content As Object, ByVal oid As Object)
@@ -359,24 +287,8 @@ Namespace App.Cryptography
 			Return PKCS8.PrivateKeyInfo.DecodeRSA(CType(keyData, Byte()))
 		End Function
 
-		Friend Shared Function DecodeRsaKey(ByVal keyData As Object) As Object
-			Return DecodeRsa(keyData)
-		End Function
-
-		Friend Shared Function CreateKey(ByVal keyData As Object) As Object
-			Return DecodeRsa(keyData)
-		End Function
-
 		Friend Shared Function DecodeDsa(ByVal keyData As Object, ByVal parameters As DSAParameters) As Object
 			Return PKCS8.PrivateKeyInfo.DecodeDSA(CType(keyData, Byte()), parameters)
-		End Function
-
-		Friend Shared Function DecodeDsaKey(ByVal keyData As Object, ByVal parameters As DSAParameters) As Object
-			Return DecodeDsa(keyData, parameters)
-		End Function
-
-		Friend Shared Function CreateDsaKey(ByVal keyData As Object, ByVal parameters As DSAParameters) As Object
-			Return DecodeDsa(keyData, parameters)
 		End Function
 
 		Friend Shared Function GetKeySize(ByVal key As Object) As Integer
@@ -426,10 +338,6 @@ Namespace App.Cryptography
 		Friend Shared Sub SetIterations(ByVal codec As Object, ByVal count As Integer)
 			CType(codec, KeyBlobCodec)._iterations = count
 		End Sub
-
-		Friend Shared Function ReadFileData(ByVal fileName As Object) As Object
-			Return ReadFileBytes(DirectCast(fileName, String))
-		End Function
 
 		Friend Shared Function CreateFile(ByVal fileName As Object) As Object
 			Return File.Create(DirectCast(fileName, String))
