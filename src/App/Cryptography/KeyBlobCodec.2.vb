@@ -22,17 +22,17 @@ Namespace App.Cryptography
 			While index = -1 AndAlso i < GetListCount(_entries)
 				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
 				If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(30812)) Then
-					Dim element As ASN1 = DirectCast(GetElement(cursor), ASN1)
-					Dim value As ASN1 = DirectCast(GetItem(element, 1), ASN1)
-					Dim writer As New PKCS7.ContentInfo(DirectCast(GetBytes(value), Byte()))
-					Dim other As New Entry(DirectCast(GetBytes(GetItem(GetRawItems(writer), 0)), Byte()))
-					If BytesEqual(DirectCast(GetRawData(entry), Byte()), DirectCast(GetRawData(other), Byte())) Then
+					Dim element As ASN1 = GetElement(cursor)
+					Dim value As ASN1 = GetItem(element, 1)
+					Dim writer As New PKCS7.ContentInfo(GetBytes(value))
+					Dim other As New Entry(GetBytes(GetItem(GetRawItems(writer), 0)))
+					If BytesEqual(GetRawData(entry), GetRawData(other)) Then
 						' With Nothing attributes the data match alone decides. Otherwise the
 						' entry must carry an attribute set as its third item, so an entry without
 						' one never matches.
 						If attributes IsNot Nothing Then
 							If GetCount(element) = 3 Then
-								Dim entryAttributes As ASN1 = DirectCast(GetItem(element, 2), ASN1)
+								Dim entryAttributes As ASN1 = GetItem(element, 2)
 								Dim attributesFound As Integer = 0
 								Dim j As Integer = 0
 								' Each stored attribute needs an expected list under its OID with
@@ -40,19 +40,19 @@ Namespace App.Cryptography
 								' Dictionary keys the entry lacks are ignored, and an empty stored
 								' set matches any dictionary.
 								While j < GetCount(entryAttributes)
-									Dim attribute As ASN1 = DirectCast(GetItem(entryAttributes, j), ASN1)
-									Dim attributeId As ASN1 = DirectCast(GetItem(attribute, 0), ASN1)
-									Dim oid As String = DirectCast(ResolveString(attributeId), String)
+									Dim attribute As ASN1 = GetItem(entryAttributes, j)
+									Dim attributeId As ASN1 = GetItem(attribute, 0)
+									Dim oid As String = ResolveString(attributeId)
 									Dim expectedValues As ArrayList = DirectCast(LookupValue(attributes, oid), ArrayList)
 									If expectedValues IsNot Nothing Then
-										Dim attributeValues As ASN1 = DirectCast(GetItem(attribute, 1), ASN1)
+										Dim attributeValues As ASN1 = GetItem(attribute, 1)
 										If GetListCount(expectedValues) = GetCount(attributeValues) Then
 											Dim valuesFound As Integer = 0
 											Dim k As Integer = 0
 											While k < GetCount(attributeValues)
-												Dim attributeValue As ASN1 = DirectCast(GetItem(attributeValues, k), ASN1)
+												Dim attributeValue As ASN1 = GetItem(attributeValues, k)
 												Dim expected As Byte() = DirectCast(GetListItem(expectedValues, k), Byte())
-												If BytesEqual(expected, DirectCast(GetBytes(attributeValue), Byte())) Then
+												If BytesEqual(expected, GetBytes(attributeValue)) Then
 													valuesFound += 1
 												End If
 												k += 1
@@ -107,11 +107,11 @@ Namespace App.Cryptography
 			While Not found AndAlso i < GetListCount(_entries)
 				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
 				If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(30868)) Then
-					Dim value As ASN1 = DirectCast(GetItem(GetElement(cursor), 1), ASN1)
-					Dim document As New PKCS8.EncryptedPrivateKeyInfo(DirectCast(GetBytes(value), Byte()))
-					Dim decrypted As Byte() = Decrypt(DirectCast(GetAlgorithm(document), String), DirectCast(GetSalt(document), Byte()), GetIterationCount(document), DirectCast(GetEncryptedData(document), Byte()))
+					Dim value As ASN1 = GetItem(GetElement(cursor), 1)
+					Dim document As New PKCS8.EncryptedPrivateKeyInfo(GetBytes(value))
+					Dim decrypted As Byte() = Decrypt(GetAlgorithm(document), GetSalt(document), GetIterationCount(document), GetEncryptedData(document))
 					Dim reader As New PKCS8.PrivateKeyInfo(decrypted)
-					Dim privateKey As Byte() = DirectCast(GetPrivateKey(reader), Byte())
+					Dim privateKey As Byte() = GetPrivateKey(reader)
 					Dim candidate As AsymmetricAlgorithm = Nothing
 					' The first byte selects the decoder. An unknown value wipes both buffers
 					' before throwing, because the wipe after the Select is never reached on that
@@ -119,9 +119,9 @@ Namespace App.Cryptography
 					Select Case privateKey(0)
 						Case 2
 							Dim parameters As New DSAParameters()
-							candidate = DirectCast(DecodeDsa(privateKey, parameters), AsymmetricAlgorithm)
+							candidate = DecodeDsa(privateKey, parameters)
 						Case 48
-							candidate = DirectCast(DecodeRsa(privateKey), AsymmetricAlgorithm)
+							candidate = DecodeRsa(privateKey)
 						Case Else
 							ClearBuffer(decrypted, 0, decrypted.Length)
 							ClearBuffer(privateKey, 0, privateKey.Length)
@@ -155,18 +155,18 @@ Namespace App.Cryptography
 			While index = -1 AndAlso i < GetListCount(_entries)
 				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
 				If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31036)) Then
-					Dim value As ASN1 = DirectCast(GetItem(GetElement(cursor), 1), ASN1)
-					Dim document As New PKCS8.EncryptedPrivateKeyInfo(DirectCast(GetBytes(value), Byte()))
-					Dim decrypted As Byte() = Decrypt(DirectCast(GetAlgorithm(document), String), DirectCast(GetSalt(document), Byte()), GetIterationCount(document), DirectCast(GetEncryptedData(document), Byte()))
+					Dim value As ASN1 = GetItem(GetElement(cursor), 1)
+					Dim document As New PKCS8.EncryptedPrivateKeyInfo(GetBytes(value))
+					Dim decrypted As Byte() = Decrypt(GetAlgorithm(document), GetSalt(document), GetIterationCount(document), GetEncryptedData(document))
 					Dim reader As New PKCS8.PrivateKeyInfo(decrypted)
-					Dim privateKey As Byte() = DirectCast(GetPrivateKey(reader), Byte())
+					Dim privateKey As Byte() = GetPrivateKey(reader)
 					Dim candidate As AsymmetricAlgorithm = Nothing
 					Select Case privateKey(0)
 						Case 2
 							Dim parameters As New DSAParameters()
-							candidate = DirectCast(DecodeDsa(privateKey, parameters), AsymmetricAlgorithm)
+							candidate = DecodeDsa(privateKey, parameters)
 						Case 48
-							candidate = DirectCast(DecodeRsa(privateKey), AsymmetricAlgorithm)
+							candidate = DecodeRsa(privateKey)
 						Case Else
 							ClearBuffer(decrypted, 0, decrypted.Length)
 							ClearBuffer(privateKey, 0, privateKey.Length)
@@ -203,18 +203,18 @@ Namespace App.Cryptography
 			While Not found AndAlso i < GetListCount(_entries)
 				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
 				If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31148)) Then
-					Dim value As ASN1 = DirectCast(GetItem(GetElement(cursor), 1), ASN1)
-					Dim reader As New PKCS8.PrivateKeyInfo(DirectCast(GetBytes(value), Byte()))
-					Dim privateKey As Byte() = DirectCast(GetPrivateKey(reader), Byte())
+					Dim value As ASN1 = GetItem(GetElement(cursor), 1)
+					Dim reader As New PKCS8.PrivateKeyInfo(GetBytes(value))
+					Dim privateKey As Byte() = GetPrivateKey(reader)
 					Dim candidate As AsymmetricAlgorithm = Nothing
 					' An unknown first byte wipes privateKey before throwing, since the wipe below
 					' would be skipped.
 					Select Case privateKey(0)
 						Case 2
 							Dim parameters As New DSAParameters()
-							candidate = DirectCast(DecodeDsa(privateKey, parameters), AsymmetricAlgorithm)
+							candidate = DecodeDsa(privateKey, parameters)
 						Case 48
-							candidate = DirectCast(DecodeRsa(privateKey), AsymmetricAlgorithm)
+							candidate = DecodeRsa(privateKey)
 						Case Else
 							ClearBuffer(privateKey, 0, privateKey.Length)
 							Throw New CryptographicException(Messages.StringDecoder.GetString(31204))

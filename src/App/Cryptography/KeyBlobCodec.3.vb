@@ -13,9 +13,9 @@ Namespace App.Cryptography
             Do While foundIndex = -1 AndAlso i < GetListCount(_entries)
                 Dim bag As KeyCursor = CType(GetListItem(_entries, i), KeyCursor)
                 If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31316)) Then
-                    Dim bagValue As ASN1 = CType(GetItem(GetElement(bag), 1), ASN1)
-                    Dim reader As New PKCS8.PrivateKeyInfo(CType(GetBytes(bagValue), Byte()))
-                    Dim keyData As Byte() = CType(GetPrivateKey(reader), Byte())
+                    Dim bagValue As ASN1 = GetItem(GetElement(bag), 1)
+                    Dim reader As New PKCS8.PrivateKeyInfo(GetBytes(bagValue))
+                    Dim keyData As Byte() = GetPrivateKey(reader)
                     Dim candidate As AsymmetricAlgorithm = Nothing
                     ' The lead byte of the decoded key picks the decoder: 2 goes to the DSA path
                     ' and &H30 to the RSA path. Any other value clears the buffer before throwing,
@@ -23,9 +23,9 @@ Namespace App.Cryptography
                     Select Case keyData(0)
                         Case 2
                             Dim dsaParams As New DSAParameters()
-                            candidate = CType(DecodeDsa(keyData, dsaParams), AsymmetricAlgorithm)
+                            candidate = DecodeDsa(keyData, dsaParams)
                         Case &H30
-                            candidate = CType(DecodeRsa(keyData), AsymmetricAlgorithm)
+                            candidate = DecodeRsa(keyData)
                         Case Else
                             ClearBuffer(keyData, 0, keyData.Length)
                             Throw New CryptographicException(Messages.StringDecoder.GetString(31372))
@@ -50,29 +50,29 @@ Namespace App.Cryptography
         Public Function ReadAsymmetricKey(attributes As IDictionary) As AsymmetricAlgorithm
             For Each bag As KeyCursor In _entries
                 If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31428)) OrElse StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31484)) Then
-                    Dim element As ASN1 = CType(GetElement(bag), ASN1)
+                    Dim element As ASN1 = GetElement(bag)
                     ' Only elements with exactly three items are checked, with item 1 as the value
                     ' and item 2 as the attributes. Any other shape is skipped rather than
                     ' rejected.
                     If GetCount(element) = 3 Then
-                        Dim bagAttributes As ASN1 = CType(GetItem(element, 2), ASN1)
+                        Dim bagAttributes As ASN1 = GetItem(element, 2)
                         Dim matchCount As Integer = 0
                         For i As Integer = 0 To GetCount(bagAttributes) - 1
-                            Dim attribute As ASN1 = CType(GetItem(bagAttributes, i), ASN1)
-                            Dim attributeName As ASN1 = CType(GetItem(attribute, 0), ASN1)
-                            Dim name As String = CStr(ResolveString(attributeName))
+                            Dim attribute As ASN1 = GetItem(bagAttributes, i)
+                            Dim attributeName As ASN1 = GetItem(attribute, 0)
+                            Dim name As String = ResolveString(attributeName)
                             Dim expected As ArrayList = CType(LookupValue(attributes, name), ArrayList)
                             If expected IsNot Nothing Then
-                                Dim values As ASN1 = CType(GetItem(attribute, 1), ASN1)
+                                Dim values As ASN1 = GetItem(attribute, 1)
                                 ' Values are compared by position, so the same values in a
                                 ' different order do not match. For example, two expected values
                                 ' against three stored ones fail on the count check alone.
                                 If GetListCount(expected) = GetCount(values) Then
                                     Dim valueMatches As Integer = 0
                                     For j As Integer = 0 To GetCount(values) - 1
-                                        Dim value As ASN1 = CType(GetItem(values, j), ASN1)
+                                        Dim value As ASN1 = GetItem(values, j)
                                         Dim data As Byte() = CType(GetListItem(expected, j), Byte())
-                                        If BytesEqual(data, CType(GetBytes(value), Byte())) Then
+                                        If BytesEqual(data, GetBytes(value)) Then
                                             valueMatches += 1
                                         End If
                                     Next
@@ -87,35 +87,35 @@ Namespace App.Cryptography
                         ' bag lacks are ignored, and a bag with no attributes matches anything (0
                         ' = 0).
                         If matchCount = GetCount(bagAttributes) Then
-                            Dim bagValue As ASN1 = CType(GetItem(element, 1), ASN1)
+                            Dim bagValue As ASN1 = GetItem(element, 1)
                             Dim result As AsymmetricAlgorithm = Nothing
                             If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31540)) Then
-                                Dim reader As New PKCS8.PrivateKeyInfo(CType(GetBytes(bagValue), Byte()))
-                                Dim keyData As Byte() = CType(GetPrivateKey(reader), Byte())
+                                Dim reader As New PKCS8.PrivateKeyInfo(GetBytes(bagValue))
+                                Dim keyData As Byte() = GetPrivateKey(reader)
                                 ' Unlike ReadKeyInto, an unrecognised lead byte here does not
                                 ' throw and leaves result as Nothing.
                                 Select Case keyData(0)
                                     Case 2
                                         Dim dsaParams As New DSAParameters()
-                                        result = CType(DecodeDsa(keyData, dsaParams), AsymmetricAlgorithm)
+                                        result = DecodeDsa(keyData, dsaParams)
                                     Case &H30
-                                        result = CType(DecodeRsa(keyData), AsymmetricAlgorithm)
+                                        result = DecodeRsa(keyData)
                                 End Select
                                 ClearBuffer(keyData, 0, keyData.Length)
                             ElseIf StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31596)) Then
-                                Dim document As New PKCS8.EncryptedPrivateKeyInfo(CType(GetBytes(bagValue), Byte()))
+                                Dim document As New PKCS8.EncryptedPrivateKeyInfo(GetBytes(bagValue))
                                 ' Salt, iteration count and algorithm all come from the stored
                                 ' document, so the same password gives different keys for
                                 ' different entries.
-                                Dim decrypted As Byte() = Decrypt(CStr(GetAlgorithm(document)), CType(GetSalt(document), Byte()), GetIterationCount(document), CType(GetEncryptedData(document), Byte()))
+                                Dim decrypted As Byte() = Decrypt(GetAlgorithm(document), GetSalt(document), GetIterationCount(document), GetEncryptedData(document))
                                 Dim reader As New PKCS8.PrivateKeyInfo(decrypted)
-                                Dim keyData As Byte() = CType(GetPrivateKey(reader), Byte())
+                                Dim keyData As Byte() = GetPrivateKey(reader)
                                 Select Case keyData(0)
                                     Case 2
                                         Dim dsaParams As New DSAParameters()
-                                        result = CType(DecodeDsa(keyData, dsaParams), AsymmetricAlgorithm)
+                                        result = DecodeDsa(keyData, dsaParams)
                                     Case &H30
-                                        result = CType(DecodeRsa(keyData), AsymmetricAlgorithm)
+                                        result = DecodeRsa(keyData)
                                 End Select
                                 ClearBuffer(keyData, 0, keyData.Length)
                                 ' Both the decrypted blob and the extracted key bytes are wiped
@@ -136,23 +136,23 @@ Namespace App.Cryptography
         Public Function ReadEncodedKey(attributes As IDictionary) As Entry
             For Each bag As KeyCursor In _entries
                 If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31652)) Then
-                    Dim element As ASN1 = CType(GetElement(bag), ASN1)
+                    Dim element As ASN1 = GetElement(bag)
                     If GetCount(element) = 3 Then
-                        Dim bagAttributes As ASN1 = CType(GetItem(element, 2), ASN1)
+                        Dim bagAttributes As ASN1 = GetItem(element, 2)
                         Dim matchCount As Integer = 0
                         For i As Integer = 0 To GetCount(bagAttributes) - 1
-                            Dim attribute As ASN1 = CType(GetItem(bagAttributes, i), ASN1)
-                            Dim attributeName As ASN1 = CType(GetItem(attribute, 0), ASN1)
-                            Dim name As String = CStr(ResolveString(attributeName))
+                            Dim attribute As ASN1 = GetItem(bagAttributes, i)
+                            Dim attributeName As ASN1 = GetItem(attribute, 0)
+                            Dim name As String = ResolveString(attributeName)
                             Dim expected As ArrayList = CType(LookupValue(attributes, name), ArrayList)
                             If expected IsNot Nothing Then
-                                Dim values As ASN1 = CType(GetItem(attribute, 1), ASN1)
+                                Dim values As ASN1 = GetItem(attribute, 1)
                                 If GetListCount(expected) = GetCount(values) Then
                                     Dim valueMatches As Integer = 0
                                     For j As Integer = 0 To GetCount(values) - 1
-                                        Dim value As ASN1 = CType(GetItem(values, j), ASN1)
+                                        Dim value As ASN1 = GetItem(values, j)
                                         Dim data As Byte() = CType(GetListItem(expected, j), Byte())
-                                        If BytesEqual(data, CType(GetBytes(value), Byte())) Then
+                                        If BytesEqual(data, GetBytes(value)) Then
                                             valueMatches += 1
                                         End If
                                     Next
@@ -163,10 +163,10 @@ Namespace App.Cryptography
                             End If
                         Next
                         If matchCount = GetCount(bagAttributes) Then
-                            Dim bagValue As ASN1 = CType(GetItem(element, 1), ASN1)
-                            Dim writer As New PKCS7.ContentInfo(CType(GetBytes(bagValue), Byte()))
+                            Dim bagValue As ASN1 = GetItem(element, 1)
+                            Dim writer As New PKCS7.ContentInfo(GetBytes(bagValue))
                             ' Only the first item inside the bag value becomes the returned entry.
-                            Return New Entry(CType(GetBytes(GetItem(GetRawItems(writer), 0)), Byte()))
+                            Return New Entry(GetBytes(GetItem(GetRawItems(writer), 0)))
                         End If
                     End If
                 End If

@@ -27,43 +27,43 @@ Namespace App.Cryptography
 		''' </summary>
 		Public Function ExtractAsymmetricEntries(ByVal key As AsymmetricAlgorithm) As IDictionary
 			Dim result As IDictionary = New Hashtable()
-			Dim enumerator As IEnumerator = CType(GetListEnumerator(_entries), IEnumerator)
+			Dim enumerator As IEnumerator = GetListEnumerator(_entries)
 			Try
 				While MoveNext(enumerator)
 					Dim cursor As KeyCursor = CType(GetCurrent(enumerator), KeyCursor)
 					If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31708)) OrElse StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31764)) Then
-						Dim bagValue As ASN1 = CType(GetElement(cursor), ASN1)
-						Dim keyData As ASN1 = CType(GetItem(bagValue, 1), ASN1)
+						Dim bagValue As ASN1 = GetElement(cursor)
+						Dim keyData As ASN1 = GetItem(bagValue, 1)
 						Dim foundKey As AsymmetricAlgorithm = Nothing
 						If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31820)) Then
-							Dim reader As New PKCS8.PrivateKeyInfo(CType(GetBytes(keyData), Byte()))
-							Dim privateKey As Byte() = CType(GetPrivateKey(reader), Byte())
+							Dim reader As New PKCS8.PrivateKeyInfo(GetBytes(keyData))
+							Dim privateKey As Byte() = GetPrivateKey(reader)
 							' The first byte picks the builder: 2 goes to DecodeDsa and 48 to
 							' DecodeRsa. Any other value leaves foundKey Nothing, so the entry
 							' fails the check below.
 							Dim keyType As Byte = privateKey(0)
 							If keyType = 2 Then
 								Dim dsaParams As New DSAParameters()
-								foundKey = CType(DecodeDsa(privateKey, dsaParams), AsymmetricAlgorithm)
+								foundKey = DecodeDsa(privateKey, dsaParams)
 							ElseIf keyType = 48 Then
-								foundKey = CType(DecodeRsa(privateKey), AsymmetricAlgorithm)
+								foundKey = DecodeRsa(privateKey)
 							End If
 							' Zeroes the key bytes once the key object exists, so the plaintext
 							' does not stay in the array.
 							ClearBuffer(privateKey, 0, privateKey.Length)
 						ElseIf StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31876)) Then
-							Dim document As New PKCS8.EncryptedPrivateKeyInfo(CType(GetBytes(keyData), Byte()))
+							Dim document As New PKCS8.EncryptedPrivateKeyInfo(GetBytes(keyData))
 							' Algorithm, salt and iteration count come from this entry's own
 							' document, not from the instance defaults.
-							Dim decrypted As Byte() = Decrypt(CStr(GetAlgorithm(document)), CType(GetSalt(document), Byte()), GetIterationCount(document), CType(GetEncryptedData(document), Byte()))
+							Dim decrypted As Byte() = Decrypt(GetAlgorithm(document), GetSalt(document), GetIterationCount(document), GetEncryptedData(document))
 							Dim reader As New PKCS8.PrivateKeyInfo(decrypted)
-							Dim privateKey As Byte() = CType(GetPrivateKey(reader), Byte())
+							Dim privateKey As Byte() = GetPrivateKey(reader)
 							Dim keyType As Byte = privateKey(0)
 							If keyType = 2 Then
 								Dim dsaParams As New DSAParameters()
-								foundKey = CType(DecodeDsa(privateKey, dsaParams), AsymmetricAlgorithm)
+								foundKey = DecodeDsa(privateKey, dsaParams)
 							ElseIf keyType = 48 Then
-								foundKey = CType(DecodeRsa(privateKey), AsymmetricAlgorithm)
+								foundKey = DecodeRsa(privateKey)
 							End If
 							ClearBuffer(privateKey, 0, privateKey.Length)
 							' Both the extracted payload and the whole decrypted buffer are
@@ -75,19 +75,19 @@ Namespace App.Cryptography
 							' Attributes are an optional third child. An entry with two children
 							' adds nothing, even when its key matches.
 							If GetCount(bagValue) = 3 Then
-								Dim attributes As ASN1 = CType(GetItem(bagValue, 2), ASN1)
+								Dim attributes As ASN1 = GetItem(bagValue, 2)
 								Dim i As Integer = 0
 								' In each attribute, child 0 names it and child 1 is the set of
 								' its values.
 								While i < GetCount(attributes)
-									Dim attribute As ASN1 = CType(GetItem(attributes, i), ASN1)
-									Dim typeElement As ASN1 = CType(GetItem(attribute, 0), ASN1)
-									Dim attributeName As String = CStr(ResolveString(typeElement))
+									Dim attribute As ASN1 = GetItem(attributes, i)
+									Dim typeElement As ASN1 = GetItem(attribute, 0)
+									Dim attributeName As String = ResolveString(typeElement)
 									Dim values As New ArrayList()
-									Dim valueSet As ASN1 = CType(GetItem(attribute, 1), ASN1)
+									Dim valueSet As ASN1 = GetItem(attribute, 1)
 									Dim j As Integer = 0
 									While j < GetCount(valueSet)
-										Dim valueElement As ASN1 = CType(GetItem(valueSet, j), ASN1)
+										Dim valueElement As ASN1 = GetItem(valueSet, j)
 										AddListItem(values, GetBytes(valueElement))
 										j += 1
 									End While
@@ -115,28 +115,28 @@ Namespace App.Cryptography
 		''' </summary>
 		Public Function ExtractSecretEntries(ByVal certificate As Entry) As IDictionary
 			Dim result As IDictionary = New Hashtable()
-			Dim enumerator As IEnumerator = CType(GetListEnumerator(_entries), IEnumerator)
+			Dim enumerator As IEnumerator = GetListEnumerator(_entries)
 			Try
 				While MoveNext(enumerator)
 					Dim cursor As KeyCursor = CType(GetCurrent(enumerator), KeyCursor)
 					If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31932)) Then
-						Dim bagValue As ASN1 = CType(GetElement(cursor), ASN1)
-						Dim certData As ASN1 = CType(GetItem(bagValue, 1), ASN1)
-						Dim writer As New PKCS7.ContentInfo(CType(GetBytes(certData), Byte()))
-						Dim bagEntry As New Entry(CType(GetBytes(GetItem(GetRawItems(writer), 0)), Byte()))
-						If BytesEqual(CType(GetRawData(certificate), Byte()), CType(GetRawData(bagEntry), Byte())) Then
+						Dim bagValue As ASN1 = GetElement(cursor)
+						Dim certData As ASN1 = GetItem(bagValue, 1)
+						Dim writer As New PKCS7.ContentInfo(GetBytes(certData))
+						Dim bagEntry As New Entry(GetBytes(GetItem(GetRawItems(writer), 0)))
+						If BytesEqual(GetRawData(certificate), GetRawData(bagEntry)) Then
 							If GetCount(bagValue) = 3 Then
-								Dim attributes As ASN1 = CType(GetItem(bagValue, 2), ASN1)
+								Dim attributes As ASN1 = GetItem(bagValue, 2)
 								Dim i As Integer = 0
 								While i < GetCount(attributes)
-									Dim attribute As ASN1 = CType(GetItem(attributes, i), ASN1)
-									Dim typeElement As ASN1 = CType(GetItem(attribute, 0), ASN1)
-									Dim attributeName As String = CStr(ResolveString(typeElement))
+									Dim attribute As ASN1 = GetItem(attributes, i)
+									Dim typeElement As ASN1 = GetItem(attribute, 0)
+									Dim attributeName As String = ResolveString(typeElement)
 									Dim values As New ArrayList()
-									Dim valueSet As ASN1 = CType(GetItem(attribute, 1), ASN1)
+									Dim valueSet As ASN1 = GetItem(attribute, 1)
 									Dim j As Integer = 0
 									While j < GetCount(valueSet)
-										Dim valueElement As ASN1 = CType(GetItem(valueSet, j), ASN1)
+										Dim valueElement As ASN1 = GetItem(valueSet, j)
 										AddListItem(values, GetBytes(valueElement))
 										j += 1
 									End While
@@ -165,7 +165,7 @@ Namespace App.Cryptography
 				Throw New ArgumentNullException(Messages.StringDecoder.GetString(31988))
 			End If
 			' Disposal in Finally releases the file handle even if ToBytes or the write throws.
-			Dim stream As FileStream = CType(CreateFile(fileName), FileStream)
+			Dim stream As FileStream = CreateFile(fileName)
 			Try
 				Dim data As Byte() = ToBytes()
 				WriteStream(stream, data, 0, data.Length)
@@ -180,7 +180,7 @@ Namespace App.Cryptography
 
 		Private Shared Function ReadFileBytes(ByVal fileName As String) As Byte()
 			Dim data As Byte() = Nothing
-			Dim stream As FileStream = CType(OpenFile(fileName), FileStream)
+			Dim stream As FileStream = OpenFile(fileName)
 			Try
 				data = New Byte(GetLength(stream) - 1) {}
 				ReadStream(stream, data, 0, data.Length)
@@ -200,14 +200,14 @@ Namespace App.Cryptography
 			If fileName Is Nothing Then
 				Throw New ArgumentNullException(Messages.StringDecoder.GetString(32104))
 			End If
-			Return New KeyBlobCodec(CType(ReadFileBytes(fileName), Byte()))
+			Return New KeyBlobCodec(ReadFileBytes(fileName))
 		End Function
 
 		Public Shared Function LoadFromFileWithPassword(ByVal fileName As String, ByVal password As String) As KeyBlobCodec
 			If fileName Is Nothing Then
 				Throw New ArgumentNullException(Messages.StringDecoder.GetString(32124))
 			End If
-			Return New KeyBlobCodec(CType(ReadFileBytes(fileName), Byte()), password)
+			Return New KeyBlobCodec(ReadFileBytes(fileName), password)
 		End Function
 
 #End Region
@@ -219,7 +219,7 @@ Namespace App.Cryptography
 			' The password is recovered by decoding _initVector as big-endian UTF-16. With no
 			' stored value, the copy is built without a password.
 			If _initVector IsNot Nothing Then
-				copy = New KeyBlobCodec(ToBytes(), CStr(DecodeString(GetBigEndianEncoding(), _initVector)))
+				copy = New KeyBlobCodec(ToBytes(), DecodeString(GetBigEndianEncoding(), _initVector))
 			Else
 				copy = New KeyBlobCodec(ToBytes())
 			End If
@@ -256,7 +256,7 @@ Namespace App.Cryptography
 			Return CType(element, ASN1).Tag
 		End Function
 
-		Friend Shared Function GetItem(ByVal element As Object, ByVal index As Integer) As Object
+		Friend Shared Function GetItem(ByVal element As Object, ByVal index As Integer) As ASN1
 			Return CType(element, ASN1)(index)
 		End Function
 
@@ -273,11 +273,11 @@ Namespace App.Cryptography
 			Return CType(element, ASN1).Count
 		End Function
 
-		Friend Shared Function ResolveString(ByVal element As Object) As Object
+		Friend Shared Function ResolveString(ByVal element As Object) As String
 			Return ASN1Convert.ToOid(CType(element, ASN1))
 		End Function
 
-		Friend Shared Function GetBytes(ByVal element As Object) As Object
+		Friend Shared Function GetBytes(ByVal element As Object) As Byte()
 			Return CType(element, ASN1).Value
 		End Function
 

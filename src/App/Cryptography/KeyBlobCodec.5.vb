@@ -167,11 +167,11 @@ Namespace App.Cryptography
 			CType(list, ArrayList).RemoveAt(index)
 		End Sub
 
-		Friend Shared Function GetListEnumerator(ByVal list As Object) As Object
+		Friend Shared Function GetListEnumerator(ByVal list As Object) As IEnumerator
 			Return CType(list, ArrayList).GetEnumerator()
 		End Function
 
-		Friend Shared Function GetDictionaryEnumerator(ByVal dictionary As Object) As Object
+		Friend Shared Function GetDictionaryEnumerator(ByVal dictionary As Object) As IDictionaryEnumerator
 			Return CType(dictionary, IDictionary).GetEnumerator()
 		End Function
 
@@ -215,7 +215,7 @@ Namespace App.Cryptography
 			Return CType(cursor, KeyCursor).BagId
 		End Function
 
-		Friend Shared Function GetElement(ByVal cursor As Object) As Object
+		Friend Shared Function GetElement(ByVal cursor As Object) As ASN1
 			Return CType(cursor, KeyCursor).Element
 		End Function
 
@@ -231,11 +231,11 @@ Namespace App.Cryptography
 			CType(element, ASN1).Value = CType(data, Byte())
 		End Sub
 
-		Friend Shared Function GetRawData(ByVal entry As Object) As Object
+		Friend Shared Function GetRawData(ByVal entry As Object) As Byte()
 			Return CType(entry, Entry).RawData
 		End Function
 
-		Friend Shared Function GetBytes(ByVal keyInfo As PKCS8.PrivateKeyInfo) As Object
+		Friend Shared Function GetBytes(ByVal keyInfo As PKCS8.PrivateKeyInfo) As Byte()
 			Return keyInfo.GetBytes()
 		End Function
 
@@ -247,15 +247,15 @@ Namespace App.Cryptography
 			CType(keyInfo, PKCS8.PrivateKeyInfo).PrivateKey = CType(key, Byte())
 		End Sub
 
-		Friend Shared Function GetPrivateKey(ByVal keyInfo As Object) As Object
+		Friend Shared Function GetPrivateKey(ByVal keyInfo As Object) As Byte()
 			Return CType(keyInfo, PKCS8.PrivateKeyInfo).PrivateKey
 		End Function
 
-		Friend Shared Function GetAlgorithm(ByVal document As Object) As Object
+		Friend Shared Function GetAlgorithm(ByVal document As Object) As String
 			Return CType(document, PKCS8.EncryptedPrivateKeyInfo).Algorithm
 		End Function
 
-		Friend Shared Function GetSalt(ByVal document As Object) As Object
+		Friend Shared Function GetSalt(ByVal document As Object) As Byte()
 			Return CType(document, PKCS8.EncryptedPrivateKeyInfo).Salt
 		End Function
 
@@ -263,7 +263,7 @@ Namespace App.Cryptography
 			Return CType(document, PKCS8.EncryptedPrivateKeyInfo).IterationCount
 		End Function
 
-		Friend Shared Function GetEncryptedData(ByVal document As Object) As Object
+		Friend Shared Function GetEncryptedData(ByVal document As Object) As Byte()
 			Return CType(document, PKCS8.EncryptedPrivateKeyInfo).EncryptedData
 		End Function
 
@@ -283,11 +283,11 @@ Namespace App.Cryptography
 			Return PKCS8.PrivateKeyInfo.Encode(key)
 		End Function
 
-		Friend Shared Function DecodeRsa(ByVal keyData As Object) As Object
+		Friend Shared Function DecodeRsa(ByVal keyData As Object) As RSA
 			Return PKCS8.PrivateKeyInfo.DecodeRSA(CType(keyData, Byte()))
 		End Function
 
-		Friend Shared Function DecodeDsa(ByVal keyData As Object, ByVal parameters As DSAParameters) As Object
+		Friend Shared Function DecodeDsa(ByVal keyData As Object, ByVal parameters As DSAParameters) As DSA
 			Return PKCS8.PrivateKeyInfo.DecodeDSA(CType(keyData, Byte()), parameters)
 		End Function
 
@@ -319,7 +319,7 @@ Namespace App.Cryptography
 			Return CType(setup, PKCS12.DeriveBytes).DeriveMAC(size)
 		End Function
 
-		Friend Shared Function CreateHmac() As Object
+		Friend Shared Function CreateHmac() As HMACSHA1
 			Return New HMACSHA1()
 		End Function
 
@@ -327,11 +327,11 @@ Namespace App.Cryptography
 			CType(hmac, HMAC).Key = CType(key, Byte())
 		End Sub
 
-		Friend Shared Function ComputeHash(ByVal hmac As Object, ByVal data As Object, ByVal offset As Integer, ByVal count As Integer) As Object
+		Friend Shared Function ComputeHash(ByVal hmac As Object, ByVal data As Object, ByVal offset As Integer, ByVal count As Integer) As Byte()
 			Return CType(hmac, HMAC).ComputeHash(CType(data, Byte()), offset, count)
 		End Function
 
-		Friend Shared Function DecodeString(ByVal encoding As Object, ByVal data As Object) As Object
+		Friend Shared Function DecodeString(ByVal encoding As Object, ByVal data As Object) As String
 			Return CType(encoding, Encoding).GetString(CType(data, Byte()))
 		End Function
 
@@ -339,11 +339,11 @@ Namespace App.Cryptography
 			CType(codec, KeyBlobCodec)._iterations = count
 		End Sub
 
-		Friend Shared Function CreateFile(ByVal fileName As Object) As Object
+		Friend Shared Function CreateFile(ByVal fileName As Object) As FileStream
 			Return File.Create(DirectCast(fileName, String))
 		End Function
 
-		Friend Shared Function OpenFile(ByVal fileName As Object) As Object
+		Friend Shared Function OpenFile(ByVal fileName As Object) As FileStream
 			Return File.Open(DirectCast(fileName, String), FileMode.Open, FileAccess.Read, FileShare.Read)
 		End Function
 

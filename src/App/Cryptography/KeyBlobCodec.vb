@@ -35,14 +35,14 @@ Namespace App.Cryptography
             Dim safeBag As New ASN1(CByte(48))
             AddElement(safeBag, CreateOid(Literals.LiteralTable.GetString(29356)))
             Dim bagValue As New ASN1(CByte(160))
-            AddElement(bagValue, New ASN1(DirectCast(GetBytes(keyInfo), Byte())))
+            AddElement(bagValue, New ASN1(GetBytes(keyInfo)))
             AddElement(safeBag, bagValue)
 
             ' Null attributes give a bag without an attribute set. Names matching neither case are
             ' skipped without error.
             If attributes IsNot Nothing Then
                 Dim bagAttributes As New ASN1(CByte(49))
-                Dim entries As IDictionaryEnumerator = DirectCast(GetDictionaryEnumerator(attributes), IDictionaryEnumerator)
+                Dim entries As IDictionaryEnumerator = GetDictionaryEnumerator(attributes)
                 While MoveNext(entries)
                     ' Dictionary keys must be strings and each value an ArrayList of byte arrays.
                     ' Other types fail the casts with InvalidCastException.
@@ -56,7 +56,7 @@ Namespace App.Cryptography
                                 Dim nameAttribute As New ASN1(CByte(48))
                                 AddElement(nameAttribute, CreateOid(Literals.LiteralTable.GetString(29060)))
                                 Dim nameValues As New ASN1(CByte(49))
-                                Dim values As IEnumerator = DirectCast(GetListEnumerator(names), IEnumerator)
+                                Dim values As IEnumerator = GetListEnumerator(names)
                                 Try
                                     While MoveNext(values)
                                         Dim value As Byte() = DirectCast(GetCurrent(values), Byte())
@@ -83,7 +83,7 @@ Namespace App.Cryptography
                                 Dim keyIdAttribute As New ASN1(CByte(48))
                                 AddElement(keyIdAttribute, CreateOid(Literals.LiteralTable.GetString(29264)))
                                 Dim keyIdValues As New ASN1(CByte(49))
-                                Dim values As IEnumerator = DirectCast(GetListEnumerator(keyIds), IEnumerator)
+                                Dim values As IEnumerator = GetListEnumerator(keyIds)
                                 Try
                                     While MoveNext(values)
                                         Dim value As Byte() = DirectCast(GetCurrent(values), Byte())
@@ -121,7 +121,7 @@ Namespace App.Cryptography
         ''' </summary>
         <MethodImpl(MethodImplOptions.NoInlining)>
         Private Function DecodeKeyData(ByVal entry As Entry, ByVal attributes As IDictionary) As ASN1
-            Dim rawData As New ASN1(CByte(4), DirectCast(GetRawData(entry), Byte()))
+            Dim rawData As New ASN1(CByte(4), GetRawData(entry))
             Dim content As New PKCS7.ContentInfo()
             SetContentType(content, Literals.LiteralTable.GetString(29734))
             AddElement(GetRawItems(content), rawData)
@@ -136,7 +136,7 @@ Namespace App.Cryptography
 
             If attributes IsNot Nothing Then
                 Dim bagAttributes As New ASN1(CByte(49))
-                Dim entries As IDictionaryEnumerator = DirectCast(GetDictionaryEnumerator(attributes), IDictionaryEnumerator)
+                Dim entries As IDictionaryEnumerator = GetDictionaryEnumerator(attributes)
                 While MoveNext(entries)
                     Dim attributeName As String = DirectCast(GetEntryKey(entries), String)
                     Select Case attributeName
@@ -146,7 +146,7 @@ Namespace App.Cryptography
                                 Dim nameAttribute As New ASN1(CByte(48))
                                 AddElement(nameAttribute, CreateOid(Literals.LiteralTable.GetString(29784)))
                                 Dim nameValues As New ASN1(CByte(49))
-                                Dim values As IEnumerator = DirectCast(GetListEnumerator(names), IEnumerator)
+                                Dim values As IEnumerator = GetListEnumerator(names)
                                 Try
                                     While MoveNext(values)
                                         Dim value As Byte() = DirectCast(GetCurrent(values), Byte())
@@ -169,7 +169,7 @@ Namespace App.Cryptography
                                 Dim keyIdAttribute As New ASN1(CByte(48))
                                 AddElement(keyIdAttribute, CreateOid(Literals.LiteralTable.GetString(29504)))
                                 Dim keyIdValues As New ASN1(CByte(49))
-                                Dim values As IEnumerator = DirectCast(GetListEnumerator(keyIds), IEnumerator)
+                                Dim values As IEnumerator = GetListEnumerator(keyIds)
                                 Try
                                     While MoveNext(values)
                                         Dim value As Byte() = DirectCast(GetCurrent(values), Byte())
@@ -211,11 +211,11 @@ Namespace App.Cryptography
             SetPassword(setup, password)
             SetSalt(setup, salt)
             SetIterationCount(setup, iterations)
-            Dim hmac As HMACSHA1 = DirectCast(CreateHmac(), HMACSHA1)
+            Dim hmac As HMACSHA1 = CreateHmac()
             ' Changing the length here would give a key the matching check does not derive.
             SetKey(hmac, DeriveMacKey(setup, 20))
             ' data must not be null, and the whole array is hashed from offset 0.
-            Return DirectCast(ComputeHash(hmac, data, 0, data.Length), Byte())
+            Return ComputeHash(hmac, data, 0, data.Length)
         End Function
     End Class
 End Namespace
