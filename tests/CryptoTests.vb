@@ -157,14 +157,14 @@ Public Class CryptoTests
     End Function
 
     <Fact>
-    Public Sub WorkFactor_BelowThirtyTwoThrows()
+    Public Sub PasswordLimit_BelowThirtyTwoThrows()
         Try
-            KeyBlobCodec.SetWorkFactor(32)
-            Assert.Equal(32, KeyBlobCodec.GetWorkFactor())
-            Assert.Throws(Of ArgumentOutOfRangeException)(Sub() KeyBlobCodec.SetWorkFactor(31))
-            Assert.Equal(32, KeyBlobCodec.GetWorkFactor())
+            KeyBlobCodec.SetPasswordLimit(32)
+            Assert.Equal(32, KeyBlobCodec.GetPasswordLimit())
+            Assert.Throws(Of ArgumentOutOfRangeException)(Sub() KeyBlobCodec.SetPasswordLimit(31))
+            Assert.Equal(32, KeyBlobCodec.GetPasswordLimit())
         Finally
-            KeyBlobCodec.SetWorkFactor(Integer.MaxValue)
+            KeyBlobCodec.SetPasswordLimit(Integer.MaxValue)
         End Try
     End Sub
 

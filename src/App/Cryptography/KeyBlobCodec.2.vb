@@ -7,22 +7,22 @@ Namespace App.Cryptography
 	Friend Partial Class KeyBlobCodec
 		Implements ICloneable
 
-		Private _hasPrivateData As Boolean
-		Private _parametersLoaded As Boolean
+		Private _keyBagsChanged As Boolean
+		Private _certificateBagsChanged As Boolean
 		Private _entries As ArrayList
 
 		''' <summary>
 		''' Removes at most one certificate entry: the first whose data equals the given entry and,
-		''' when attributes are given, whose stored attributes also match. _parametersLoaded is set
-		''' only when an entry was removed.
+		''' when attributes are given, whose stored attributes also match. _certificateBagsChanged is
+		''' set only when an entry was removed.
 		''' </summary>
-		Public Sub LoadEntries(entry As Entry, attributes As IDictionary)
+		Public Sub RemoveCertificate(entry As Entry, attributes As IDictionary)
 			Dim index As Integer = -1
 			Dim i As Integer = 0
 			While index = -1 AndAlso i < GetListCount(_entries)
-				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
-				If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(30812)) Then
-					Dim element As ASN1 = GetElement(cursor)
+				Dim bag As Bag = DirectCast(GetListItem(_entries, i), Bag)
+				If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(30812)) Then
+					Dim element As ASN1 = GetElement(bag)
 					Dim value As ASN1 = GetItem(element, 1)
 					Dim writer As New PKCS7.ContentInfo(GetBytes(value))
 					Dim other As New Entry(GetBytes(GetItem(GetRawItems(writer), 0)))
@@ -78,7 +78,7 @@ Namespace App.Cryptography
 
 			If index <> -1 Then
 				RemoveListItem(_entries, index)
-				_parametersLoaded = True
+				_certificateBagsChanged = True
 			End If
 		End Sub
 
@@ -92,8 +92,8 @@ Namespace App.Cryptography
 			Return StringsEqual(ToXml(first, False), ToXml(second, False))
 		End Function
 
-		Public Sub Encode(key As AsymmetricAlgorithm)
-			Encode(key, Nothing)
+		Public Sub AddEncryptedKey(key As AsymmetricAlgorithm)
+			AddEncryptedKey(key, Nothing)
 		End Sub
 
 		''' <summary>
@@ -101,13 +101,13 @@ Namespace App.Cryptography
 		''' key. Every such entry is decrypted in turn until a match is found, so the cost grows
 		''' with the store size.
 		''' </summary>
-		Public Sub Encode(key As AsymmetricAlgorithm, attributes As IDictionary)
+		Public Sub AddEncryptedKey(key As AsymmetricAlgorithm, attributes As IDictionary)
 			Dim found As Boolean = False
 			Dim i As Integer = 0
 			While Not found AndAlso i < GetListCount(_entries)
-				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
-				If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(30868)) Then
-					Dim value As ASN1 = GetItem(GetElement(cursor), 1)
+				Dim bag As Bag = DirectCast(GetListItem(_entries, i), Bag)
+				If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(30868)) Then
+					Dim value As ASN1 = GetItem(GetElement(bag), 1)
 					Dim document As New PKCS8.EncryptedPrivateKeyInfo(GetBytes(value))
 					Dim decrypted As Byte() = Decrypt(GetAlgorithm(document), GetSalt(document), GetIterationCount(document), GetEncryptedData(document))
 					Dim reader As New PKCS8.PrivateKeyInfo(decrypted)
@@ -140,22 +140,22 @@ Namespace App.Cryptography
 			End While
 
 			If Not found Then
-				AddListItem(_entries, New KeyCursor(Messages.StringDecoder.GetString(30980), EncodeProtectedKey(key, attributes)))
-				_hasPrivateData = True
+				AddListItem(_entries, New Bag(Messages.StringDecoder.GetString(30980), EncodeProtectedKey(key, attributes)))
+				_keyBagsChanged = True
 			End If
 		End Sub
 
 		''' <summary>
 		''' Removes the first encrypted entry whose key equals the given one, and sets
-		''' _hasPrivateData only when one was removed.
+		''' _keyBagsChanged only when one was removed.
 		''' </summary>
-		Public Sub Decode2(key As AsymmetricAlgorithm)
+		Public Sub RemoveEncryptedKey(key As AsymmetricAlgorithm)
 			Dim index As Integer = -1
 			Dim i As Integer = 0
 			While index = -1 AndAlso i < GetListCount(_entries)
-				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
-				If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31036)) Then
-					Dim value As ASN1 = GetItem(GetElement(cursor), 1)
+				Dim bag As Bag = DirectCast(GetListItem(_entries, i), Bag)
+				If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31036)) Then
+					Dim value As ASN1 = GetItem(GetElement(bag), 1)
 					Dim document As New PKCS8.EncryptedPrivateKeyInfo(GetBytes(value))
 					Dim decrypted As Byte() = Decrypt(GetAlgorithm(document), GetSalt(document), GetIterationCount(document), GetEncryptedData(document))
 					Dim reader As New PKCS8.PrivateKeyInfo(decrypted)
@@ -185,25 +185,25 @@ Namespace App.Cryptography
 
 			If index <> -1 Then
 				RemoveListItem(_entries, index)
-				_hasPrivateData = True
+				_keyBagsChanged = True
 			End If
 		End Sub
 
-		Public Sub Decode(key As AsymmetricAlgorithm)
-			Decode(key, Nothing)
+		Public Sub AddKey(key As AsymmetricAlgorithm)
+			AddKey(key, Nothing)
 		End Sub
 
 		''' <summary>
 		''' Entries are read without decryption, and a new plain entry is added only when none holds
 		''' an equal key.
 		''' </summary>
-		Public Sub Decode(key As AsymmetricAlgorithm, attributes As IDictionary)
+		Public Sub AddKey(key As AsymmetricAlgorithm, attributes As IDictionary)
 			Dim found As Boolean = False
 			Dim i As Integer = 0
 			While Not found AndAlso i < GetListCount(_entries)
-				Dim cursor As KeyCursor = DirectCast(GetListItem(_entries, i), KeyCursor)
-				If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31148)) Then
-					Dim value As ASN1 = GetItem(GetElement(cursor), 1)
+				Dim bag As Bag = DirectCast(GetListItem(_entries, i), Bag)
+				If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31148)) Then
+					Dim value As ASN1 = GetItem(GetElement(bag), 1)
 					Dim reader As New PKCS8.PrivateKeyInfo(GetBytes(value))
 					Dim privateKey As Byte() = GetPrivateKey(reader)
 					Dim candidate As AsymmetricAlgorithm = Nothing
@@ -230,8 +230,8 @@ Namespace App.Cryptography
 			End While
 
 			If Not found Then
-				AddListItem(_entries, New KeyCursor(Messages.StringDecoder.GetString(31260), EncodePrivateKey(key, attributes)))
-				_hasPrivateData = True
+				AddListItem(_entries, New Bag(Messages.StringDecoder.GetString(31260), EncodePrivateKey(key, attributes)))
+				_keyBagsChanged = True
 			End If
 		End Sub
 

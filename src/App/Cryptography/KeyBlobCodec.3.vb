@@ -5,13 +5,13 @@ Imports System.Security.Cryptography
 Namespace App.Cryptography
     Partial Friend Class KeyBlobCodec
 
-        Public Sub ReadKeyInto(key As AsymmetricAlgorithm)
+        Public Sub RemoveKey(key As AsymmetricAlgorithm)
             Dim foundIndex As Integer = -1
             Dim i As Integer = 0
             ' The loop condition stops the scan at the first matching entry, so only one entry is
             ' ever removed even if several hold the same key.
             Do While foundIndex = -1 AndAlso i < GetListCount(_entries)
-                Dim bag As KeyCursor = CType(GetListItem(_entries, i), KeyCursor)
+                Dim bag As Bag = CType(GetListItem(_entries, i), Bag)
                 If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31316)) Then
                     Dim bagValue As ASN1 = GetItem(GetElement(bag), 1)
                     Dim reader As New PKCS8.PrivateKeyInfo(GetBytes(bagValue))
@@ -43,12 +43,12 @@ Namespace App.Cryptography
             ' mid-loop.
             If foundIndex <> -1 Then
                 RemoveListItem(_entries, foundIndex)
-                _hasPrivateData = True
+                _keyBagsChanged = True
             End If
         End Sub
 
         Public Function ReadAsymmetricKey(attributes As IDictionary) As AsymmetricAlgorithm
-            For Each bag As KeyCursor In _entries
+            For Each bag As Bag In _entries
                 If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31428)) OrElse StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31484)) Then
                     Dim element As ASN1 = GetElement(bag)
                     ' Only elements with exactly three items are checked, with item 1 as the value
@@ -92,7 +92,7 @@ Namespace App.Cryptography
                             If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31540)) Then
                                 Dim reader As New PKCS8.PrivateKeyInfo(GetBytes(bagValue))
                                 Dim keyData As Byte() = GetPrivateKey(reader)
-                                ' Unlike ReadKeyInto, an unrecognised lead byte here does not
+                                ' Unlike RemoveKey, an unrecognised lead byte here does not
                                 ' throw and leaves result as Nothing.
                                 Select Case keyData(0)
                                     Case 2
@@ -133,8 +133,8 @@ Namespace App.Cryptography
             Return Nothing
         End Function
 
-        Public Function ReadEncodedKey(attributes As IDictionary) As Entry
-            For Each bag As KeyCursor In _entries
+        Public Function ReadCertificate(attributes As IDictionary) As Entry
+            For Each bag As Bag In _entries
                 If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31652)) Then
                     Dim element As ASN1 = GetElement(bag)
                     If GetCount(element) = 3 Then

@@ -9,13 +9,13 @@ Namespace App.Cryptography
 		Implements ICloneable
 
 		Private Shared DefaultIterationCount As Integer
-		Private _initVector As Byte()
-		Private Shared _workFactor As Integer
+		Private _password As Byte()
+		Private Shared _passwordLimit As Integer
 
 		Shared Sub New()
 			DefaultIterationCount = 2000
-			' Starts at Integer.MaxValue and stays there until SetWorkFactor lowers it.
-			_workFactor = Integer.MaxValue
+			' Starts at Integer.MaxValue and stays there until SetPasswordLimit lowers it.
+			_passwordLimit = Integer.MaxValue
 		End Sub
 
 #Region "Keys"
@@ -25,17 +25,17 @@ Namespace App.Cryptography
 		''' name maps to an ArrayList of raw value bytes. If nothing matches, the Hashtable is
 		''' empty.
 		''' </summary>
-		Public Function ExtractAsymmetricEntries(ByVal key As AsymmetricAlgorithm) As IDictionary
+		Public Function GetKeyAttributes(ByVal key As AsymmetricAlgorithm) As IDictionary
 			Dim result As IDictionary = New Hashtable()
 			Dim enumerator As IEnumerator = GetListEnumerator(_entries)
 			Try
 				While MoveNext(enumerator)
-					Dim cursor As KeyCursor = CType(GetCurrent(enumerator), KeyCursor)
-					If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31708)) OrElse StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31764)) Then
-						Dim bagValue As ASN1 = GetElement(cursor)
+					Dim bag As Bag = CType(GetCurrent(enumerator), Bag)
+					If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31708)) OrElse StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31764)) Then
+						Dim bagValue As ASN1 = GetElement(bag)
 						Dim keyData As ASN1 = GetItem(bagValue, 1)
 						Dim foundKey As AsymmetricAlgorithm = Nothing
-						If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31820)) Then
+						If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31820)) Then
 							Dim reader As New PKCS8.PrivateKeyInfo(GetBytes(keyData))
 							Dim privateKey As Byte() = GetPrivateKey(reader)
 							' The first byte picks the builder: 2 goes to DecodeDsa and 48 to
@@ -51,7 +51,7 @@ Namespace App.Cryptography
 							' Zeroes the key bytes once the key object exists, so the plaintext
 							' does not stay in the array.
 							ClearBuffer(privateKey, 0, privateKey.Length)
-						ElseIf StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31876)) Then
+						ElseIf StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31876)) Then
 							Dim document As New PKCS8.EncryptedPrivateKeyInfo(GetBytes(keyData))
 							' Algorithm, salt and iteration count come from this entry's own
 							' document, not from the instance defaults.
@@ -113,14 +113,14 @@ Namespace App.Cryptography
 		''' The certificate matches only when its raw bytes equal, byte for byte, the first element
 		''' inside the entry's data.
 		''' </summary>
-		Public Function ExtractSecretEntries(ByVal certificate As Entry) As IDictionary
+		Public Function GetCertificateAttributes(ByVal certificate As Entry) As IDictionary
 			Dim result As IDictionary = New Hashtable()
 			Dim enumerator As IEnumerator = GetListEnumerator(_entries)
 			Try
 				While MoveNext(enumerator)
-					Dim cursor As KeyCursor = CType(GetCurrent(enumerator), KeyCursor)
-					If StringsEqual(GetBagId(cursor), Messages.StringDecoder.GetString(31932)) Then
-						Dim bagValue As ASN1 = GetElement(cursor)
+					Dim bag As Bag = CType(GetCurrent(enumerator), Bag)
+					If StringsEqual(GetBagId(bag), Messages.StringDecoder.GetString(31932)) Then
+						Dim bagValue As ASN1 = GetElement(bag)
 						Dim certData As ASN1 = GetItem(bagValue, 1)
 						Dim writer As New PKCS7.ContentInfo(GetBytes(certData))
 						Dim bagEntry As New Entry(GetBytes(GetItem(GetRawItems(writer), 0)))
@@ -216,10 +216,10 @@ Namespace App.Cryptography
 
 		Public Function Clone() As Object Implements ICloneable.Clone
 			Dim copy As KeyBlobCodec = Nothing
-			' The password is recovered by decoding _initVector as big-endian UTF-16. With no
+			' The password is recovered by decoding _password as big-endian UTF-16. With no
 			' stored value, the copy is built without a password.
-			If _initVector IsNot Nothing Then
-				copy = New KeyBlobCodec(ToBytes(), DecodeString(GetBigEndianEncoding(), _initVector))
+			If _password IsNot Nothing Then
+				copy = New KeyBlobCodec(ToBytes(), DecodeString(GetBigEndianEncoding(), _password))
 			Else
 				copy = New KeyBlobCodec(ToBytes())
 			End If
@@ -230,22 +230,23 @@ Namespace App.Cryptography
 
 #End Region
 
-#Region "Work factor"
+#Region "Password limit"
 
-		Public Shared Function GetWorkFactor() As Integer
-			Return _workFactor
+		Public Shared Function GetPasswordLimit() As Integer
+			Return _passwordLimit
 		End Function
 
 		''' <summary>
-		''' No upper bound is checked; any value from DefaultState up to Integer.MaxValue is stored.
+		''' No upper bound is checked; any value from MinimumPasswordLimit up to Integer.MaxValue is
+		''' stored.
 		''' </summary>
-		Public Shared Sub SetWorkFactor(ByVal value As Integer)
-			If value < DefaultState Then
+		Public Shared Sub SetPasswordLimit(ByVal value As Integer)
+			If value < MinimumPasswordLimit Then
 				Dim paramName As String
 				paramName = Messages.StringDecoder.GetString(32008)
 				Throw New ArgumentOutOfRangeException(paramName)
 			End If
-			_workFactor = value
+			_passwordLimit = value
 		End Sub
 
 #End Region
@@ -281,7 +282,7 @@ Namespace App.Cryptography
 			Return CType(element, ASN1).Value
 		End Function
 
-		Friend Shared Function GetSize(ByVal element As Object) As Integer
+		Friend Shared Function GetInt32(ByVal element As Object) As Integer
 			Return ASN1Convert.ToInt32(CType(element, ASN1))
 		End Function
 

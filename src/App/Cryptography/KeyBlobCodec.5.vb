@@ -30,13 +30,13 @@ Namespace App.Cryptography
 		Public Sub New(ByVal data As Byte(), ByVal password As String)
 			Me.New()
 			' The password is kept as big-endian UTF-16 ending in one null character, cut to the
-			' work factor's number of characters.
+			' password limit's number of characters.
 			If password IsNot Nothing Then
-				Dim size As Integer = Math.Min(password.Length, GetWorkFactor())
-				If size < GetWorkFactor() AndAlso (size = 0 OrElse password(size - 1) <> ChrW(0)) Then
-					_initVector = Encoding.BigEndianUnicode.GetBytes(password.Substring(0, size) & ChrW(0))
+				Dim size As Integer = Math.Min(password.Length, GetPasswordLimit())
+				If size < GetPasswordLimit() AndAlso (size = 0 OrElse password(size - 1) <> ChrW(0)) Then
+					_password = Encoding.BigEndianUnicode.GetBytes(password.Substring(0, size) & ChrW(0))
 				Else
-					_initVector = Encoding.BigEndianUnicode.GetBytes(password.Substring(0, size))
+					_password = Encoding.BigEndianUnicode.GetBytes(password.Substring(0, size))
 				End If
 			End If
 			Dim pfx As New ASN1(data)
@@ -46,10 +46,10 @@ Namespace App.Cryptography
 				Dim macData As ASN1 = pfx(2)
 				_iterations = 1
 				If macData.Count > 2 Then
-					_iterations = GetSize(macData(2))
+					_iterations = GetInt32(macData(2))
 				End If
 				Dim expected As Byte() = macData(0)(1).Value
-				If Not BytesEqual(expected, DeriveHmacSha1Key(_initVector, macData(1).Value, _iterations, safeData)) Then
+				If Not BytesEqual(expected, ComputeMac(_password, macData(1).Value, _iterations, safeData)) Then
 					Throw New CryptographicException()
 				End If
 			End If
@@ -64,7 +64,7 @@ Namespace App.Cryptography
 				End If
 				For j As Integer = 0 To If(bags Is Nothing, 0, bags.Count) - 1
 					Dim bag As ASN1 = bags(j)
-					AddListItem(_entries, New KeyCursor(ASN1Convert.ToOid(bag(0)), bag))
+					AddListItem(_entries, New Bag(ASN1Convert.ToOid(bag(0)), bag))
 				Next
 			Next
 		End Sub
@@ -75,8 +75,8 @@ Namespace App.Cryptography
 		''' </summary>
 		Public Function ToBytes() As Byte()
 			Dim bags As New ASN1(CByte(48))
-			For Each cursor As KeyCursor In _entries
-				bags.Add(cursor.Element)
+			For Each bag As Bag In _entries
+				bags.Add(bag.Element)
 			Next
 			Dim safe As New PKCS7.ContentInfo()
 			safe.ContentType = PKCS7.Oid.data
@@ -89,10 +89,10 @@ Namespace App.Cryptography
 			Dim pfx As New ASN1(CByte(48))
 			pfx.Add(New ASN1(CByte(2), New Byte() {3}))
 			pfx.Add(GetAsn(authSafe))
-			If _initVector IsNot Nothing Then
+			If _password IsNot Nothing Then
 				Dim salt As Byte() = New Byte(19) {}
 				RandomNumberGenerator.Create().GetBytes(salt)
-				Dim macValue As Byte() = DeriveHmacSha1Key(_initVector, salt, _iterations, safes.GetBytes())
+				Dim macValue As Byte() = ComputeMac(_password, salt, _iterations, safes.GetBytes())
 				Dim algorithm As New ASN1(CByte(48))
 				algorithm.Add(ASN1Convert.FromOid(CryptoConfig.MapNameToOID(GetType(SHA1).Name)))
 				algorithm.Add(New ASN1(CByte(5)))
@@ -111,8 +111,8 @@ Namespace App.Cryptography
 		''' <summary>A Mono.Security store holding only this password, for its ciphers.</summary>
 		Private Function CipherStore() As PKCS12
 			Dim store As New PKCS12()
-			If _initVector IsNot Nothing Then
-				store.Password = Encoding.BigEndianUnicode.GetString(_initVector)
+			If _password IsNot Nothing Then
+				store.Password = Encoding.BigEndianUnicode.GetString(_password)
 			End If
 			Return store
 		End Function
@@ -133,7 +133,7 @@ Namespace App.Cryptography
 			info.EncryptedData = CipherStore().Encrypt(info.Algorithm, info.Salt, _iterations, plain(1).Value)
 			Dim bagValue As New ASN1(CByte(160))
 			bagValue.Add(New ASN1(info.GetBytes()))
-			' The same bag type Encode files the result under.
+			' The same bag type AddEncryptedKey files the result under.
 			Dim safeBag As New ASN1(CByte(48))
 			safeBag.Add(CreateOid(Messages.StringDecoder.GetString(30980)))
 			safeBag.Add(bagValue)
@@ -211,12 +211,12 @@ Namespace App.Cryptography
 			Return CType(first, Byte()).SequenceEqual(CType(second, Byte()))
 		End Function
 
-		Friend Shared Function GetBagId(ByVal cursor As Object) As Object
-			Return CType(cursor, KeyCursor).BagId
+		Friend Shared Function GetBagId(ByVal bag As Object) As Object
+			Return CType(bag, Bag).BagId
 		End Function
 
-		Friend Shared Function GetElement(ByVal cursor As Object) As ASN1
-			Return CType(cursor, KeyCursor).Element
+		Friend Shared Function GetElement(ByVal bag As Object) As ASN1
+			Return CType(bag, Bag).Element
 		End Function
 
 		Friend Shared Function CreateOid(ByVal oid As Object) As ASN1

@@ -8,7 +8,7 @@ Namespace App.Cryptography
     Friend Partial Class KeyBlobCodec
         Implements ICloneable
 
-        Public Const DefaultState As Integer = 32
+        Public Const MinimumPasswordLimit As Integer = 32
 
         ''' <summary>
         ''' Builds one key bag: a SEQUENCE (tag 48) holding the bag-type identifier, then a [0]
@@ -120,7 +120,7 @@ Namespace App.Cryptography
         ''' bag around it. Attributes follow the same rules as in EncodePrivateKey.
         ''' </summary>
         <MethodImpl(MethodImplOptions.NoInlining)>
-        Private Function DecodeKeyData(ByVal entry As Entry, ByVal attributes As IDictionary) As ASN1
+        Private Function EncodeCertificate(ByVal entry As Entry, ByVal attributes As IDictionary) As ASN1
             Dim rawData As New ASN1(CByte(4), GetRawData(entry))
             Dim content As New PKCS7.ContentInfo()
             SetContentType(content, Literals.LiteralTable.GetString(29734))
@@ -205,7 +205,7 @@ Namespace App.Cryptography
         ''' and count.
         ''' </summary>
         <MethodImpl(MethodImplOptions.NoInlining)>
-        Private Function DeriveHmacSha1Key(ByVal password As Byte(), ByVal salt As Byte(), ByVal iterations As Integer, ByVal data As Byte()) As Byte()
+        Private Function ComputeMac(ByVal password As Byte(), ByVal salt As Byte(), ByVal iterations As Integer, ByVal data As Byte()) As Byte()
             Dim setup As New PKCS12.DeriveBytes()
             SetHashName(setup, Messages.StringDecoder.GetString(30158))
             SetPassword(setup, password)

@@ -4,7 +4,7 @@ Imports Mono.Security
 Namespace App.Cryptography
 
     ''' <summary>A bag: its type identifier and its whole element.</summary>
-    Friend NotInheritable Class KeyCursor
+    Friend NotInheritable Class Bag
         Public ReadOnly BagId As String
         Public ReadOnly Element As ASN1
 
