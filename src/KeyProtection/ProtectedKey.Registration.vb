@@ -1,6 +1,6 @@
 Namespace KeyProtection
     Partial Friend NotInheritable Class ProtectedKey
-        Private Shared Sub el(ByVal instance As Object)
+        Private Shared Sub RegisterInstance(ByVal instance As Object)
             Configuration.RegisterInstance(instance)
         End Sub
     End Class

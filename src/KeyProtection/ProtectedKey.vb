@@ -11,7 +11,7 @@ Namespace KeyProtection
 
         'Constructor that creates a new key
         Public Sub New()
-            el(Me)
+            RegisterInstance(Me)
             Dim rng As New RNGCryptoServiceProvider()
             m_KeyBytes = New Byte(31) {}
             rng.GetBytes(m_KeyBytes)
@@ -27,7 +27,7 @@ Namespace KeyProtection
 
         'Constructor that takes an existing RSA key
         Public Sub New(ByVal rsaKey As RSA)
-            el(Me)
+            RegisterInstance(Me)
             If rsaKey IsNot Nothing Then
                 SetRsa(rsaKey)
                 m_HexEncoded = False
