@@ -115,7 +115,6 @@ Namespace KeyProtection
                     Dim parts As String() = text.Split(New Char() {"|"c})
                     Convert.FromBase64String(parts(0))
                     Dim rsaXml As String = parts(1)
-                    Dim rsaProvider As New RSACryptoServiceProvider(1024)
                     RsaFromXml(rsaXml)
                     result = True
                 End If
@@ -270,8 +269,7 @@ Namespace KeyProtection
             Dim hashValue As Byte() = hash.ComputeHash(data)
             Dim formatter As New RSAPKCS1SignatureFormatter(rsaKey)
             formatter.SetHashAlgorithm(StringDecoder.GetString(1722))
-            Dim signature As Byte() = formatter.CreateSignature(hashValue)
-            Return signature
+            Return formatter.CreateSignature(hashValue)
         End Function
 
         'Verify a signature with the RSA key

@@ -242,9 +242,7 @@ Namespace App.Cryptography
 		''' </summary>
 		Public Shared Sub SetPasswordLimit(ByVal value As Integer)
 			If value < MinimumPasswordLimit Then
-				Dim paramName As String
-				paramName = Messages.StringDecoder.GetString(32008)
-				Throw New ArgumentOutOfRangeException(paramName)
+				Throw New ArgumentOutOfRangeException(Messages.StringDecoder.GetString(32008))
 			End If
 			_passwordLimit = value
 		End Sub
