@@ -1,8 +1,7 @@
 Namespace Asn1Encoding
 Partial Friend Class Asn1Schema
 
-    ' Neither the identifier nor the length limit of a variant is given in these files, so both
-    ' come from the caller.
+    ' Each variant takes its identifier and its length limit from the caller.
 
     Partial Public Class StringTypeVariant1
         Public Sub New(ByVal oid As String, ByVal maxLength As Integer)
