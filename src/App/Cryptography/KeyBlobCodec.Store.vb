@@ -63,8 +63,8 @@ Namespace App.Cryptography
 					bags = New ASN1(CipherStore().Decrypt(New PKCS7.EncryptedData(safe.Content(0).GetBytes())))
 				End If
 				For j As Integer = 0 To If(bags Is Nothing, 0, bags.Count) - 1
-					Dim bag As ASN1 = bags(j)
-					AddListItem(_entries, New Bag(ASN1Convert.ToOid(bag(0)), bag))
+					Dim bagElement As ASN1 = bags(j)
+					AddListItem(_entries, New Bag(ASN1Convert.ToOid(bagElement(0)), bagElement))
 				Next
 			Next
 		End Sub
